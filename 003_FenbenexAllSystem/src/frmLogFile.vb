@@ -1,0 +1,9 @@
+Public Class frmLogFile
+    ''' <summary>
+    ''' Copies the whole read-only log, not only a selection.
+    ''' </summary>
+    Private Sub cmdClipboard_Click(sender As System.Object, e As System.EventArgs) Handles cmdClipboard.Click
+        Clipboard.Clear()
+        Clipboard.SetText(txtMainSql.Text)
+    End Sub
+End Class

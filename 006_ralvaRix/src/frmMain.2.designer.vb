@@ -1,0 +1,53 @@
+Partial Class frmMain
+    Inherits DevExpress.XtraEditors.XtraForm
+
+    Friend WithEvents pnTop As System.Windows.Forms.Panel
+    Friend WithEvents LayoutControl1 As DevExpress.XtraLayout.LayoutControl
+    Friend WithEvents LayoutControlGroup1 As DevExpress.XtraLayout.LayoutControlGroup
+    Friend WithEvents txtRelease As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents txtCompany As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents txtContract As DevExpress.XtraEditors.TextEdit
+    Friend WithEvents LayoutControlItem2 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents LayoutControlItem1 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents LayoutControlItem3 As DevExpress.XtraLayout.LayoutControlItem
+    Friend WithEvents pnGrid As System.Windows.Forms.Panel
+    Friend WithEvents Panel2 As System.Windows.Forms.Panel
+    Friend WithEvents btClose As DevExpress.XtraEditors.SimpleButton
+    Friend WithEvents gcFiles As DevExpress.XtraGrid.GridControl
+    Friend WithEvents gvFiles As DevExpress.XtraGrid.Views.Grid.GridView
+    Friend WithEvents Panel3 As System.Windows.Forms.Panel
+    Friend WithEvents btGetFiles As DevExpress.XtraEditors.DropDownButton
+    Friend WithEvents ContextMenuStrip1 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents UpdateAllToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UpdateProjectsToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents BarManager1 As DevExpress.XtraBars.BarManager
+    Friend WithEvents Bar2 As DevExpress.XtraBars.Bar
+    Friend WithEvents Bar3 As DevExpress.XtraBars.Bar
+    Friend WithEvents barDockControlTop As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlBottom As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlLeft As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents barDockControlRight As DevExpress.XtraBars.BarDockControl
+    Friend WithEvents menuFile As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents mnuExit As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents ContextMenuStrip2 As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents PopupMenu1 As DevExpress.XtraBars.PopupMenu
+    Friend WithEvents btUpdateCurrent As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btUpdateAll As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents MnuUpdateFromCDButton As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents mnuUpdateTablesButton As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btUpdateLicense As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btUpdateForms As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents btUpdateProjects As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents lblUpdate As System.Windows.Forms.Label
+    Friend WithEvents mnuConnect As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents mnuCreateCD As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents menuUpdate As DevExpress.XtraBars.BarSubItem
+    Friend WithEvents mnuUpdateCurrent As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents mnuUpdateAll As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents MnuUpdateFromCD As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents mnuUpdateTables As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents mnuUpdateLicense As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents BarButtonItem20 As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents mnuUpdateProjects As DevExpress.XtraBars.BarButtonItem
+    Friend WithEvents menuView As DevExpress.XtraBars.BarSubItem
+End Class
