@@ -1,0 +1,18 @@
+#!/usr/bin/env bash
+# Builds the whole solution and runs the tests under Mono and Xvfb; prints "N passed, N failed".
+# Expects the machine packages that .ci/run installs.
+set -euo pipefail
+cd "$(dirname "$0")/.."
+export MONO_IOMAP=all
+if [ -f stubs/start-standins.sh ]; then bash stubs/start-standins.sh; fi
+if [ -f stubs/standins.env ]; then set -a; . stubs/standins.env; set +a; fi
+dotnet build BackEnd.slnx -nologo -v:q
+runner=$(ls ~/.nuget/packages/xunit.runner.console/*/tools/net48/xunit.console.exe | tail -1)
+rc=0
+xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" bin/BackEnd.Tests.dll -parallel none -xml bin/test-results.xml || rc=$?
+python3 - bin/test-results.xml <<'PY'
+import sys, xml.etree.ElementTree as ET
+a = ET.parse(sys.argv[1]).getroot().find('assembly')
+print(f"{a.get('passed')} passed, {int(a.get('failed')) + int(a.get('errors', 0))} failed, {a.get('skipped')} skipped")
+PY
+exit $rc
