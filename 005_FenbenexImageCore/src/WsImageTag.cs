@@ -208,7 +208,7 @@ namespace Fenbenex.ImageCore
                     // above is returned with 0.
                     if (oTable != null && bRecordFound &&  oTable.Rows.Count > 0)
                     {
-                         oWsImageTagList =  DatatableMapper.ConvertDatatable<ImageCommon.WsImageTag>(oTable);
+                         oWsImageTagList =  DatatableExtensions.ToObjectList<ImageCommon.WsImageTag>(oTable);
                          return 0;
                     }
 

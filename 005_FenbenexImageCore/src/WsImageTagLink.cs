@@ -440,7 +440,7 @@ namespace Fenbenex.ImageCore
                     }
                     if(dtTagNames != null && dtTagNames.Rows.Count > 0)
                     {
-                        oImageTagLinkByTheme = DatatableMapper.ConvertDatatable<ImageCommon.WsImageTagLink>(dtTagNames);
+                        oImageTagLinkByTheme = DatatableExtensions.ToObjectList<ImageCommon.WsImageTagLink>(dtTagNames);
                     }
                 }
             }

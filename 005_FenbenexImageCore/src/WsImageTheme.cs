@@ -356,7 +356,7 @@ namespace Fenbenex.ImageCore
 
                     if (bRecFound && (dtImageTheme != null) && (dtImageTheme.Rows.Count > 0))
                     {
-                        oWsImageThemeList = DatatableMapper.ConvertDatatable<Fenbenex.ImageCommon.WsImageTheme>(dtImageTheme);
+                        oWsImageThemeList = DatatableExtensions.ToObjectList<Fenbenex.ImageCommon.WsImageTheme>(dtImageTheme);
                     }
                 }
             }

@@ -102,6 +102,7 @@ Public Class frmRenew
             lblUpdate.Refresh()
             Me.Refresh()
             oWSPU = New com.fenbenex.updater.ProductUpdater
+            oWSPU.Url = My.Settings.RalvaRixRenew_com_fenbenex_updater_ProductUpdater
             oTempDs = New DataSet
 
             Dim sProxyAddress As String
