@@ -9,7 +9,8 @@ if [ -f stubs/standins.env ]; then set -a; . stubs/standins.env; set +a; fi
 dotnet build BackEnd.slnx -nologo -v:q
 runner=$(ls ~/.nuget/packages/xunit.runner.console/*/tools/net48/xunit.console.exe | tail -1)
 rc=0
-xvfb-run -a -s "-screen 0 1280x1024x24" mono "$runner" bin/BackEnd.Tests.dll -parallel none -noshadow -xml bin/test-results.xml || rc=$?
+# The forms need a window manager that tells Mono which window is active (Activated events): openbox.
+xvfb-run -a -s "-screen 0 1280x1024x24" bash -c 'openbox >/dev/null 2>&1 & sleep 1; mono "$0" bin/BackEnd.Tests.dll -parallel none -noshadow -xml bin/test-results.xml' "$runner" || rc=$?
 python3 - bin/test-results.xml <<'PY'
 import sys, xml.etree.ElementTree as ET
 a = ET.parse(sys.argv[1]).getroot().find('assembly')

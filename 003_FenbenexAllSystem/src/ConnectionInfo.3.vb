@@ -538,7 +538,7 @@ Partial Public Class ConnectionInfo
                 Return -1
             Else
                 Dim strPort As String = ""
-                Dim oStartupXml As New Fenbenex.Common.StartupXml
+                Dim oStartupXml As New StartupXml
                 ' Only the middle part, the host, is used. The port comes from the startup XML,
                 ' not from the third part of the string, so a port written in Server is ignored.
                 lRetcode = oStartupXml.GetHANAServerPortFromStartupXML(strArray(1), strPort, sRtnErr)

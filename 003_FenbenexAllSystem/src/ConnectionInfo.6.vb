@@ -173,7 +173,7 @@ Err_Renamed:
 
 						'We need to release the COM object reference when we 
 						'get done with the g_SAPCompany so sap can shut down
-						Marshal.ReleaseComObject(g_oSAPCompany)
+						Fenbenex.Common.ComHelper.ReleaseObject(g_oSAPCompany)
 						g_oSAPCompany = Nothing
 
 						' The flag chooses between FlushMemory and a plain GC.Collect after

@@ -1,4 +1,4 @@
-Module DatatableExtensions
+Public Module DatatableExtensions
     Public Function ToObjectList(Of T)(ByVal dtData As DataTable) As List(Of T)
         If dtData Is Nothing Then
             Throw New ArgumentNullException("dtData")

@@ -1,6 +1,5 @@
 Imports System.Runtime.InteropServices
 
-<ClassInterface(ClassInterfaceType.None)> _
 <ComClass(PkgConstants.ClassId, PkgConstants.InterfaceId, PkgConstants.EventsId)> _
 Public Class PkgConstants
     ''' <summary>

@@ -5,6 +5,9 @@ Public Module ReturnCodes
     ''' </summary>
     Public Const SUCCESSFUL = 0
     Public Const FAILED = -1
+    ' The names TrxCommon uses for the same two codes.
+    Public Const goodReturnCode = SUCCESSFUL
+    Public Const badReturnCode = FAILED
     Public Const FAILED_FRIENDLY_MSG = -11
     Public Const RULE_QUESTION = -12
     Public Const WARNING = -10

@@ -261,7 +261,7 @@ Public Class SAPCompany
                 If c_oSAPCompany.Connected Then
                     c_oSAPCompany.Disconnect()
                 End If
-                Marshal.ReleaseComObject(c_oSAPCompany)
+                Fenbenex.Common.ComHelper.ReleaseObject(c_oSAPCompany)
                 c_oSAPCompany = Nothing
             End If
 

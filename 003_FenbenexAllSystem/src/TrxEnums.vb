@@ -20,6 +20,17 @@ Public Class TrxEnums
         Macola
         SAP
         HANA
+        ' Other names the callers use for the SQL Server (Macola) system.
+        SQL = Macola
+        SQLSERVER = Macola
+        DataBase = Macola
+        CompanyData = Macola
+        AllSystem = Macola
+        Normal = Macola
+        ECI = Macola
+        PES = Macola
+        Unknown = Macola
+        SqlCompact = Macola
     End Enum
 
     Enum Action
@@ -246,6 +257,14 @@ Public Class TrxEnums
         MSSQL2016
         MSSQL2017
         MSSQL2019
+        ' Other names the callers use for the HANA database.
+        HANA = HANADB
+        SAPHANA = HANADB
+        SAP_HANA = HANADB
+        dst_HANADB = HANADB
+        SAP = HANADB
+        SAPServer = HANADB
+        CompanyData = HANADB
     End Enum
 
     Enum ScreenStyle
@@ -262,6 +281,7 @@ Public Class TrxEnums
 
     Enum MacolaVersion
         Undetermined
+        NotSet = Undetermined
         Version7x
         VersionES
     End Enum
@@ -749,6 +769,7 @@ Public Class TrxEnums
         CompanyData = 0
         Maclock
         Fenbenex
+        Trx = Fenbenex
     End Enum
 
     Enum CycleCountPKGPostAction

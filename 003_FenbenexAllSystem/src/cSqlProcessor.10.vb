@@ -8,8 +8,6 @@ Imports DevExpress.Data
 
 Partial Public Class cSqlProcessor
 
-    Public Property SAPDBType As TrxEnums.SAPDBType
-    Public Property SystemType As TrxEnums.SystemType
 
     ''' <summary>
     ''' Runs one non-query command on the connection chosen by SystemType, the current database

@@ -285,7 +285,7 @@ Partial Public Class cSqlProcessor
         Finally
             ' The COM recordset is released at once rather than left for garbage collection, which
             ' frees the DI API object immediately.
-            If (l_oRecordset Is Nothing) = False Then System.Runtime.InteropServices.Marshal.FinalReleaseComObject(l_oRecordset)
+            If (l_oRecordset Is Nothing) = False Then Fenbenex.Common.ComHelper.ReleaseObject(l_oRecordset)
         End Try
 
         Return (iRtnVal)

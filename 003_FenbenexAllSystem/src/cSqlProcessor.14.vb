@@ -1,5 +1,5 @@
 Imports System.Data.SqlClient
-Imports TrxEnums
+Imports Fenbenex.AllSystem.TrxEnums
 Imports Fenbenex.Common
 
 
@@ -38,10 +38,6 @@ Partial Public Class cSqlProcessor
     Private c_sWITHNOLOCK As String = "WITH(NOLOCK)"
 
 
-    Public Property WISYSDB As String = "FENBENEX.dbo"
-    Public Property LENGTH As String = "len"
-    Public Property SAPDBType As SAPDBType
-    Public Property SystemType As SystemType
 #End Region
 
 

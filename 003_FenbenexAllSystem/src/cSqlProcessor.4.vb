@@ -433,7 +433,7 @@ Partial Public Class cSqlProcessor
         End If
 
         ' Releases the COM recordset now instead of waiting for garbage collection.
-        System.Runtime.InteropServices.Marshal.FinalReleaseComObject(oRS)
+        Fenbenex.Common.ComHelper.ReleaseObject(oRS)
 
         SAPGetDataset = lRet
 
@@ -559,7 +559,7 @@ Partial Public Class cSqlProcessor
             lRet = -1
         Finally
             If Not oRS Is Nothing Then
-                System.Runtime.InteropServices.Marshal.FinalReleaseComObject(oRS)
+                Fenbenex.Common.ComHelper.ReleaseObject(oRS)
             End If
         End Try
         Return lRet
@@ -586,7 +586,7 @@ Partial Public Class cSqlProcessor
             lRet = -1
         Finally
             If Not oRS Is Nothing Then
-                System.Runtime.InteropServices.Marshal.FinalReleaseComObject(oRS)
+                Fenbenex.Common.ComHelper.ReleaseObject(oRS)
             End If
         End Try
         Return lRet

@@ -1,5 +1,5 @@
 Imports Fenbenex.Common
-Imports Fenbenex.Common.TrxEnums
+Imports Fenbenex.AllSystem.TrxEnums
 
 Partial Public Class cSqlProcessor
 
@@ -8,7 +8,7 @@ Partial Public Class cSqlProcessor
     ''' "ReturnValues :". If SystemType is neither AllSystem, SAP nor HANA, nothing runs, the
     ''' outputs are untouched and 0 is returned.
     ''' </summary>
-    Public Overloads Function ReturnValues(ByVal oCmdObject As SqlClient.SqlCommand,
+    Public Function ReturnValues(ByVal oCmdObject As SqlClient.SqlCommand,
                                            ByVal bInTransaction As Boolean,
                                            ByRef oRtnDataTable As DataTable,
                                            ByRef bRtnRecordsFound As Boolean,

@@ -24,8 +24,8 @@ Partial Public Class cSqlProcessor
     Private g_oHANAConnection2 As Object
     Private g_oHANATransaction As Object
 
-    Private _WISYSDB As String
-    Private _LENGTH As String
+    Private _WISYSDB As String = "FENBENEX.dbo"
+    Private _LENGTH As String = "len"
     Private _BIT As String
 
 #End Region

@@ -158,7 +158,7 @@ Public Class cWiErrLog
     ''' with the message. SAP and HANA system types go to SAPInsert, which picks the database by
     ''' SAPDBType.
     ''' </summary>
-    Public Function Insert(ByRef sRntErrMsg As String) As Integer
+    Public Function Insert(Optional ByRef sRntErrMsg As String = "") As Integer
         Dim iRet As Integer = 0
         If Not g_bWriteErrorLog Then Return iRet
         If c_oSystemType = TrxEnums.SystemType.SAP Or c_oSystemType = TrxEnums.SystemType.HANA Then

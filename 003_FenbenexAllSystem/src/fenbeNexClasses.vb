@@ -139,7 +139,7 @@ Public Class License
             Dim oDataAdapter As New SqlClient.SqlDataAdapter
             ' The MSSQL setting uses the FENBENEX schema; every other setting uses the three-part
             ' [fenbenex].[dbo] name. The same split is repeated in each query below.
-            If c_oDataConnection.SAPDBType = OnePlaceEnums.SAPDBType.MSSQL Then
+            If c_oDataConnection.SAPDBType = TrxEnums.SAPDBType.MSSQL Then
                  sCmd = "select * from FENBENEX.wsusers where UserName = @UserName"
             Else
                 sCmd = "select * from [fenbenex].[dbo].wsusers where UserName = @UserName"
@@ -223,7 +223,7 @@ Public Class License
                 MsgBox("Getting ready to execute 'select * from [fenbenex].[dbo].wsusers where SecurityLvl >= 50'")
             End If
             Dim sCmd As String = ""
-            If c_oDataConnection.SAPDBType = OnePlaceEnums.SAPDBType.MSSQL Then
+            If c_oDataConnection.SAPDBType = TrxEnums.SAPDBType.MSSQL Then
                 sCmd = "select * from FENBENEX.wsusers where SecurityLvl >= 50"
             Else
 
@@ -279,7 +279,7 @@ Public Class License
             CheckIfAnyAdminIsOnfile(bAnyAdministratorsOnFile, sRtnErrMsg)
             Dim sCmd As String = ""
             Dim oDataAdapter As New SqlClient.SqlDataAdapter
-            If c_oDataConnection.SAPDBType = OnePlaceEnums.SAPDBType.MSSQL Then
+            If c_oDataConnection.SAPDBType = TrxEnums.SAPDBType.MSSQL Then
 
                 sCmd = "select * from FENBENEX.wsusers where UserName = @UserName"
             Else
@@ -444,7 +444,7 @@ Public Class License
 
                     eRtnCurrentSecurityLevel = OnePlaceEnums.UserSecurityLevel.ViewOnly
             End Select
-            If c_oDataConnection.SAPDBType = OnePlaceEnums.SAPDBType.MSSQL Then
+            If c_oDataConnection.SAPDBType = TrxEnums.SAPDBType.MSSQL Then
 
                 sCmd = "select * from FENBENEX.wsusers where SecurityLvl >= 50"
             Else
@@ -521,7 +521,7 @@ Public Class License
         Dim bLicenseFound As Boolean = False
 
         Dim sCmd As String = ""
-        If c_oDataConnection.SAPDBType = OnePlaceEnums.SAPDBType.MSSQL Then
+        If c_oDataConnection.SAPDBType = TrxEnums.SAPDBType.MSSQL Then
 
             sCmd = "select Module, Contract, ItemCode, ItemDescription, Quantity, LicenseType from FENBENEX.FenbeNexLicense "
         Else

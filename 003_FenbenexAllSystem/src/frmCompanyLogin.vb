@@ -2,7 +2,7 @@
 Imports System.IO
 Imports DevExpress.XtraEditors
 Imports DevExpress.LookAndFeel
-Imports Fenbenex.Common.TrxEnums
+Imports Fenbenex.AllSystem.TrxEnums
 #End Region
 
 Public Class frmCompanyLogin

@@ -353,7 +353,12 @@ Module DLLRegister
         ' A short path is never longer than the long path, so Len + 1 characters leaves room for
         ' the terminating null.
         Dim sShortPath As String = Space(iLen + 1)
-        iLen = GetShortPathName(sPath, sShortPath, iLen + 1)
+        Try
+            iLen = GetShortPathName(sPath, sShortPath, iLen + 1)
+        Catch ex As DllNotFoundException
+            ' No kernel32 (not Windows): no short path, so the full path is used.
+            iLen = 0
+        End Try
         ' A result of 0 means the call failed, and a larger result means the buffer was too small.
         ' Both fall back to the full path in quotes.
         If iLen > 0 AndAlso iLen <= Len(sShortPath) Then sShortPath = Left(sShortPath, iLen) Else sShortPath = sPath

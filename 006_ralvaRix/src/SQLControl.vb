@@ -605,7 +605,7 @@ Module SQLControl
                 End If
             End If
 
-            ReleaseComObject(oUserTbls)
+            Fenbenex.Common.ComHelper.ReleaseObject(oUserTbls)
             oUserTbls = Nothing
             '-----------------------------------------------------------------------------------------------------
             'Rebuild the fields list:
@@ -663,7 +663,7 @@ Module SQLControl
                 End If
             Next
 
-            ReleaseComObject(oUserFields)
+            Fenbenex.Common.ComHelper.ReleaseObject(oUserFields)
             oUserFields = Nothing
 
             '-----------------------------------------------------------------------------------------------------------

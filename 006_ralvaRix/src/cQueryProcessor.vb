@@ -64,6 +64,8 @@ Public Class cQueryProcessor
         oCommandTable.Columns.Add("Index", Type.GetType("System.Int16"))
         oCommandTable.Columns.Add("Type", Type.GetType("System.Int16"))
 
+        ' The shared HANA command is made on first use.
+        If oHANACommand Is Nothing Then oHANACommand = HANAProvider.GetNewHANACommand(iProviderCode, sProviderResp)
         ' Only the HANA command's text is rewritten; the SqlCommand keeps its named parameters.
         oHANACommand.CommandText = oSQLCommand.CommandText
         For Each oSQLParam In oSQLCommand.Parameters

@@ -456,7 +456,7 @@ Public Class frmImportSAPTables
                     Else
                         g_oCompany.GetLastError(iRtn, sRtnErr)
                         If Not IsNothing(oUserTable) Then
-                            System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserTable)
+                            Fenbenex.Common.ComHelper.ReleaseObject(oUserTable)
                             oUserTable = Nothing
                             System.GC.Collect()
                         End If
@@ -465,7 +465,7 @@ Public Class frmImportSAPTables
                 End If
             End If
             If Not IsNothing(oUserTable) Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserTable)
+                Fenbenex.Common.ComHelper.ReleaseObject(oUserTable)
                 oUserTable = Nothing
                 System.GC.Collect()
             End If
@@ -483,7 +483,7 @@ Public Class frmImportSAPTables
                 Else
                     If CheckFieldID("@" & sSQL, row("name").ToString, row("datatype").ToString, iSize, bExists, bUpdate, iFieldID, sRtnErr) <> 0 Then
                         If Not IsNothing(oUserFields) Then
-                            System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFields)
+                            Fenbenex.Common.ComHelper.ReleaseObject(oUserFields)
                             oUserFields = Nothing
                             System.GC.Collect()
                         End If
@@ -506,7 +506,7 @@ Public Class frmImportSAPTables
                         sRtnErr = "Unable To acquire Field To Update"
                         c_iRtn = -1
                         If Not IsNothing(oUserFields) Then
-                            System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFields)
+                            Fenbenex.Common.ComHelper.ReleaseObject(oUserFields)
                             oUserFields = Nothing
                             System.GC.Collect()
                         End If
@@ -580,7 +580,7 @@ Public Class frmImportSAPTables
                             Else
                                 g_oCompany.GetLastError(iRtn, sRtnErr)
                                 If Not IsNothing(oUserFields) Then
-                                    System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFields)
+                                    Fenbenex.Common.ComHelper.ReleaseObject(oUserFields)
                                     oUserFields = Nothing
                                     System.GC.Collect()
                                 End If
@@ -594,7 +594,7 @@ Public Class frmImportSAPTables
                                 If iRtn <> 0 Then
                                     g_oCompany.GetLastError(iRtn, sRtnErr)
                                     If Not IsNothing(oUserFields) Then
-                                        System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFields)
+                                        Fenbenex.Common.ComHelper.ReleaseObject(oUserFields)
                                         oUserFields = Nothing
                                         System.GC.Collect()
                                     End If
@@ -610,7 +610,7 @@ Public Class frmImportSAPTables
                 End If
             Next
             If Not IsNothing(oUserFields) Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFields)
+                Fenbenex.Common.ComHelper.ReleaseObject(oUserFields)
                 oUserFields = Nothing
                 System.GC.Collect()
             End If
@@ -632,7 +632,7 @@ Public Class frmImportSAPTables
 
             If CheckFieldID(sTableName.ToUpper, sColumnName, sDataType, iSize, bExists, bUpdate, iFieldID, sRtnErr) <> 0 Then
                 If Not IsNothing(oUserFields) Then
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFields)
+                    Fenbenex.Common.ComHelper.ReleaseObject(oUserFields)
                     oUserFields = Nothing
                     System.GC.Collect()
                 End If
@@ -646,7 +646,7 @@ Public Class frmImportSAPTables
                         sRtnErr = "Unable To acquire Field To Update"
                         c_iRtn = -1
                         If Not IsNothing(oUserFields) Then
-                            System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFields)
+                            Fenbenex.Common.ComHelper.ReleaseObject(oUserFields)
                             oUserFields = Nothing
                             System.GC.Collect()
                         End If
@@ -716,7 +716,7 @@ Public Class frmImportSAPTables
                         Else
                             g_oCompany.GetLastError(iRtn, sRtnErr)
                             If Not IsNothing(oUserFields) Then
-                                System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFields)
+                                Fenbenex.Common.ComHelper.ReleaseObject(oUserFields)
                                 oUserFields = Nothing
                             End If
 
@@ -728,7 +728,7 @@ Public Class frmImportSAPTables
                         If iRtn <> 0 Then
                             g_oCompany.GetLastError(iRtn, sRtnErr)
                             If Not IsNothing(oUserFields) Then
-                                System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFields)
+                                Fenbenex.Common.ComHelper.ReleaseObject(oUserFields)
                                 oUserFields = Nothing
                             End If
 
@@ -739,7 +739,7 @@ Public Class frmImportSAPTables
                 End If
             End If
             If Not IsNothing(oUserFields) Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserFields)
+                Fenbenex.Common.ComHelper.ReleaseObject(oUserFields)
                 oUserFields = Nothing
             End If
         Catch ex As Exception
@@ -794,7 +794,7 @@ Public Class frmImportSAPTables
         Finally
 
             If Not IsNothing(oRecordset) Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oRecordset)
+                Fenbenex.Common.ComHelper.ReleaseObject(oRecordset)
                 oRecordset = Nothing
                 System.GC.Collect()
             End If
@@ -823,7 +823,7 @@ Public Class frmImportSAPTables
         Finally
 
             If Not IsNothing(oRecordset) Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oRecordset)
+                Fenbenex.Common.ComHelper.ReleaseObject(oRecordset)
                 oRecordset = Nothing
                 System.GC.Collect()
             End If
@@ -858,11 +858,11 @@ Public Class frmImportSAPTables
                     End If
                 End If
             Next
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserKeys)
+            Fenbenex.Common.ComHelper.ReleaseObject(oUserKeys)
             oUserKeys = Nothing
         Catch ex As System.Exception
             If Not IsNothing(oUserKeys) Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserKeys)
+                Fenbenex.Common.ComHelper.ReleaseObject(oUserKeys)
                 oUserKeys = Nothing
             End If
 
@@ -932,7 +932,7 @@ Public Class frmImportSAPTables
                             Exit Function
                         End If
                     End If
-                    System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserOKey)
+                    Fenbenex.Common.ComHelper.ReleaseObject(oUserOKey)
                     oUserOKey = Nothing
                     System.GC.Collect()
                 End If
@@ -940,14 +940,14 @@ Public Class frmImportSAPTables
             Next
 
             If Not IsNothing(oUserOKey) Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserOKey)
+                Fenbenex.Common.ComHelper.ReleaseObject(oUserOKey)
                 oUserOKey = Nothing
                 System.GC.Collect()
             End If
             Return 0
         Catch ex As System.Exception
             If Not IsNothing(oUserOKey) Then
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(oUserOKey)
+                Fenbenex.Common.ComHelper.ReleaseObject(oUserOKey)
                 oUserOKey = Nothing
                 System.GC.Collect()
             End If

@@ -145,10 +145,10 @@ Partial Public Class frmMain
     End Function
 
 
-    Private Sub frmMain_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs)
+    Private Sub frmMain_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
     End Sub
 
-    Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmMain_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         Try
             ' The Windows drive is read before the version check so that it is set for the rest of
             ' the session.
@@ -169,7 +169,7 @@ Partial Public Class frmMain
         SetNoAcceleration()
     End Sub
 
-    Private Sub frmMain_Shown(sender As Object, e As EventArgs)
+    Private Sub frmMain_Shown(sender As Object, e As EventArgs) Handles Me.Shown
         Me.StartPosition = FormStartPosition.CenterScreen
         Me.Refresh()
     End Sub

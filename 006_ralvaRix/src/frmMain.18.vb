@@ -213,7 +213,7 @@ Partial Public Class frmMain
         End Try
     End Sub
 
-    Private Sub frmMain_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub frmMain_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         Try
             Dim sProxyString As String = ""
             ' The proxy is only rebuilt when an address is set; otherwise the existing Start.Proxy

@@ -266,7 +266,7 @@ Partial Public Class frmMain
 
         End Try
     End Sub
-    Private Sub frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' Centres pnUpdate inside pnGrid. For example, 600 - 200 over 2 gives a Left of 200.
         pnUpdate.Left = (pnGrid.Width - pnUpdate.Width) / 2
         pnUpdate.Top = (pnGrid.Height - pnUpdate.Height) / 2
@@ -331,7 +331,7 @@ Partial Public Class frmMain
     ''' Forces sMacVersion to "SAP" and runs FixIdentityColumn once per row of
     ''' dtSAPCompanyLogininfo. The selection only decides whether anything runs.
     ''' </summary>
-    Private Sub btPostUpgrade_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs)
+    Private Sub btPostUpgrade_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles btPostUpgrade.ItemClick
         sMacVersion = "SAP"
         Dim aCompany() As String
         Dim dtCompany As DataTable

@@ -11,10 +11,10 @@ Partial Public Class frmMain
         Try
             ' LICENSEATTACHMENTS is dropped and rebuilt on every call, so it only ever holds the
             ' rows inserted after the latest rebuild.
-            If SQLControl.GetOneValuewDBODBC("select count(1) from sys.objects where schema_name = 'FENBENEX' and object_name = 'LICENSEATTACHMENTS'") <> "0" Then
-                SQLControl.ExecuteSQLwDBODBC("drop table ""FENBENEX"".""LICENSEATTACHMENTS""")
+            If SQLControl.GetOneValuewDBODBC("select count(1) from sys.objects where schema_name = 'FENBENEX' and object_name = 'LICENSEATTACHMENTS'", "") <> "0" Then
+                SQLControl.ExecuteSQLwDBODBC("drop table ""FENBENEX"".""LICENSEATTACHMENTS""", "")
             End If
-            SQLControl.ExecuteSQLwDBODBC("CREATE COLUMN TABLE ""FENBENEX"".""LICENSEATTACHMENTS""(""COMPANY"" CHAR(50),""CONTRACT"" VARCHAR(30),""DEVICES"" INT,""ISOE"" TINYINT,""ISDISTRIBUTION"" TINYINT,""ISPICKPACK"" TINYINT,""ISSERLOT"" TINYINT,""ISBIN"" TINYINT,""ISSHIPPING"" TINYINT,""ISSFC"" TINYINT,""ISPOP"" TINYINT) UNLOAD PRIORITY 5 AUTO MERGE")
+            SQLControl.ExecuteSQLwDBODBC("CREATE COLUMN TABLE ""FENBENEX"".""LICENSEATTACHMENTS""(""COMPANY"" CHAR(50),""CONTRACT"" VARCHAR(30),""DEVICES"" INT,""ISOE"" TINYINT,""ISDISTRIBUTION"" TINYINT,""ISPICKPACK"" TINYINT,""ISSERLOT"" TINYINT,""ISBIN"" TINYINT,""ISSHIPPING"" TINYINT,""ISSFC"" TINYINT,""ISPOP"" TINYINT) UNLOAD PRIORITY 5 AUTO MERGE", "")
         Catch ex As Exception
             ' Failures are not rethrown. The user sees the method name and message, and
             ' ReportError receives class, method, message and stack trace along with company,
@@ -118,8 +118,8 @@ Partial Public Class frmMain
     Public Function CreateDevicesDB(ByRef sRtnErr As String) As Short
         Try
             CreateDevicesDB = 0
-            If SQLControl.GetOneValuewDBODBC("select count(1) from sys.objects where schema_name = 'FENBENEX' and object_name = 'DEVICES'") = "0" Then
-                SQLControl.ExecuteSQLwDBODBC("CREATE COLUMN TABLE ""FENBENEX"".""DEVICES""(""DEVICENAME"" CHAR(10),""DEVICEID"" VARCHAR(100), ""LANGUAGECODE"" VARCHAR(10)) UNLOAD PRIORITY 5 AUTO MERGE")
+            If SQLControl.GetOneValuewDBODBC("select count(1) from sys.objects where schema_name = 'FENBENEX' and object_name = 'DEVICES'", "") = "0" Then
+                SQLControl.ExecuteSQLwDBODBC("CREATE COLUMN TABLE ""FENBENEX"".""DEVICES""(""DEVICENAME"" CHAR(10),""DEVICEID"" VARCHAR(100), ""LANGUAGECODE"" VARCHAR(10)) UNLOAD PRIORITY 5 AUTO MERGE", "")
             End If
         Catch ex As Exception
             CreateDevicesDB = -1
@@ -222,8 +222,8 @@ Partial Public Class frmMain
     ''' </summary>
     Public Sub CreateLicenseDBInitialize()
         Try
-            If SQLControl.GetOneValuewDBODBC("select count(1) from sys.objects where schema_name = 'FENBENEX' and object_name = 'WISYSLICENSE'") = "0" Then
-                SQLControl.ExecuteSQLwDBODBC("CREATE COLUMN TABLE ""FENBENEX"".""WISYSLICENSE""(""MODULE"" CHAR(255) NOT NULL,""CONTRACT"" VARCHAR(60),""ITEMCODE"" VARCHAR(120),""ITEMDESCRIPTION"" VARCHAR(120),""QUANTITY"" INT,""LICENSETYPE"" TINYINT) UNLOAD PRIORITY 5 AUTO MERGE ")
+            If SQLControl.GetOneValuewDBODBC("select count(1) from sys.objects where schema_name = 'FENBENEX' and object_name = 'WISYSLICENSE'", "") = "0" Then
+                SQLControl.ExecuteSQLwDBODBC("CREATE COLUMN TABLE ""FENBENEX"".""WISYSLICENSE""(""MODULE"" CHAR(255) NOT NULL,""CONTRACT"" VARCHAR(60),""ITEMCODE"" VARCHAR(120),""ITEMDESCRIPTION"" VARCHAR(120),""QUANTITY"" INT,""LICENSETYPE"" TINYINT) UNLOAD PRIORITY 5 AUTO MERGE ", "")
             End If
         Catch ex As Exception
             XtraMessageBox.Show(System.Reflection.MethodInfo.GetCurrentMethod.Name + " - " + ex.Message, "FenbeNex Product Updater", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -235,7 +235,7 @@ Partial Public Class frmMain
         Dim bDelete As Boolean = False
         Try
             ' An empty result means WISYSLICENSE does not exist, so it is marked for creation.
-            If SQLControl.GetOneValuewDBODBC("select object_name from sys.objects where schema_name = 'FENBENEX' and object_name = 'WISYSLICENSE'") <> "" Then
+            If SQLControl.GetOneValuewDBODBC("select object_name from sys.objects where schema_name = 'FENBENEX' and object_name = 'WISYSLICENSE'", "") <> "" Then
                 ' The count is "6" only when all six named columns are found. Then only the rows
                 ' are cleared and the table is kept.
                 If SQLControl.GetOneValuewDBODBC("select count(*) from sys.columns where (column_name = 'contract' or column_name = 'Module' or column_name = 'ItemCode' " & _

@@ -5,7 +5,6 @@ Imports DevExpress.XtraEditors
 Imports DevExpress.XtraGrid.Columns
 Imports DevExpress.XtraGrid.Views.Grid
 Imports System.IO
-Imports System.IO.File
 Imports WSUtilities
 Imports DevExpress.XtraSplashScreen
 Imports System.Runtime.InteropServices
@@ -228,7 +227,7 @@ ExitSub:
             If txtCompany.Text.ToUpper.Trim = "FENBENEX" Then
                 bIsFenbenex = True
             End If
-            pObj_Project.Type = Class_CommonDLL.ClsProject.sProjectType.Flex
+            pObj_Project.Type = enumProjectType.Flex
 
             ' An empty company list returns False without touching any database.
             If UBound(aCompany) < 0 Then UpdateProjectAll = False : GoTo CleanUp

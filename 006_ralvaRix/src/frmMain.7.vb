@@ -423,7 +423,7 @@ Partial Public Class frmMain
                     Else
                         If XtraMessageBox.Show(Me, "A newer version of FenbeNex Product Updater is available." & vbCrLf & vbCrLf & "Would you like to update now?", Me.Text,
                         MessageBoxButtons.YesNo) = System.Windows.Forms.DialogResult.Yes Then
-                            If Not IO.File.Exists(sNewDir & "\ralvaRixRenew.exe") Then
+                            If Not IO.File.Exists(sNewDir & "\RalvaRixRenew.exe") Then
                                 XtraMessageBox.Show(Me, "Cannot find ralvaRixRenew at " & sNewDir, Me.Text,
                                  MessageBoxButtons.OK, MessageBoxIcon.Error)
                                 Return False
@@ -434,7 +434,7 @@ Partial Public Class frmMain
                 Else
                     If XtraMessageBox.Show(Me, "There is a newer version of FenbeNex Product Updater available." & vbCrLf & vbCrLf & "Would you like to update now?", Me.Text,
                     MessageBoxButtons.YesNo) = System.Windows.Forms.DialogResult.Yes Then
-                        If Not IO.File.Exists(sNewDir & "\ralvaRixRenew.exe") Then
+                        If Not IO.File.Exists(sNewDir & "\RalvaRixRenew.exe") Then
                             XtraMessageBox.Show(Me, "Cannot find ralvaRixRenew", Me.Text,
                              MessageBoxButtons.OK, MessageBoxIcon.Error)
                             Return False

@@ -37,6 +37,79 @@ Partial Public Class frmMain
     'Required by the Windows Form Designer
     Private components As System.ComponentModel.IContainer
 
+    ''' <summary>
+    ''' Start.Main shows the form only when bReRegisterDLLs comes back False. It comes back True when
+    ''' the program has to end instead: the service has a newer updater and RalvaRixRenew was
+    ''' started to install it, or missing required files were restored and the updater has to be
+    ''' started again. When the service cannot be reached or has no newer updater, the start goes on.
+    ''' </summary>
+    Public Sub New(ByRef bReRegisterDLLs As Boolean)
+        ' This call is required by the Windows Form Designer.
+        InitializeComponent()
+
+        dsFilesToUpdate = New DataSet
+        dsCreateFiles = New DataSet
+        dsRuntimes = New DataSet
+        dsShortcuts = New DataSet
+        dsCleanup = New DataSet
+        dsRegisterDLL = New DataSet
+        dsFonts = New DataSet
+        dsSQL = New DataSet
+        dsEXE = New DataSet
+        dsProjects = New DataSet
+        dsSAPTableImport = New DataSet
+        dsTerms = New DataSet
+        dsViewFields = New DataSet
+        dsSAPUDFImport = New DataSet
+        dsImageImport = New DataSet
+        m_oUpdaterCommons = New cUpdaterCommons
+        pObj_Project = New ClsProject
+
+        ' The settings and the list of installed files live in %APPDATA%\Fenbenex\Updater, where
+        ' RalvaRixRenew reads them too. A first start writes an empty settings row.
+        g_sAppDataDir = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Fenbenex\Updater"
+        g_sAppDataXML = g_sAppDataDir & "\Updater.xml"
+        g_sFileDataXML = g_sAppDataDir & "\Files.xml"
+        InitializeMainSettings()
+        If IO.File.Exists(g_sAppDataXML) Then
+            dsSettings.ReadXml(g_sAppDataXML)
+        Else
+            MoveRegistry()
+        End If
+        ' The contract, company and release saved by the last file check.
+        With dsSettings.Tables("MainSettings").Rows(0)
+            txtContract.Text = .Item("contract").ToString
+            txtCompany.Text = .Item("company").ToString
+            txtRelease.Text = .Item("release").ToString
+        End With
+        GetProxy()
+
+        Start.Proxy = New com.fenbenex.updater.ProductUpdater
+        If g_sProxyAddress <> "" Then
+            Start.Proxy.Proxy = New System.Net.WebProxy(If(g_sProxyPort = "", g_sProxyAddress, g_sProxyAddress & ":" & g_sProxyPort), g_bByPassLocal)
+            If g_bUserPassRequired Then Start.Proxy.Proxy.Credentials = New System.Net.NetworkCredential(g_sProxyUser, g_sProxyPassword)
+            Start.Proxy.Timeout = 300000 '(5 minutes)
+        End If
+
+        ' Self-update: RalvaRixRenew is brought up to date, then started to replace this program.
+        If CheckUpdater() Then
+            CheckUpdaterRenew()
+            Process.Start(Environment.CurrentDirectory & "\RalvaRixRenew.exe")
+            bReRegisterDLLs = True
+            Exit Sub
+        End If
+        If SelfHealForMissingPURequiredFiles("") = 1 Then
+            bReRegisterDLLs = True
+            Exit Sub
+        End If
+
+        GetUpdatingImage()
+    End Sub
+
+    Private Sub mnuConnect_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles mnuConnect.ItemClick
+        connectDB()
+    End Sub
+
     Friend WithEvents PopupMenu2 As DevExpress.XtraBars.PopupMenu
     Friend WithEvents PopupMenu3 As DevExpress.XtraBars.PopupMenu
     Friend WithEvents BarSubItem3 As DevExpress.XtraBars.BarSubItem
