@@ -9,6 +9,9 @@ root="$(cd "$(dirname "$0")" && pwd)"
 bash "$root/stubs/start-standins.sh" >/dev/null
 set -a; . "$root/stubs/standins.env"; set +a
 export MONO_IOMAP=all
+# The programs start each other as "<folder>\<name>.exe" (ralvaRix -> RalvaRixRenew -> ralvaRix): Mono takes the
+# folder before the last "/" as the started program's base, so the assemblies of bin/ are named on MONO_PATH.
+export MONO_PATH="$root/bin"
 if [ -z "${DISPLAY:-}" ]; then
     export DISPLAY=:99
     if ! xdpyinfo >/dev/null 2>&1; then

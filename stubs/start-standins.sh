@@ -91,6 +91,31 @@ start_productupdater() {
 
 start_productupdater
 
+# ---- Windows: the drive root, the .NET Framework registration and the tools the programs launch ---
+# The programs' "C:\" is $STATE/C: SYSTEMROOT names its Windows folder, from which 006's GetWinDrive
+# takes the drive under Mono (no system folder). The tools are the logging stand-ins of stubs/tools,
+# on PATH (regedit.exe, RegSvr32, msiexec.exe, cscript.exe, cmd, iexplore) and where the code looks:
+# GACUTIL.exe in Program Files\FenbeNex\Bin, REGASM.exe and INSTALLUTIL.exe in the framework folder
+# that HKLM\SOFTWARE\Microsoft\.NETFramework INSTALLROOT names (Mono's registry, written here).
+WIN_ROOT="$STATE/C"
+start_windows() {
+    local fw="$WIN_ROOT/Windows/Microsoft.NET/Framework"
+    local reg="${MONO_REGISTRY_PATH:-/etc/mono/registry}/LocalMachine/software/microsoft"
+    # Names as Cls_NetCom spells them, case-sensitive here: Dir$(INSTALLROOT & "V4*"), value INSTALLROOT.
+    mkdir -p "$fw/V4.0.30319" "$WIN_ROOT/Program Files/FenbeNex/Bin" "$reg/.netframework/assemblyfolders" \
+        "$reg/net framework setup/ndp/v4/full"
+    ln -sf "$STUBS/tools/REGASM.exe" "$STUBS/tools/INSTALLUTIL.exe" "$fw/V4.0.30319/"
+    ln -sf "$STUBS/tools/GACUTIL.exe" "$WIN_ROOT/Program Files/FenbeNex/Bin/"
+    printf '<values>\n<value name="INSTALLROOT"\ntype="string">%s/</value>\n</values>\n' "$fw" >"$reg/.netframework/values.xml"
+    printf '<values>\n<value name="Release"\ntype="int">528040</value>\n</values>\n' >"$reg/net framework setup/ndp/v4/full/values.xml"
+    add_env "SYSTEMROOT=$WIN_ROOT/Windows"
+    add_env "WINTOOLS_STANDIN_LOG=$STATE/wintools.log"
+    ENV_LINES+=("export PATH=\"$STUBS/tools:\$PATH\"")
+    echo "Windows stand-in: drive $WIN_ROOT/, tools log $STATE/wintools.log"
+}
+
+start_windows
+
 # ---- write the environment for the programs --------------------------------------------------
 printf '%s\n' "# Written by stubs/start-standins.sh: source it before starting the programs." \
     "${ENV_LINES[@]}" >"$ENV_FILE"

@@ -38,7 +38,10 @@ Public NotInheritable Class Dialogs
                     eResult = fAnswer(oForm, sText)
                 ElseIf oForm.GetType().Name = "MessageBoxForm" Then
                     Dim oButtons As Object = oForm.GetType().GetField("buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm)
-                    eResult = CType(oButtons, Button()).First(Function(b) b IsNot Nothing).DialogResult
+                    Dim oButton As Button = CType(oButtons, Button()).First(Function(b) b IsNot Nothing)
+                    ' Mono's message box buttons may carry no DialogResult (OK, Yes): their click sets it.
+                    If oButton.DialogResult = DialogResult.None Then oButton.PerformClick() : Continue For
+                    eResult = oButton.DialogResult
                 End If
                 oForm.DialogResult = eResult
             End If

@@ -12,6 +12,16 @@ Public Class MainWindowTests
     Friend Shared Sub RecordServedUpdater()
         Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
         Dim sFilesXml As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Fenbenex\Updater\Files.xml"
+        If Not IO.File.Exists(IO.Path.GetDirectoryName(sFilesXml) & "\Updater.xml") Then
+            ' A first start writes the settings and an empty Files.xml; its update offer is declined.
+            Using oDialogs As New Dialogs(Function(f, s) DialogResult.No)
+                Dim bFirst As Boolean = False
+                DLLRegister.dsSettings = New DataSet("UpdaterSettings")
+                Call New frmMain(bFirst).Dispose()
+            End Using
+        End If
+        ' Each start reads the settings into the program's one settings DataSet, as a new process would.
+        DLLRegister.dsSettings = New DataSet("UpdaterSettings")
         IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(sFilesXml))
         Dim oCommons As New cUpdaterCommons
         For Each oRow As DataRow In New com.fenbenex.updater.ProductUpdater().CheckSAPHANAUpdater().Tables(0).Rows

@@ -652,7 +652,7 @@
                     dtRtnValue = dtRtnValue & _
                     " " & Left(sTempTime, 1) & ":" & Mid(sTempTime, 2, 2) & ":" & Right(sTempTime, 2) & _
                     " AM"
-                ElseIf Val(Left(LongTimeToConvert, 2)) < 13 Then
+                ElseIf Val(Left(LongTimeToConvert, 2)) < 12 Then
                     dtRtnValue = dtRtnValue & _
                     " " & Left(sTempTime, 2) & ":" & Mid(sTempTime, 3, 2) & ":" & Right(sTempTime, 2) & _
                     " AM"
@@ -663,7 +663,7 @@
                     iHours = Val(Left(sTempTime, 2))
                     ' Hours above 12 are moved to the PM half, so 143005 becomes " 2:30:05 PM"
                     ' before CDate parses it.
-                    If iHours > 12 Then
+                    If iHours >= 12 Then
                         iHours = iHours - 12
                         sAMPM = "PM"
                     End If

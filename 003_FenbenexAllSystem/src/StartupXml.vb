@@ -98,7 +98,7 @@ Public Class StartupXml
                             dsStartupXML.Tables("CompanyServers").AcceptChanges()
                             ' WriteSchema stores column types in the file, so ReadXml reads Color
                             ' back as an integer instead of text.
-                            dsStartupXML.WriteXml(sSettingsFolder & "\StartUp.XML", XmlWriteMode.WriteSchema)
+                            dsStartupXML.WriteXml(sSettingsFolder & "\Startup.XML", XmlWriteMode.WriteSchema)
                         End If
                     Next
                 End If
@@ -134,7 +134,7 @@ Public Class StartupXml
                             ' sorts on this column, newest first.
                             drRowCompanyServer("LastUsed") = Date.Now
                             dsStartupXML.Tables("CompanyServers").AcceptChanges()
-                            dsStartupXML.WriteXml(sSettingsFolder & "\StartUp.XML", XmlWriteMode.WriteSchema)
+                            dsStartupXML.WriteXml(sSettingsFolder & "\Startup.XML", XmlWriteMode.WriteSchema)
                         End If
                     Next
                 End If
@@ -166,7 +166,7 @@ Public Class StartupXml
                         ' continuing the loop would throw.
                         drRowCompanyServer.Delete()
                         dsStartupXML.Tables("CompanyServers").AcceptChanges()
-                        dsStartupXML.WriteXml(sSettingsFolder & "\StartUp.XML", XmlWriteMode.WriteSchema)
+                        dsStartupXML.WriteXml(sSettingsFolder & "\Startup.XML", XmlWriteMode.WriteSchema)
                         Exit For
                     End If
                 Next

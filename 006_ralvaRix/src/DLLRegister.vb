@@ -432,6 +432,9 @@ Module DLLRegister
             ' The first three characters of the system folder give the drive root. For example,
             ' "C:\Windows\system32" gives "C:\".
             GetWinDrive = Mid(Environment.SystemDirectory, 1, 3)
+            ' Mono has no system folder (""): the drive is then the folder that holds SYSTEMROOT,
+            ' the Windows folder, e.g. "/srv/c/Windows" gives "/srv/c/".
+            If GetWinDrive = "" Then GetWinDrive = Path.GetDirectoryName(Environment.GetEnvironmentVariable("SYSTEMROOT")) & Path.DirectorySeparatorChar
         Catch Error1 As Exception
             MsgBox(Error1.Message, MsgBoxStyle.Exclamation Or MsgBoxStyle.OkCancel)
         End Try

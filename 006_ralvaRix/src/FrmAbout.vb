@@ -71,7 +71,7 @@ Public Class FrmAbout
             Dim dr As DataRow
 
             SQLControl.CreateHistDB("FENBENEX")
-            ds = SQLControl.GetDataSetwDB("select Contract,FName,FSize,FStatus,FDate,FDesc,FVersion,FDone from dbo.wsHistUpdater " & _
+            ds = SQLControl.GetDataSetwDBODBC("select Contract,FName,FSize,FStatus,FDate,FDesc,FVersion,FDone from wsHistUpdater " & _
                     "where  FDate = 'Update' order by Contract", "FENBENEX")
 
             LsvVersions.Items.Clear()

@@ -488,7 +488,7 @@ Partial Public Class frmMain
                                         ' and sMsg is shown.
                                         If GetFileType(drFile.Item("FileType").ToString, drFile.Item("targetdir").ToString, drFile.Item("filelocation").ToString, sMacVersion, sExactRoot, cUserName, cWinDrv, cPath, bScan, bSupInst, sMsg) Then
                                             XtraMessageBox.Show(Me, "Check For Files - " & sMsg & vbNewLine & vbNewLine & "Method: GetFileType", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                                            bwUpdate.ReportProgress(-1, "Class: " & Me.GetType.Name & " Method: " & "GetFileType" & vbCrLf & "Error: " & sMsg)
+                                            bwCheckFiles.ReportProgress(-1, "Class: " & Me.GetType.Name & " Method: " & "GetFileType" & vbCrLf & "Error: " & sMsg)
                                             Return bGetList
                                         End If
 

@@ -486,17 +486,17 @@ Module SQLControl
         Dim oImpTbl As New frmImportSAPTables
         oImpTbl.ExecutionType = frmImportSAPTables.c_eExecutionType.Stream
         oImpTbl.XML = GetSAPHistUpdaterXML()
-        oImpTbl.Server = sHANAServer
+        oImpTbl.Server = sHANACompanyServer
         oImpTbl.CompanyDB = vDb
         oImpTbl.DBUserName = sHANAUser
         oImpTbl.DBPassword = sHANAPass
         oImpTbl.SAPUser = sServerLoginInfo(0)("userid")
         oImpTbl.SAPPassword = sServerLoginInfo(0)("password")
         oImpTbl.WindowState = FormWindowState.Minimized
-        ' The form runs modally but minimized and creates the table from the XML definition. The
-        ' method always returns False because bRtn is never assigned.
+        ' The form runs modally but minimized and creates the table from the XML definition.
         oImpTbl.ShowDialog()
         oImpTbl.Dispose()
+        bRtn = True
         Return bRtn
     End Function
 
@@ -782,7 +782,8 @@ LC:     CreateSAPTable = icheck
         End If
     End Function
 
-    Public Function SAPConnect(ByVal sCatalog As String, ByVal sSAPUser As String, ByVal sSAPPassword As String, ByVal bTestOnly As Boolean, ByRef sRtnErr As String) As Integer
+    Public Function SAPConnect(ByVal sCatalog As String, ByVal sSAPUser As String, ByVal sSAPPassword As String, ByVal bTestOnly As Boolean, ByRef sRtnErr As String,
+                               Optional ByVal sServer As String = "", Optional ByVal sDBUserName As String = "", Optional ByVal sDBPassword As String = "") As Integer
         Dim lRetCode As Long
         Dim lErrCode As Integer
 
@@ -793,9 +794,11 @@ LC:     CreateSAPTable = icheck
             If DLLRegister.g_oCompany.Connected = False Then
 
                 DLLRegister.g_oCompany.UseTrusted = False
-                DLLRegister.g_oCompany.Server = sHANACompanyServer
-                DLLRegister.g_oCompany.DbUserName = sHANAUser
-                DLLRegister.g_oCompany.DbPassword = sHANAPass
+                ' The server and database login given by the caller (frmImportSAPTables), else the
+                ' ones of File > Connect.
+                DLLRegister.g_oCompany.Server = If(sServer = "", sHANACompanyServer, sServer)
+                DLLRegister.g_oCompany.DbUserName = If(sDBUserName = "", sHANAUser, sDBUserName)
+                DLLRegister.g_oCompany.DbPassword = If(sDBPassword = "", sHANAPass, sDBPassword)
                 DLLRegister.g_oCompany.DbServerType = BoDataServerTypes.dst_HANADB
                 DLLRegister.g_oCompany.CompanyDB = sCatalog
                 DLLRegister.g_oCompany.UserName = sSAPUser

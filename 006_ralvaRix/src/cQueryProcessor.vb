@@ -752,6 +752,9 @@ Public Class cQueryProcessor
             End If
 
             c_oConnection.Dispose()
+            ' The HANA connection is closed too, so that the next OpenFenbenexConnection opens it
+            ' again on the schema then given (ConnectionString), not on the last one.
+            If HANAConn IsNot Nothing AndAlso HANAConn.State = ConnectionState.Open Then HANAConn.Close()
 
             c_bOpenWysisConnectionCalled = False
             c_bIsInTransaction = False

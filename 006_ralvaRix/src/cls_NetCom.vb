@@ -148,7 +148,7 @@ Class Cls_NetCom
             pInt_GacFnd = -1
 
             'Look in local System32 Folder
-            l_Str = Mid(System.Environment.SystemDirectory, 1, 3)
+            l_Str = GetWinDrive()
             If File.Exists(l_Str & c_sWISYSNETFOLDER & CGACUTIL) Then
                 pStr_GacDir = (l_Str & c_sWISYSNETFOLDER)
                 pInt_GacFnd = 1
@@ -509,7 +509,7 @@ Class Cls_NetCom
             If Not IsNothing(RegKey) Then
                 'Get and Check the existing Value against expected
                 KeyValue = CStr(RegKey.GetValue(""))
-                l_WindDir = Mid(System.Environment.SystemDirectory, 1, 3)
+                l_WindDir = GetWinDrive()
                 ' The value is written only when it differs, so repeated calls leave an up-to-date
                 ' key unchanged.
                 If KeyValue <> l_WindDir & c_sWISYSNETFOLDER Then
@@ -536,7 +536,7 @@ Class Cls_NetCom
             If Not IsNothing(RegKey) Then
                 'Get and Check the existing Value against expected
                 KeyValue = CStr(RegKey.GetValue(""))
-                l_WindDir = (Mid(System.Environment.SystemDirectory, 1, 3))
+                l_WindDir = (GetWinDrive())
                 If KeyValue <> l_WindDir & c_sWISYSNETFOLDER Then
                     RegKey.SetValue("", l_WindDir & c_sWISYSNETFOLDER)
                 End If
@@ -553,7 +553,7 @@ Class Cls_NetCom
             If Not IsNothing(RegKey) Then
                 'Get and Check the existing Value against expected
                 KeyValue = CStr(RegKey.GetValue(""))
-                l_WindDir = Mid(System.Environment.SystemDirectory, 1, 3)
+                l_WindDir = GetWinDrive()
                 If KeyValue <> l_WindDir & c_sWISYSNETFOLDER Then
                     RegKey.SetValue("", l_WindDir & c_sWISYSNETFOLDER)
                 End If
@@ -575,7 +575,7 @@ Class Cls_NetCom
             If Not IsNothing(RegKey) Then
                 'Get and Check the existing Value against expected
                 KeyValue = CStr(RegKey.GetValue(""))
-                l_WindDir = (Mid(System.Environment.SystemDirectory, 1, 3))
+                l_WindDir = (GetWinDrive())
                 If KeyValue <> l_WindDir & c_sWISYSNETFOLDER Then
                     RegKey.SetValue("", l_WindDir & c_sWISYSNETFOLDER)
                 End If

@@ -17,17 +17,17 @@ Public Class frmAutoUpdateWorkstations
         Dim vNewValue As String = String.Empty
 
         Try
-            vValue = SQLControl.GetOneValuewDB("SELECT selected FROM wsCompaniesUpdater WHERE Contract LIKE 'AUTO' AND Version IS NULL", "FENBENEX")
+            vValue = SQLControl.GetOneValuewDBODBC("SELECT selected FROM wsCompaniesUpdater WHERE Contract LIKE 'AUTO' AND Version IS NULL", "FENBENEX")
             ' With no flag row, one is inserted as off, so the UPDATE in SaveFlags has a row to
             ' change.
             If String.IsNullOrEmpty(vValue) Then
-                SQLControl.ExecuteSQLwDB("INSERT INTO wsCompaniesUpdater (Contract, Version, CompanyDB, Selected) VALUES ('AUTO', NULL, NULL, 0)", "FENBENEX", "Fenbenex Product Updater")
+                SQLControl.ExecuteSQLwDBODBC("INSERT INTO wsCompaniesUpdater (Contract, Version, CompanyDB, Selected) VALUES ('AUTO', NULL, NULL, 0)", "FENBENEX", "Fenbenex Product Updater")
                 vValue = "FALSE"
             End If
 
-            ' Only the text TRUE, in any case, checks the box; any other value leaves it
-            ' unchecked.
-            If vValue.ToUpper.Equals("TRUE") Then
+            ' Only the text TRUE, in any case, or HANA's SMALLINT 1 checks the box; any other value
+            ' leaves it unchecked.
+            If vValue.ToUpper.Equals("TRUE") Or vValue = "1" Then
                 chkKillSwitch.Checked = True
             Else
                 chkKillSwitch.Checked = False
@@ -55,7 +55,7 @@ Public Class frmAutoUpdateWorkstations
                 vValue = 0
             End If
 
-            vReturnMessage = SQLControl.ExecuteSQLwDB(String.Format("UPDATE wsCompaniesUpdater SET Selected = {0} WHERE Contract LIKE 'AUTO' AND Version IS NULL", vValue), "FENBENEX", "Fenbenex Product Updater")
+            vReturnMessage = SQLControl.ExecuteSQLwDBODBC(String.Format("UPDATE wsCompaniesUpdater SET Selected = {0} WHERE Contract LIKE 'AUTO' AND Version IS NULL", vValue), "FENBENEX", "Fenbenex Product Updater")
 
             ' An empty message from the update counts as success.
             If String.IsNullOrEmpty(vReturnMessage) Then

@@ -3,7 +3,7 @@ Public Class frmBackupList
     Public dBackupDate As Date
 
     Public Function FillList()
-        Dim pu As com.fenbenex.updater.ProductUpdater = New com.fenbenex.updater.ProductUpdater
+        Dim pu As com.fenbenex.updater.ProductUpdater = Start.Proxy
         Dim oRESULT As Object, dt As DataTable, sMessage As String
         sMessage = ""
         pu.ReturnBackupList(sContract, dt, sMessage)

@@ -26,12 +26,12 @@ Partial Class frmDebug
         Me.clbFlags.CheckOnClick = True
         Me.clbFlags.Location = New System.Drawing.Point(12, 12)
         Me.clbFlags.Name = "clbFlags"
-        Me.clbFlags.Size = New System.Drawing.Size(260, 124)
+        Me.clbFlags.Size = New System.Drawing.Size(260, 169)
         Me.clbFlags.TabIndex = 0
         '
         'btSave
         '
-        Me.btSave.Location = New System.Drawing.Point(96, 146)
+        Me.btSave.Location = New System.Drawing.Point(96, 191)
         Me.btSave.Name = "btSave"
         Me.btSave.Size = New System.Drawing.Size(85, 26)
         Me.btSave.TabIndex = 1
@@ -40,7 +40,7 @@ Partial Class frmDebug
         'btCancel
         '
         Me.btCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
-        Me.btCancel.Location = New System.Drawing.Point(187, 146)
+        Me.btCancel.Location = New System.Drawing.Point(187, 191)
         Me.btCancel.Name = "btCancel"
         Me.btCancel.Size = New System.Drawing.Size(85, 26)
         Me.btCancel.TabIndex = 2
@@ -50,7 +50,7 @@ Partial Class frmDebug
         '
         Me.AcceptButton = Me.btSave
         Me.CancelButton = Me.btCancel
-        Me.ClientSize = New System.Drawing.Size(284, 184)
+        Me.ClientSize = New System.Drawing.Size(284, 229)
         Me.Controls.Add(Me.btCancel)
         Me.Controls.Add(Me.btSave)
         Me.Controls.Add(Me.clbFlags)

@@ -156,7 +156,7 @@ Public Class frmImportSAPTables
         Dim iRtn As Integer = 0
 
         'connect to the SAP Company
-        iRtn = SQLControl.SAPConnect(c_sDB, c_sSAPUser, c_sSAPPassword, False, sRtnErr)
+        iRtn = SQLControl.SAPConnect(c_sDB, c_sSAPUser, c_sSAPPassword, False, sRtnErr, c_sServer, c_sDBUserName, c_sDBPassword)
 
         If iRtn = 0 Then
             'clear out the data sets
@@ -208,7 +208,7 @@ Public Class frmImportSAPTables
         Dim iRtn As Integer = 0
 
         'connect to the SAP Company
-        iRtn = SQLControl.SAPConnect(c_sDB, c_sSAPUser, c_sSAPPassword, False, sRtnErr)
+        iRtn = SQLControl.SAPConnect(c_sDB, c_sSAPUser, c_sSAPPassword, False, sRtnErr, c_sServer, c_sDBUserName, c_sDBPassword)
 
         If iRtn = 0 Then
             'clear out the data sets

@@ -92,7 +92,7 @@ Partial Public Class frmMain
                         fs = New FileStream(LocalItemPath(DLLRegister.pStr_WinDrive & "\Program Files\FenbeNex\Updater\Temp", row.Item("item").ToString.Trim), FileMode.Create, FileAccess.Write)
                     End If
 
-                    bwUpdate.ReportProgress(-1)
+                    bwUpdate.ReportProgress(iLoop)
 
                     Dim buffer(resp.ContentLength) As Byte
                     Dim iSaveBlockSize As Integer = 65500 'close to 64k

@@ -386,6 +386,8 @@ Partial Public Class frmMain
 
                 End If
             Loop
+            ' Ignore (type 3) writes to the local drive instead of the CD.
+            pStr_CDOUT = If(iUpdateCD = 3, GetWinDrive(), pStr_CDDrive)
 
             bForce = True
             iCDType = iUpdateCD

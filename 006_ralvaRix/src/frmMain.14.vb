@@ -141,10 +141,10 @@ Partial Public Class frmMain
                     Dim updModule As New frmImportSAPTables With {
                         .ExecutionType = frmImportSAPTables.c_eExecutionType.File,
                         .FileName = sTable,
-                        .Server = SQLControl.sDB,
+                        .Server = SQLControl.sHANACompanyServer,
                         .CompanyDB = rowCompany.Item("name"),
-                        .DBUserName = SQLControl.sUser,
-                        .DBPassword = SQLControl.sPass,
+                        .DBUserName = SQLControl.sHANAUser,
+                        .DBPassword = SQLControl.sHANAPass,
                         .SAPUser = rowCompany.Item("userid"),
                         .SAPPassword = rowCompany.Item("password")
                     }

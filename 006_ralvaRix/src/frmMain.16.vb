@@ -595,24 +595,27 @@ Partial Public Class frmMain
                 .Add("vers")
             End With
 
-            Dim oConn As SqlClient.SqlConnection
-            ' The connection uses SQL authentication with the credentials held in SQLControl, and
-            ' the catalog is fixed to fenbenex.
-            oConn = New SqlClient.SqlConnection("data source=" & SQLControl.sDB & ";initial catalog=fenbenex;user=" & SQLControl.sUser & ";password=" & SQLControl.sPass)
+            Dim oConn As Odbc.OdbcConnection
+            ' The history is read over the HANA connection of File > Connect, in the FENBENEX
+            ' schema where CreateHistDB and UpdateHistory keep it.
+            oConn = New Odbc.OdbcConnection(SQLControl.sHANAODBCConnectionString)
             oConn.Open()
+            Call New Odbc.OdbcCommand("Set Schema ""FENBENEX""", oConn).ExecuteNonQuery()
 
 
-            Dim oCmd As SqlClient.SqlCommand
-            Dim oReader As SqlClient.SqlDataReader
+            Dim oCmd As Odbc.OdbcCommand
+            Dim oReader As Odbc.OdbcDataReader
             Dim oRows As DataRow
 
             Dim sSql As String
 
             sSql = "select rtrim(fname) as 'itemcode', fsize as 'size',rtrim(fversion) as 'ver',rtrim(fdone) as 'date',rtrim(fdesc) as 'description','History' as 'status' from wsHistUpdater "
             ' The contract is passed as a parameter rather than joined into the text.
-            sSql = sSql & "where  Contract = @Contract"
+            sSql = sSql & "where  Contract = ?"
+            ' HANA takes the quoted aliases ('itemcode') only as identifiers ("itemcode").
+            HANASQLRuntimeCleanup(True, sSql)
 
-            oCmd = New SqlClient.SqlCommand(sSql)
+            oCmd = New Odbc.OdbcCommand(sSql)
             ' A Nothing contract is sent as an empty string, so it matches only rows whose
             ' Contract is ''.
             oCmd.Parameters.AddWithValue("@Contract", If(vContract, String.Empty))

@@ -31,6 +31,9 @@ Partial Public Class frmMain
             Else
                 sTargetDir = DLLRegister.pStr_WinDrive & "Program Files\FenbeNex\Client Updater"
             End If
+            ' On a first run neither the folder nor the wsProductUpdater table exists yet.
+            Directory.CreateDirectory(sTargetDir)
+            CreateProdUpdDB()
 
             If Start.Proxy.GetUpdaterFile(txtContract.Text, txtRelease.Text, "Client Updater", sSources, bData, dFileDate, sErr) <> 0 Then
                 XtraMessageBox.Show(Me, sErr, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -160,8 +163,8 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub MnuDeskTopNoPrompt_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles MnuDeskTopNoPrompt.ItemClick
-        ' Both this item and MnuNoPrompt pass the negation of MnuNoPrompt.Checked, so the desktop
-        ' item follows the checkbox state, not its own.
+        ' This item passes the negation of MnuNoPrompt.Checked, so the desktop item follows the
+        ' checkbox state, not its own.
         SetDeskTopNoPrompt(Not MnuNoPrompt.Checked)
     End Sub
 
@@ -323,7 +326,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub MnuNoPrompt_CheckedChanged(sender As System.Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles MnuNoPrompt.CheckedChanged
-        SetDeskTopNoPrompt(Not MnuNoPrompt.Checked)
+        SetDeskTopNoPrompt(MnuNoPrompt.Checked)
     End Sub
 
     Private Sub mnuUpdateCurrent_ItemClick(sender As System.Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles mnuUpdateCurrent.ItemClick
@@ -423,6 +426,8 @@ Partial Public Class frmMain
             frmHelpAbout.m_sCompanyName = txtCompany.Text
             frmHelpAbout.m_sRelease = txtRelease.Text
             frmHelpAbout.ShowDialog()
+            ' Mono's finalizer of an undisposed dialog relays out its owner with fonts already freed, and ends the program.
+            frmHelpAbout.Dispose()
         Catch ex As Exception
             XtraMessageBox.Show(Me, MethodBase.GetCurrentMethod.Name & " - " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Dim sResult As String = ""

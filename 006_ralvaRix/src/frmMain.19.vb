@@ -18,7 +18,7 @@ Partial Public Class frmMain
         Try
             pnUpdate.Visible = False
             GettingFiles.Close()
-            GettingFiles.Close()
+            If Not IsNothing(frmStatusWait) Then frmStatusWait.Close()
             gvFiles.OptionsView.ShowAutoFilterRow = False
 
             If e.ProgressPercentage = -1 Then
@@ -31,7 +31,7 @@ Partial Public Class frmMain
                 End If
 
             Else
-                bValidateGAC = False
+                bValidateGAC = pBol_ValidateGac
                 Dim response As DialogResult
                 If dsFilesToUpdate.Tables(0).Rows.Count = 1 Then
                     gcFiles.DataSource = dsFilesToUpdate.Tables(0)
@@ -96,6 +96,9 @@ Partial Public Class frmMain
                 If bOK Then
 
                     Call CreateProdUpdDB()
+                    ' The tables that image projects (file type 21) are imported into.
+                    Call CreateWsImages("")
+                    Call CreateWsImageThemesAndTags("")
 
                 End If
 
@@ -341,7 +344,7 @@ Partial Public Class frmMain
                 Dim frm As New frmImportSAPTables
                 With frm
                     .ExecutionType = frmImportSAPTables.c_eExecutionType.FixIdentityColumn
-                    .Server = SQLControl.sHANAServer
+                    .Server = SQLControl.sHANACompanyServer
                     .CompanyDB = dr("name")
                     .DBUserName = SQLControl.sHANAUser
                     .DBPassword = SQLControl.sHANAPass

@@ -31,6 +31,37 @@ Partial Public Class frmMain
 
     End Function
 
+    ''' <summary>
+    ''' The theme, tag and tag-link tables of the images (005 WsImageTheme, WsImageTag, WsImageTagLink),
+    ''' each created when missing. Returns 0, or -1 on the first failed statement with its text in sRtnErr.
+    ''' </summary>
+    Public Function CreateWsImageThemesAndTags(ByRef sRtnErr As String) As Integer
+
+        If SQLControl.GetOneValuewDBODBC("select count(1) from sys.objects where schema_name = 'FENBENEX' and object_name = 'WSIMAGETHEME'", "") = "0" Then
+            sRtnErr = SQLControl.ExecuteSQLwDBODBC("CREATE COLUMN TABLE ""FENBENEX"".""WSIMAGETHEME""(""NAME"" VARCHAR(50), ""ISENABLED"" BOOLEAN) ", "", "Fenbenex Product Updater")
+            If sRtnErr <> "" Then
+                Return -1
+            End If
+        End If
+
+        If SQLControl.GetOneValuewDBODBC("select count(1) from sys.objects where schema_name = 'FENBENEX' and object_name = 'WSIMAGETAG'", "") = "0" Then
+            sRtnErr = SQLControl.ExecuteSQLwDBODBC("CREATE COLUMN TABLE ""FENBENEX"".""WSIMAGETAG""(""NAME"" VARCHAR(50)) ", "", "Fenbenex Product Updater")
+            If sRtnErr <> "" Then
+                Return -1
+            End If
+        End If
+
+        If SQLControl.GetOneValuewDBODBC("select count(1) from sys.objects where schema_name = 'FENBENEX' and object_name = 'WSIMAGETAGLINK'", "") = "0" Then
+            sRtnErr = SQLControl.ExecuteSQLwDBODBC("CREATE COLUMN TABLE ""FENBENEX"".""WSIMAGETAGLINK""(""IMAGEID"" INTEGER, ""TAGNAME"" VARCHAR(50)) ", "", "Fenbenex Product Updater")
+            If sRtnErr <> "" Then
+                Return -1
+            End If
+        End If
+
+        Return 0
+
+    End Function
+
     Private Sub UpdateLastRun()
         Try
             ' With no settings or no row there is nothing to stamp, so the file is left unwritten.

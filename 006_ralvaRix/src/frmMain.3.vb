@@ -155,9 +155,9 @@ Partial Public Class frmMain
             End If
             ' The table is replaced wholesale with one row per device from the service.
             ' LANGUAGECODE is not written.
-            SQLControl.ExecuteSQLwDB("delete devices ", "FENBENEX")
+            SQLControl.ExecuteSQLwDBODBC("delete devices ", "FENBENEX")
             For Each dbRow In dsDevice.Tables(0).Rows
-                SQLControl.ExecuteSQLwDB("insert into devices(DeviceName,DeviceID) values('" & dbRow("DeviceName").ToString.Replace("'", "''") & "', " & "'" & dbRow("DeviceID").ToString.Replace("'", "''") & "')", "FENBENEX")
+                SQLControl.ExecuteSQLwDBODBC("insert into devices(DeviceName,DeviceID) values('" & dbRow("DeviceName").ToString.Replace("'", "''") & "', " & "'" & dbRow("DeviceID").ToString.Replace("'", "''") & "')", "FENBENEX")
             Next
         Catch ex As Exception
             XtraMessageBox.Show(Me, System.Reflection.MethodInfo.GetCurrentMethod.Name + " - " + ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

@@ -101,9 +101,9 @@ Partial Public Class frmMain
                     ' redirected from being rewritten twice.
                     vTargetDir = Mid(vTargetDir, 1, iPos - 1) & "Program Files (x86)" & Mid(vTargetDir, iPos + 13, Len(vTargetDir))
                 End If
-                iPos = InStr(sTargetDir.ToUpper, "SYSTEM32", CompareMethod.Text)
-                If iPos <> 0 AndAlso InStr(sTargetDir.ToUpper, "SYSWOW64", CompareMethod.Text) = 0 Then
-                    sTargetDir = Mid(sTargetDir, 1, iPos - 1) & "SysWOW64" & Mid(sTargetDir, iPos + 8, Len(sTargetDir))
+                iPos = InStr(vTargetDir.ToUpper, "SYSTEM32", CompareMethod.Text)
+                If iPos <> 0 AndAlso InStr(vTargetDir.ToUpper, "SYSWOW64", CompareMethod.Text) = 0 Then
+                    vTargetDir = Mid(vTargetDir, 1, iPos - 1) & "SysWOW64" & Mid(vTargetDir, iPos + 8, Len(vTargetDir))
                 End If
             End If
         Catch ex As Exception

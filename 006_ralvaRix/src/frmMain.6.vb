@@ -237,7 +237,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub SetDeskTopNoPrompt(vChecked As Boolean)
 
-        pBol_DeskTopNoPrompt = MnuNoPrompt.Checked
+        pBol_DeskTopNoPrompt = vChecked
         DLLRegister.SetMainSetting("DeskTopNoPrompt", pBol_DeskTopNoPrompt)
     End Sub
 
@@ -435,7 +435,7 @@ Partial Public Class frmMain
         Try
             ' The aliases map the wsHistUpdater columns to the names used for the result, and only
             ' rows marked FDate = 'Update' are read.
-            dsGetHist = SQLControl.GetDataSetwDB("SELECT Contract as AssortCode, FVersion as CurrentVersion, FSize as CurrentBatch, FName as CurrentBatchDate, FDesc as UpdateDate FROM wsHistUpdater WHERE FDate = 'Update'", "FENBENEX")
+            dsGetHist = SQLControl.GetDataSetwDBODBC("SELECT Contract as AssortCode, FVersion as CurrentVersion, FSize as CurrentBatch, FName as CurrentBatchDate, FDesc as UpdateDate FROM wsHistUpdater WHERE FDate = 'Update'", "FENBENEX")
 
             If IsNothing(dsGetHist) = False AndAlso dsGetHist.Tables.Count > 0 Then
                 vDataTableResult = dsGetHist.Tables(0)

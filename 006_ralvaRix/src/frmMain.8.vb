@@ -162,7 +162,7 @@ Partial Public Class frmMain
         Dim sReturnValue As String = ""
         Try
 
-            Dim oShellClass As Cls_Shell
+            Dim oShellClass As New Cls_Shell
             ' ProcessFile is called with type 8. When it reports failure, the text left in
             ' sReturnValue is shown to the user.
             Dim bOkey As Boolean = oShellClass.ProcessFile(8, sFileName, sReturnValue)

@@ -81,6 +81,10 @@ Partial Public Class frmMain
             txtContract.Text = .Item("contract").ToString
             txtCompany.Text = .Item("company").ToString
             txtRelease.Text = .Item("release").ToString
+            ' The Tools toggles as saved; each one's CheckedChanged sets the flag that the jobs read.
+            MnuNoPrompt.Checked = .Item("DeskTopNoPrompt").ToString = "True"
+            chkNoAcceleration.Checked = .Item("NoAcceleration").ToString = "True"
+            chkValidateGAC.Checked = .Item("UpdValidateGac").ToString = "True"
         End With
         GetProxy()
 
@@ -94,7 +98,7 @@ Partial Public Class frmMain
         ' Self-update: RalvaRixRenew is brought up to date, then started to replace this program.
         If CheckUpdater() Then
             CheckUpdaterRenew()
-            Process.Start(Environment.CurrentDirectory & "\RalvaRixRenew.exe")
+            Process.Start(IO.Path.Combine(Environment.CurrentDirectory, "RalvaRixRenew.exe"))
             bReRegisterDLLs = True
             Exit Sub
         End If
@@ -103,6 +107,7 @@ Partial Public Class frmMain
             Exit Sub
         End If
 
+        CompareDrives()
         GetUpdatingImage()
     End Sub
 

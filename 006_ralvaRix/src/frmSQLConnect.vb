@@ -162,9 +162,13 @@ Public Class frmSQLConnect
     Public Sub AddDirectorySecurity(ByVal sFile As String)
         Dim dFile As New System.IO.FileInfo(sFile)
         Dim dDir As New System.IO.DirectoryInfo(dFile.Directory.FullName)
-        Dim dirSec As DirectorySecurity = dDir.GetAccessControl()
-        dirSec.AddAccessRule(New FileSystemAccessRule("everyone", FileSystemRights.FullControl, InheritanceFlags.ObjectInherit, PropagationFlags.InheritOnly, AccessControlType.Allow))
-        dDir.SetAccessControl(dirSec)
+        Try
+            Dim dirSec As DirectorySecurity = dDir.GetAccessControl()
+            dirSec.AddAccessRule(New FileSystemAccessRule("everyone", FileSystemRights.FullControl, InheritanceFlags.ObjectInherit, PropagationFlags.InheritOnly, AccessControlType.Allow))
+            dDir.SetAccessControl(dirSec)
+        Catch ex As PlatformNotSupportedException
+            ' Mono has no Windows ACLs: the folder keeps the file system's own permissions.
+        End Try
     End Sub
 
     Private Sub GetRealServerName(ByRef sServer As String)

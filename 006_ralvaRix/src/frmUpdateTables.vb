@@ -299,6 +299,8 @@ Public Class frmUpdateTables
             End With
 
             Dim aFiles() As String = IO.Directory.GetFiles(sTargetDir)
+            ' In name order, as Windows lists a folder, so that numbered scripts run in turn.
+            Array.Sort(aFiles, StringComparer.OrdinalIgnoreCase)
             Dim fiFile As FileInfo
             Dim dblSize As Double
             Dim strSize As String

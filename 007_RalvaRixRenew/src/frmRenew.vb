@@ -188,7 +188,8 @@ Public Class frmRenew
                 End If
             Next
             MsgBox("FenbeNex Product Updater is now up to date.", MsgBoxStyle.Information, "Product Updater Renewal")
-            Shell(RenewReturn & "\ralvaRix.exe", AppWinStyle.NormalFocus)
+            ' Path.Combine: under Mono a "\" in the started path makes the program look for its DLLs in the wrong folder.
+            Shell(IO.Path.Combine(RenewReturn, "ralvaRix.exe"), AppWinStyle.NormalFocus)
             Me.Close()
 
         Catch ex As Exception

@@ -91,6 +91,25 @@ namespace DevExpress.XtraEditors
         public UserLookAndFeel LookAndFeel { get; private set; }
         public AppearanceObject Appearance { get; private set; }
         public FormIconOptions IconOptions { get; private set; }
+
+        // Mono ignores WM_CLOSE to a form while another, modal form is active (as 006's main window is, shown
+        // with ShowDialog), so a wait box that is Close()d would stay up. Such a form closes here as on
+        // Windows: its closing events, then Dispose.
+        protected override void WndProc(ref Message m)
+        {
+            const int WM_CLOSE = 0x10;
+            Form active = ActiveForm;
+            if (m.Msg == WM_CLOSE && !Modal && active != null && active != this && active.Modal)
+            {
+                var closing = new FormClosingEventArgs(CloseReason.UserClosing, false);
+                OnFormClosing(closing);
+                if (closing.Cancel) return;
+                OnFormClosed(new FormClosedEventArgs(CloseReason.UserClosing));
+                Dispose();
+                return;
+            }
+            base.WndProc(ref m);
+        }
     }
 
     public class XtraUserControl : UserControl
@@ -112,18 +131,28 @@ namespace DevExpress.XtraEditors
 
     public static class XtraMessageBox
     {
-        public static DialogResult Show(string text) { return MessageBox.Show(text); }
-        public static DialogResult Show(string text, string caption) { return MessageBox.Show(text, caption); }
-        public static DialogResult Show(string text, string caption, MessageBoxButtons buttons) { return MessageBox.Show(text, caption, buttons); }
-        public static DialogResult Show(string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon) { return MessageBox.Show(text, caption, buttons, icon); }
-        public static DialogResult Show(string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon, MessageBoxDefaultButton defaultButton) { return MessageBox.Show(text, caption, buttons, icon, defaultButton); }
-        public static DialogResult Show(IWin32Window owner, string text) { return MessageBox.Show(owner, text); }
-        public static DialogResult Show(IWin32Window owner, string text, string caption) { return MessageBox.Show(owner, text, caption); }
-        public static DialogResult Show(IWin32Window owner, string text, string caption, MessageBoxButtons buttons) { return MessageBox.Show(owner, text, caption, buttons); }
-        public static DialogResult Show(IWin32Window owner, string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon) { return MessageBox.Show(owner, text, caption, buttons, icon); }
-        public static DialogResult Show(IWin32Window owner, string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon, MessageBoxDefaultButton defaultButton) { return MessageBox.Show(owner, text, caption, buttons, icon, defaultButton); }
-        public static DialogResult Show(UserLookAndFeel lookAndFeel, string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon) { return MessageBox.Show(text, caption, buttons, icon); }
-        public static DialogResult Show(UserLookAndFeel lookAndFeel, IWin32Window owner, string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon) { return MessageBox.Show(owner, text, caption, buttons, icon); }
+        public static DialogResult Show(string text) { return OnOwnerThread(null, () => MessageBox.Show(text)); }
+        public static DialogResult Show(string text, string caption) { return OnOwnerThread(null, () => MessageBox.Show(text, caption)); }
+        public static DialogResult Show(string text, string caption, MessageBoxButtons buttons) { return OnOwnerThread(null, () => MessageBox.Show(text, caption, buttons)); }
+        public static DialogResult Show(string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon) { return OnOwnerThread(null, () => MessageBox.Show(text, caption, buttons, icon)); }
+        public static DialogResult Show(string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon, MessageBoxDefaultButton defaultButton) { return OnOwnerThread(null, () => MessageBox.Show(text, caption, buttons, icon, defaultButton)); }
+        public static DialogResult Show(IWin32Window owner, string text) { return OnOwnerThread(owner, () => MessageBox.Show(owner, text)); }
+        public static DialogResult Show(IWin32Window owner, string text, string caption) { return OnOwnerThread(owner, () => MessageBox.Show(owner, text, caption)); }
+        public static DialogResult Show(IWin32Window owner, string text, string caption, MessageBoxButtons buttons) { return OnOwnerThread(owner, () => MessageBox.Show(owner, text, caption, buttons)); }
+        public static DialogResult Show(IWin32Window owner, string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon) { return OnOwnerThread(owner, () => MessageBox.Show(owner, text, caption, buttons, icon)); }
+        public static DialogResult Show(IWin32Window owner, string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon, MessageBoxDefaultButton defaultButton) { return OnOwnerThread(owner, () => MessageBox.Show(owner, text, caption, buttons, icon, defaultButton)); }
+        public static DialogResult Show(UserLookAndFeel lookAndFeel, string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon) { return OnOwnerThread(null, () => MessageBox.Show(text, caption, buttons, icon)); }
+        public static DialogResult Show(UserLookAndFeel lookAndFeel, IWin32Window owner, string text, string caption, MessageBoxButtons buttons, MessageBoxIcon icon) { return OnOwnerThread(owner, () => MessageBox.Show(owner, text, caption, buttons, icon)); }
+
+        // Mono's Windows Forms is not safe across threads: a box shown from a background worker (as 006's
+        // UpdateFiles shows them) would disable and repaint the forms of the UI thread from the worker. The box
+        // is shown on the thread of its owner (or of the first open form) instead, modal to it as on Windows.
+        static DialogResult OnOwnerThread(IWin32Window owner, Func<DialogResult> show)
+        {
+            Control ui = owner as Control ?? (Application.OpenForms.Count > 0 ? Application.OpenForms[0] : null);
+            if (ui != null && !ui.IsDisposed && ui.IsHandleCreated && ui.InvokeRequired) return (DialogResult)ui.Invoke(show);
+            return show();
+        }
     }
 
     public class SimpleButton : Button

@@ -116,5 +116,37 @@ CREATE OR REPLACE VIEW sys.users AS
 GRANT USAGE ON SCHEMA sys TO PUBLIC;
 GRANT SELECT ON ALL TABLES IN SCHEMA sys TO PUBLIC;
 
+-- HANA keeps no blank padding for CHAR(n)/NCHAR(n) in column tables: they act as VARCHAR(n) (a
+-- 'AUTO' stored in CHAR(30) matches LIKE 'AUTO'). Every character(n) column that a client creates
+-- or adds becomes varchar(n), and so do those of tables made before this rule.
+CREATE OR REPLACE FUNCTION sys.hana_char_columns(t oid) RETURNS void LANGUAGE plpgsql AS $$
+DECLARE r record;
+BEGIN
+  FOR r IN SELECT attname, atttypmod - 4 AS len FROM pg_attribute
+           WHERE attrelid = t AND atttypid = 'bpchar'::regtype AND attnum > 0 AND NOT attisdropped LOOP
+    EXECUTE format('ALTER TABLE %s ALTER COLUMN %I TYPE varchar(%s)', t::regclass, r.attname, r.len);
+  END LOOP;
+END $$;
+CREATE OR REPLACE FUNCTION sys.hana_char_as_varchar() RETURNS event_trigger LANGUAGE plpgsql AS $$
+BEGIN
+  PERFORM sys.hana_char_columns(objid) FROM pg_event_trigger_ddl_commands() WHERE object_type = 'table';
+END $$;
+DROP EVENT TRIGGER IF EXISTS hana_char_as_varchar;
+CREATE EVENT TRIGGER hana_char_as_varchar ON ddl_command_end WHEN TAG IN ('CREATE TABLE', 'ALTER TABLE')
+  EXECUTE FUNCTION sys.hana_char_as_varchar();
+DO $$
+DECLARE r record;
+BEGIN
+  FOR r IN SELECT DISTINCT c.oid FROM pg_class c JOIN pg_namespace n ON n.oid = c.relnamespace
+           JOIN pg_attribute a ON a.attrelid = c.oid
+           WHERE c.relkind = 'r' AND a.atttypid = 'bpchar'::regtype AND a.attnum > 0 AND NOT a.attisdropped
+             AND n.nspname NOT LIKE 'pg\_%' AND n.nspname <> 'information_schema' LOOP
+    BEGIN
+      PERFORM sys.hana_char_columns(r.oid);
+    EXCEPTION WHEN OTHERS THEN NULL;     -- e.g. a column a view depends on: left as it is
+    END;
+  END LOOP;
+END $$;
+
 -- HANA's default schema is the user's own; SYS comes last so its views answer unqualified names.
 DO $$ BEGIN EXECUTE format('ALTER DATABASE %I SET search_path = "$user", sys', current_database()); END $$;

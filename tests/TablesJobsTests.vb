@@ -1,0 +1,315 @@
+Imports System.Data.Odbc
+Imports System.Reflection
+Imports System.Windows.Forms
+Imports Fenbenex.AllSystem
+Imports ralvaRix
+
+''' <summary>
+''' Update Tables, Update Projects and Post-upgrade of the main window, and the image import through 005, run as
+''' a user runs them (File > Connect, then the menu item) against the HANA and DI API stand-ins, with the sample
+''' install files of tests/data/tables put where the program reads them.
+''' </summary>
+Public Class TablesJobsTests
+
+    Private Shared ReadOnly sSamples As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "tests", "data", "tables")
+
+    ''' <summary>The first value of a statement run on the HANA stand-in as SYSTEM ("?" takes aValues).</summary>
+    Private Shared Function Hana(sSql As String, ParamArray aValues() As Object) As Object
+        Using oConn As New OdbcConnection("DRIVER={HDBODBC};SERVERNODE=localhost:30015;UID=SYSTEM;PWD=Manager1;")
+            oConn.Open()
+            Using oCmd As New OdbcCommand(sSql, oConn)
+                For Each oValue As Object In aValues
+                    oCmd.Parameters.AddWithValue("?", oValue)
+                Next
+                Return oCmd.ExecuteScalar()
+            End Using
+        End Using
+    End Function
+
+    Private Shared Function Count(sSql As String, ParamArray aValues() As Object) As Integer
+        Return CInt(Hana(sSql, aValues))
+    End Function
+
+    ''' <summary>Clean-up statements: what is not there yet is not an error.</summary>
+    Private Shared Sub HanaIfThere(ParamArray aSql() As String)
+        For Each sSql As String In aSql
+            Try
+                Hana(sSql)
+            Catch ex As OdbcException
+            End Try
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' The install folders as Start.Main names them, under the program's root (GetWinDrive), holding the samples.
+    ''' </summary>
+    Private Shared Sub InstallSamples()
+        DLLRegister.CST_WSESDIR = "Program Files\FenbeNex\B1_SQL"
+        DLLRegister.CST_WSUDT = "Program Files\FenbeNex\UDT"
+        DLLRegister.CST_WSPROJECTDIR = "Program Files\FenbeNex\projects"
+        For Each aFolder As String() In {({"B1_SQL", DLLRegister.CST_WSESDIR}), ({"UDT", DLLRegister.CST_WSUDT}), ({"projects", DLLRegister.CST_WSPROJECTDIR})}
+            Dim sTarget As String = DLLRegister.GetWinDrive() & aFolder(1)
+            If Directory.Exists(sTarget) Then Directory.Delete(sTarget, True)
+            Directory.CreateDirectory(sTarget)
+            For Each sFile As String In Directory.GetFiles(Path.Combine(sSamples, aFolder(0)))
+                File.Copy(sFile, Path.Combine(sTarget, Path.GetFileName(sFile)))
+            Next
+        Next
+    End Sub
+
+    ''' <summary>The main window as Start.Main opens it, connected through File > Connect.</summary>
+    Private Shared Function ConnectedMain(oDialogs As Dialogs) As frmMain
+        MainWindowTests.RecordServedUpdater()
+        ' The settings as a new start of the program finds them (not those of an earlier window of this process).
+        DLLRegister.dsSettings = New DataSet("UpdaterSettings")
+        Dim bReRegisterDLLs As Boolean = False
+        Dim oForm As New frmMain(bReRegisterDLLs)
+        oForm.Show()
+        Application.DoEvents()
+        Assert.False(oForm.connectDB(), "File > Connect failed: " & oDialogs.SeenText())
+        Return oForm
+    End Function
+
+    Private Shared Sub ClickMenu(oForm As frmMain, sHandler As String)
+        oForm.GetType().GetMethod(sHandler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, {Nothing, Nothing})
+    End Sub
+
+    ''' <summary>
+    ''' What the user answers in the job's windows: the stand-in's login in File > Connect, the companies and their
+    ''' SAP login (tested with Test Connection) in the company list, every row in error opened (frmSQLError) once a
+    ''' run is over, OK to messages. A window still open after two minutes is cancelled, so no test hangs.
+    ''' </summary>
+    Private Class User
+        Private ReadOnly aCompanies As String()
+        Private ReadOnly dOpened As New Dictionary(Of Form, Date)
+        Private ReadOnly lTested As New List(Of Form)
+
+        Public Sub New(ParamArray aCompanies() As String)
+            Me.aCompanies = aCompanies
+        End Sub
+
+        Public Function Answer(oForm As Form, sText As String) As DialogResult
+            If Not dOpened.ContainsKey(oForm) Then dOpened(oForm) = Now
+            If Now > dOpened(oForm).AddMinutes(2) Then Return DialogResult.Cancel
+            If TypeOf oForm Is frmSQLConnect Then
+                With CType(oForm, frmSQLConnect)
+                    .txtHANAHostName.Text = "localhost"
+                    .txtPort.Text = "30015"
+                    .txtTenantName.Text = ""
+                    .txtHANAUser.Text = "SYSTEM"
+                    .txtHANAPassword.Text = "Manager1"
+                    .btOK.PerformClick()
+                End With
+                Return DialogResult.OK
+            ElseIf TypeOf oForm Is frmChooseCompany Then
+                Return ChooseCompanies(CType(oForm, frmChooseCompany))
+            ElseIf TypeOf oForm Is frmUpdateTables Then
+                Return OpenErrors(CType(oForm, frmUpdateTables))
+            ElseIf TypeOf oForm Is frmImportSAPTables Then
+                Return DialogResult.None
+            ElseIf TypeOf oForm Is FrmError Then
+                Return DialogResult.Cancel
+            End If
+            Return DialogResult.OK
+        End Function
+
+        Private Function ChooseCompanies(oChoose As frmChooseCompany) As DialogResult
+            If oChoose.bwConnect.IsBusy Then Return DialogResult.None
+            If Not lTested.Contains(oChoose) Then
+                lTested.Add(oChoose)
+                With oChoose.gvCompanies
+                    For i As Integer = 0 To .RowCount - 1
+                        .SetRowCellValue(i, "selected", aCompanies.Contains(.GetRowCellValue(i, "name").ToString))
+                        .SetRowCellValue(i, "userid", "manager")
+                        .SetRowCellValue(i, "password", "manager")
+                    Next
+                End With
+                oChoose.btRefresh.PerformClick()
+                Return DialogResult.None
+            End If
+            oChoose.btOK.PerformClick()
+            Return DialogResult.OK
+        End Function
+
+        ''' <summary>The rows in error are double-clicked one by one after the answer returns (their window is modal).</summary>
+        Private Function OpenErrors(oUpdate As frmUpdateTables) As DialogResult
+            If Not oUpdate.btClose.Enabled Then Return DialogResult.None
+            If Not lTested.Contains(oUpdate) Then
+                lTested.Add(oUpdate)
+                oUpdate.BeginInvoke(New Action(
+                    Sub()
+                        For i As Integer = 0 To oUpdate.gvFiles.RowCount - 1
+                            If oUpdate.gvFiles.GetRowCellValue(i, "status").ToString = "Error" Then
+                                oUpdate.gvFiles.FocusedRowHandle = i
+                                oUpdate.GetType().GetMethod("gcFiles_DoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oUpdate, {oUpdate.gcFiles, EventArgs.Empty})
+                            End If
+                        Next
+                        oUpdate.DialogResult = DialogResult.Cancel
+                    End Sub))
+            End If
+            Return DialogResult.None
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub UpdateTablesRunsScriptsAddsUserTablesAndRecordsTheBatch()
+        InstallSamples()
+        For Each sCompany As String In {"SBODEMOUS", "SBODEMOCA"}
+            HanaIfThere("DROP TABLE IF EXISTS """ & sCompany & """.""WSSAMPLEPROJECTS""",
+                        "DROP VIEW IF EXISTS """ & sCompany & """.""WSSAMPLEQUEUE""",
+                        "DROP TABLE IF EXISTS """ & sCompany & """.""@AGYSAMPLEQUEUE""",
+                        "DELETE FROM """ & sCompany & """.""OUTB"" WHERE ""TableName"" = 'AGYSAMPLEQUEUE'",
+                        "DELETE FROM """ & sCompany & """.""CUFD"" WHERE ""TableID"" = '@AGYSAMPLEQUEUE'",
+                        "DELETE FROM """ & sCompany & """.""OUKD"" WHERE ""TableName"" = '@AGYSAMPLEQUEUE'",
+                        "DELETE FROM """ & sCompany & """.""WSHISTUPDATER"" WHERE ""CONTRACT"" = 'SAMPLEASSORT'")
+        Next
+        ' The batch the program last installed, which Update Tables records in each company.
+        Hana("INSERT INTO ""FENBENEX"".""WSHISTUPDATER"" (""CONTRACT"", ""FNAME"", ""FSIZE"", ""FVERSION"", ""FDATE"", ""FDESC"", ""FSTATUS"", ""FDONE"") VALUES ('SAMPLEASSORT', '2024-05-01', '42', '3.0', 'Update', '2024-05-02', 'Update', '')")
+        Try
+            Dim oUser As New User("SBODEMOUS", "SBODEMOCA")
+            Using oDialogs As New Dialogs(AddressOf oUser.Answer)
+                Dim oForm As frmMain = ConnectedMain(oDialogs)
+                oForm.txtRelease.Text = "3.0"
+                ClickMenu(oForm, "mnuUpdateTables_ItemClick")
+                oForm.Close()
+                Dim sSeen As String = oDialogs.SeenText()
+                Assert.Contains("MessageBoxForm: Successfully Updated Tables", sSeen)
+                Assert.Contains("frmSQLError: Error in Script : 02_SampleWithError.sql - DB: ", sSeen)
+                Assert.Matches("frmSQLError: [^\n]*SBODEMOUS", sSeen)
+                Assert.Matches("frmSQLError: [^\n]*SBODEMOCA", sSeen)
+            End Using
+            For Each sCompany As String In {"SBODEMOUS", "SBODEMOCA"}
+                Assert.Equal(1, Count("SELECT COUNT(*) FROM """ & sCompany & """.""WSSAMPLEPROJECTS"" WHERE ""PROJECTID"" = 'BASE'"))
+                Assert.Equal(2, Count("SELECT COUNT(*) FROM SYS.TABLE_COLUMNS WHERE SCHEMA_NAME = ? AND TABLE_NAME = '@AGYSAMPLEQUEUE' AND COLUMN_NAME IN ('U_ITEMCODE', 'U_QTY')", sCompany))
+                Assert.Equal(1, Count("SELECT COUNT(*) FROM SYS.TABLE_COLUMNS WHERE SCHEMA_NAME = ? AND TABLE_NAME = '@AGYSAMPLEQUEUE' AND COLUMN_NAME = 'Code' AND GENERATION_TYPE = 'BY DEFAULT AS IDENTITY'", sCompany))
+                Assert.Equal(1, Count("SELECT COUNT(*) FROM """ & sCompany & """.""OUKD"" WHERE ""TableName"" = '@AGYSAMPLEQUEUE' AND ""Elements"" = 'ITEMCODE'"))
+                Assert.Equal(1, Count("SELECT COUNT(*) FROM SYS.VIEWS WHERE SCHEMA_NAME = ? AND VIEW_NAME = 'WSSAMPLEQUEUE'", sCompany))
+                Assert.Equal("42", Hana("SELECT ""FSIZE"" FROM """ & sCompany & """.""WSHISTUPDATER"" WHERE ""CONTRACT"" = 'SAMPLEASSORT' AND ""FDATE"" = 'Update'").ToString.Trim)
+            Next
+        Finally
+            Hana("DELETE FROM ""FENBENEX"".""WSHISTUPDATER"" WHERE ""CONTRACT"" = 'SAMPLEASSORT'")
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub UpdateProjectsAppliesTheProjectFilesToEachCompany()
+        InstallSamples()
+        For Each sCompany As String In {"SBODEMOUS", "SBODEMOCA"}
+            Hana("CREATE TABLE IF NOT EXISTS """ & sCompany & """.""WSSAMPLEPROJECTS"" (""PROJECTID"" NVARCHAR(50) PRIMARY KEY, ""DESCRIPTION"" NVARCHAR(100))")
+            Hana("DELETE FROM """ & sCompany & """.""WSSAMPLEPROJECTS"" WHERE ""PROJECTID"" = 'SAMPLE'")
+        Next
+        Dim oUser As New User("SBODEMOUS", "SBODEMOCA")
+        Using oDialogs As New Dialogs(AddressOf oUser.Answer)
+            Dim oForm As frmMain = ConnectedMain(oDialogs)
+            ClickMenu(oForm, "mnuUpdateProjects_ItemClick")
+            oForm.Close()
+            Assert.Contains("MessageBoxForm: Successfully Updated Projects", oDialogs.SeenText())
+            Assert.DoesNotContain("An error occurred updating projects", oDialogs.SeenText())
+        End Using
+        For Each sCompany As String In {"SBODEMOUS", "SBODEMOCA"}
+            Assert.Equal("Sample project", Hana("SELECT ""DESCRIPTION"" FROM """ & sCompany & """.""WSSAMPLEPROJECTS"" WHERE ""PROJECTID"" = 'SAMPLE'"))
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub PostUpgradeMakesCodeAnIdentityColumnInTheChosenCompanyOnly()
+        For Each sCompany As String In {"SBODEMOUS", "SBODEMOCA"}
+            Hana("DROP TABLE IF EXISTS """ & sCompany & """.""@AGYSAMPLEFIX""")
+            Hana("CREATE COLUMN TABLE """ & sCompany & """.""@AGYSAMPLEFIX"" (""Code"" NVARCHAR(50) PRIMARY KEY, ""Name"" NVARCHAR(100))")
+            Hana("INSERT INTO """ & sCompany & """.""@AGYSAMPLEFIX"" (""Code"", ""Name"") VALUES ('A', 'first')")
+        Next
+        Try
+            Dim oUser As New User("SBODEMOUS")
+            Using oDialogs As New Dialogs(AddressOf oUser.Answer)
+                Dim oForm As frmMain = ConnectedMain(oDialogs)
+                ClickMenu(oForm, "btPostUpgrade_ItemClick")
+                oForm.Close()
+            End Using
+            Dim sIdentity As String = "SELECT COUNT(*) FROM SYS.TABLE_COLUMNS WHERE SCHEMA_NAME = ? AND TABLE_NAME = '@AGYSAMPLEFIX' AND COLUMN_NAME = 'Code' AND GENERATION_TYPE = 'BY DEFAULT AS IDENTITY'"
+            Assert.Equal(1, Count(sIdentity, "SBODEMOUS"))
+            Assert.Equal(1, Count("SELECT COUNT(*) FROM ""SBODEMOUS"".""@AGYSAMPLEFIX"" WHERE ""Code"" IS NOT NULL AND ""Name"" = 'first'"))
+            Assert.Equal(0, Count(sIdentity, "SBODEMOCA"))
+        Finally
+            For Each sCompany As String In {"SBODEMOUS", "SBODEMOCA"}
+                Hana("DROP TABLE IF EXISTS """ & sCompany & """.""@AGYSAMPLEFIX""")
+            Next
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Job 21: an image project (file type 21) imported as UpdateFiles hands it to frmUpdateTables, into the tables
+    ''' that the update creates; then read and deleted through 005.
+    ''' </summary>
+    <Fact>
+    Public Sub ImageProjectIsImportedThenReadAndDeletedThroughImageCore()
+        Dim sErr As String = ""
+        Dim oUser As New User("SBODEMOUS")
+        Using oDialogs As New Dialogs(AddressOf oUser.Answer)
+            Dim oForm As frmMain = ConnectedMain(oDialogs)
+            Assert.Equal(0, oForm.CreateWsImages(sErr))
+            Assert.Equal(0, oForm.CreateWsImageThemesAndTags(sErr))
+            HanaIfThere("DELETE FROM ""FENBENEX"".""WSIMAGETAGLINK"" WHERE ""IMAGEID"" = 9001",
+                        "DELETE FROM ""FENBENEX"".""WSIMAGES"" WHERE ""IMAGEID"" = 9001",
+                        "DELETE FROM ""FENBENEX"".""WSIMAGETAG"" WHERE ""NAME"" = 'SampleTag'",
+                        "DELETE FROM ""FENBENEX"".""WSIMAGETHEME"" WHERE ""NAME"" = 'SampleTheme'")
+            ' The installed-files list as CheckForFiles reads it before UpdateFiles runs.
+            oForm.InitializeFileSettings()
+            DLLRegister.dsFiles.ReadXml(DLLRegister.g_sFileDataXML)
+            Dim dtImages As New DataTable
+            For Each sColumn As String In {"FileName", "FileType", "item", "itemcode", "FileLocation", "attachmentdatetime"}
+                dtImages.Columns.Add(sColumn)
+            Next
+            dtImages.Rows.Add(Path.Combine(sSamples, "images", "SampleImages.xml"), "21", "SampleImages.xml", "SampleImages.xml", "S", Now.ToString)
+            Dim oUpdate As New frmUpdateTables With {.sTitle = "Updating Tables", .sTargetDir = Path.Combine(sSamples, "images"), .sMacVersion = "SAP",
+                .Companies = {"SBODEMOUS"}, .UpdateType = frmUpdateTables.UpdateEnum.Images}
+            oUpdate.LoadImages(dtImages)
+            oUpdate.LoadCompanies()
+            oForm.Close()
+            Assert.Equal("Complete", oUpdate.gvFiles.GetRowCellValue(0, "status"))
+            Assert.Equal("", oUpdate.gvFiles.GetRowCellValue(0, "error"))
+        End Using
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM ""FENBENEX"".""WSIMAGETHEME"" WHERE ""NAME"" = 'SampleTheme'"))
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM ""FENBENEX"".""WSIMAGETAG"" WHERE ""NAME"" = 'SampleTag'"))
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM ""FENBENEX"".""WSIMAGETAGLINK"" WHERE ""IMAGEID"" = 9001 AND ""TAGNAME"" = 'SampleTag'"))
+
+        Dim oConnection As New ConnectionInfo
+        Assert.Equal(0, oConnection.OpenConnectionForFenbenexDbHANA("localhost", "30015", "30015", False, sErr))
+        Try
+            Dim bFound As Boolean = False
+            Dim oRow As DataRow = Nothing
+            Dim oImage As New Fenbenex.ImageCore.WsImages
+            oImage.Connection(oConnection)
+            Assert.Equal(0, oImage.Read(9001, "SampleTheme", False, bFound, oRow, sErr))
+            Assert.True(bFound, sErr)
+            Assert.Equal(Convert.FromBase64String("iVBORw0KGgo="), oImage.MDPI)
+            Assert.Null(oImage.HDPI)
+            Assert.Equal(1S, oImage.Width)
+            Dim oLink As New Fenbenex.ImageCore.WsImageTagLink
+            oLink.Connection(oConnection)
+            bFound = False
+            Assert.Equal(0, oLink.Read(9001, "SampleTag", False, bFound, oRow, sErr))
+            Assert.True(bFound, sErr)
+            Dim oTag As New Fenbenex.ImageCore.WsImageTag
+            oTag.Connection(oConnection)
+            Dim oTheme As New Fenbenex.ImageCore.WsImageTheme
+            oTheme.Connection(oConnection)
+            bFound = False
+            Assert.Equal(0, oTheme.Read("SampleTheme", False, bFound, oRow, sErr))
+            Assert.True(bFound AndAlso oTheme.IsEnabled = True, sErr)
+
+            Assert.Equal(0, oLink.Delete(9001, "SampleTag", False, sErr))
+            Assert.Equal(0, oImage.Delete(9001, "SampleTheme", False, sErr))
+            Assert.Equal(0, oTag.Delete("SampleTag", False, sErr))
+            Assert.Equal(0, oTheme.Delete("SampleTheme", False, sErr))
+            bFound = True
+            Assert.Equal(0, oImage.Read(9001, "SampleTheme", False, bFound, oRow, sErr))
+            Assert.False(bFound)
+        Finally
+            oConnection.CloseFenbenexConnection(TrxEnums.TransactionAction.Commit, sErr)
+        End Try
+        Assert.Equal(0, Count("SELECT COUNT(*) FROM ""FENBENEX"".""WSIMAGETAGLINK"" WHERE ""IMAGEID"" = 9001"))
+        Assert.Equal(0, Count("SELECT COUNT(*) FROM ""FENBENEX"".""WSIMAGETAG"" WHERE ""NAME"" = 'SampleTag'"))
+        Assert.Equal(0, Count("SELECT COUNT(*) FROM ""FENBENEX"".""WSIMAGETHEME"" WHERE ""NAME"" = 'SampleTheme'"))
+    End Sub
+
+End Class
