@@ -18,7 +18,7 @@ Public Class HanaJobsTests
     Private m_fJobForm As Func(Of Form, DialogResult) = Function(f) DialogResult.Cancel
 
     ''' <summary>Runs HANA SQL with "?" parameters on the stand-in (test data) and gives the first value.</summary>
-    Private Shared Function Hana(sSql As String, ParamArray aValues() As Object) As Object
+    Friend Shared Function Hana(sSql As String, ParamArray aValues() As Object) As Object
         Using oConn As New OdbcConnection(HANA_ODBC)
             oConn.Open()
             Using oCmd As New OdbcCommand(sSql, oConn)
@@ -40,10 +40,7 @@ Public Class HanaJobsTests
             If m_lConnectShown.Contains(oForm) Then Return DialogResult.Cancel
             m_lConnectShown.Add(oForm)
             Dim oConnect As frmSQLConnect = CType(oForm, frmSQLConnect)
-            oConnect.txtHANAHostName.Text = "localhost"
-            oConnect.txtPort.Text = "30015"
-            oConnect.txtHANAUser.Text = "SYSTEM"
-            oConnect.txtHANAPassword.Text = m_sPassword
+            MainWindowTests.TypeStandInLogin(oConnect, m_sPassword)
             oConnect.BeginInvoke(New MethodInvoker(AddressOf oConnect.btOK.PerformClick))
             Return DialogResult.None
         End If

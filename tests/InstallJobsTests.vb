@@ -19,13 +19,8 @@ Public Class InstallJobsTests
     ''' windows.</summary>
     Private Shared Function Answer(oForm As Form, sText As String) As DialogResult
         If TypeOf oForm Is frmSQLConnect Then
-            With CType(oForm, frmSQLConnect)
-                .txtHANAHostName.Text = "localhost"
-                .txtPort.Text = "30015"
-                .txtHANAUser.Text = "SYSTEM"
-                .txtHANAPassword.Text = "Manager1"
-                .btOK.PerformClick()
-            End With
+            MainWindowTests.TypeStandInLogin(CType(oForm, frmSQLConnect))
+            CType(oForm, frmSQLConnect).btOK.PerformClick()
             Return DialogResult.OK
         ElseIf sText.StartsWith("Drive ") Then
             Return DialogResult.Ignore

@@ -29,6 +29,15 @@ Public Class MainWindowTests
         Next
     End Sub
 
+    ''' <summary>Types the HANA stand-in's login into File > Connect, as a user does before pressing OK.</summary>
+    Friend Shared Sub TypeStandInLogin(oConnect As frmSQLConnect, Optional sPassword As String = "Manager1")
+        oConnect.txtHANAHostName.Text = "localhost"
+        oConnect.txtPort.Text = "30015"
+        oConnect.txtTenantName.Text = ""
+        oConnect.txtHANAUser.Text = "SYSTEM"
+        oConnect.txtHANAPassword.Text = sPassword
+    End Sub
+
     Private Shared Function MenuCaptions(oControl As Control) As IEnumerable(Of String)
         Dim lCaptions As New List(Of String)
         For Each oChild As Control In oControl.Controls

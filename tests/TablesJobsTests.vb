@@ -13,28 +13,15 @@ Public Class TablesJobsTests
 
     Private Shared ReadOnly sSamples As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "tests", "data", "tables")
 
-    ''' <summary>The first value of a statement run on the HANA stand-in as SYSTEM ("?" takes aValues).</summary>
-    Private Shared Function Hana(sSql As String, ParamArray aValues() As Object) As Object
-        Using oConn As New OdbcConnection("DRIVER={HDBODBC};SERVERNODE=localhost:30015;UID=SYSTEM;PWD=Manager1;")
-            oConn.Open()
-            Using oCmd As New OdbcCommand(sSql, oConn)
-                For Each oValue As Object In aValues
-                    oCmd.Parameters.AddWithValue("?", oValue)
-                Next
-                Return oCmd.ExecuteScalar()
-            End Using
-        End Using
-    End Function
-
     Private Shared Function Count(sSql As String, ParamArray aValues() As Object) As Integer
-        Return CInt(Hana(sSql, aValues))
+        Return CInt(HanaJobsTests.Hana(sSql, aValues))
     End Function
 
     ''' <summary>Clean-up statements: what is not there yet is not an error.</summary>
     Private Shared Sub HanaIfThere(ParamArray aSql() As String)
         For Each sSql As String In aSql
             Try
-                Hana(sSql)
+                HanaJobsTests.Hana(sSql)
             Catch ex As OdbcException
             End Try
         Next
@@ -92,14 +79,8 @@ Public Class TablesJobsTests
             If Not dOpened.ContainsKey(oForm) Then dOpened(oForm) = Now
             If Now > dOpened(oForm).AddMinutes(2) Then Return DialogResult.Cancel
             If TypeOf oForm Is frmSQLConnect Then
-                With CType(oForm, frmSQLConnect)
-                    .txtHANAHostName.Text = "localhost"
-                    .txtPort.Text = "30015"
-                    .txtTenantName.Text = ""
-                    .txtHANAUser.Text = "SYSTEM"
-                    .txtHANAPassword.Text = "Manager1"
-                    .btOK.PerformClick()
-                End With
+                MainWindowTests.TypeStandInLogin(CType(oForm, frmSQLConnect))
+                CType(oForm, frmSQLConnect).btOK.PerformClick()
                 Return DialogResult.OK
             ElseIf TypeOf oForm Is frmChooseCompany Then
                 Return ChooseCompanies(CType(oForm, frmChooseCompany))
@@ -164,7 +145,7 @@ Public Class TablesJobsTests
                         "DELETE FROM """ & sCompany & """.""WSHISTUPDATER"" WHERE ""CONTRACT"" = 'SAMPLEASSORT'")
         Next
         ' The batch the program last installed, which Update Tables records in each company.
-        Hana("INSERT INTO ""FENBENEX"".""WSHISTUPDATER"" (""CONTRACT"", ""FNAME"", ""FSIZE"", ""FVERSION"", ""FDATE"", ""FDESC"", ""FSTATUS"", ""FDONE"") VALUES ('SAMPLEASSORT', '2024-05-01', '42', '3.0', 'Update', '2024-05-02', 'Update', '')")
+        HanaJobsTests.Hana("INSERT INTO ""FENBENEX"".""WSHISTUPDATER"" (""CONTRACT"", ""FNAME"", ""FSIZE"", ""FVERSION"", ""FDATE"", ""FDESC"", ""FSTATUS"", ""FDONE"") VALUES ('SAMPLEASSORT', '2024-05-01', '42', '3.0', 'Update', '2024-05-02', 'Update', '')")
         Try
             Dim oUser As New User("SBODEMOUS", "SBODEMOCA")
             Using oDialogs As New Dialogs(AddressOf oUser.Answer)
@@ -184,10 +165,10 @@ Public Class TablesJobsTests
                 Assert.Equal(1, Count("SELECT COUNT(*) FROM SYS.TABLE_COLUMNS WHERE SCHEMA_NAME = ? AND TABLE_NAME = '@AGYSAMPLEQUEUE' AND COLUMN_NAME = 'Code' AND GENERATION_TYPE = 'BY DEFAULT AS IDENTITY'", sCompany))
                 Assert.Equal(1, Count("SELECT COUNT(*) FROM """ & sCompany & """.""OUKD"" WHERE ""TableName"" = '@AGYSAMPLEQUEUE' AND ""Elements"" = 'ITEMCODE'"))
                 Assert.Equal(1, Count("SELECT COUNT(*) FROM SYS.VIEWS WHERE SCHEMA_NAME = ? AND VIEW_NAME = 'WSSAMPLEQUEUE'", sCompany))
-                Assert.Equal("42", Hana("SELECT ""FSIZE"" FROM """ & sCompany & """.""WSHISTUPDATER"" WHERE ""CONTRACT"" = 'SAMPLEASSORT' AND ""FDATE"" = 'Update'").ToString.Trim)
+                Assert.Equal("42", HanaJobsTests.Hana("SELECT ""FSIZE"" FROM """ & sCompany & """.""WSHISTUPDATER"" WHERE ""CONTRACT"" = 'SAMPLEASSORT' AND ""FDATE"" = 'Update'").ToString.Trim)
             Next
         Finally
-            Hana("DELETE FROM ""FENBENEX"".""WSHISTUPDATER"" WHERE ""CONTRACT"" = 'SAMPLEASSORT'")
+            HanaJobsTests.Hana("DELETE FROM ""FENBENEX"".""WSHISTUPDATER"" WHERE ""CONTRACT"" = 'SAMPLEASSORT'")
         End Try
     End Sub
 
@@ -195,8 +176,8 @@ Public Class TablesJobsTests
     Public Sub UpdateProjectsAppliesTheProjectFilesToEachCompany()
         InstallSamples()
         For Each sCompany As String In {"SBODEMOUS", "SBODEMOCA"}
-            Hana("CREATE TABLE IF NOT EXISTS """ & sCompany & """.""WSSAMPLEPROJECTS"" (""PROJECTID"" NVARCHAR(50) PRIMARY KEY, ""DESCRIPTION"" NVARCHAR(100))")
-            Hana("DELETE FROM """ & sCompany & """.""WSSAMPLEPROJECTS"" WHERE ""PROJECTID"" = 'SAMPLE'")
+            HanaJobsTests.Hana("CREATE TABLE IF NOT EXISTS """ & sCompany & """.""WSSAMPLEPROJECTS"" (""PROJECTID"" NVARCHAR(50) PRIMARY KEY, ""DESCRIPTION"" NVARCHAR(100))")
+            HanaJobsTests.Hana("DELETE FROM """ & sCompany & """.""WSSAMPLEPROJECTS"" WHERE ""PROJECTID"" = 'SAMPLE'")
         Next
         Dim oUser As New User("SBODEMOUS", "SBODEMOCA")
         Using oDialogs As New Dialogs(AddressOf oUser.Answer)
@@ -207,16 +188,16 @@ Public Class TablesJobsTests
             Assert.DoesNotContain("An error occurred updating projects", oDialogs.SeenText())
         End Using
         For Each sCompany As String In {"SBODEMOUS", "SBODEMOCA"}
-            Assert.Equal("Sample project", Hana("SELECT ""DESCRIPTION"" FROM """ & sCompany & """.""WSSAMPLEPROJECTS"" WHERE ""PROJECTID"" = 'SAMPLE'"))
+            Assert.Equal("Sample project", HanaJobsTests.Hana("SELECT ""DESCRIPTION"" FROM """ & sCompany & """.""WSSAMPLEPROJECTS"" WHERE ""PROJECTID"" = 'SAMPLE'"))
         Next
     End Sub
 
     <Fact>
     Public Sub PostUpgradeMakesCodeAnIdentityColumnInTheChosenCompanyOnly()
         For Each sCompany As String In {"SBODEMOUS", "SBODEMOCA"}
-            Hana("DROP TABLE IF EXISTS """ & sCompany & """.""@AGYSAMPLEFIX""")
-            Hana("CREATE COLUMN TABLE """ & sCompany & """.""@AGYSAMPLEFIX"" (""Code"" NVARCHAR(50) PRIMARY KEY, ""Name"" NVARCHAR(100))")
-            Hana("INSERT INTO """ & sCompany & """.""@AGYSAMPLEFIX"" (""Code"", ""Name"") VALUES ('A', 'first')")
+            HanaJobsTests.Hana("DROP TABLE IF EXISTS """ & sCompany & """.""@AGYSAMPLEFIX""")
+            HanaJobsTests.Hana("CREATE COLUMN TABLE """ & sCompany & """.""@AGYSAMPLEFIX"" (""Code"" NVARCHAR(50) PRIMARY KEY, ""Name"" NVARCHAR(100))")
+            HanaJobsTests.Hana("INSERT INTO """ & sCompany & """.""@AGYSAMPLEFIX"" (""Code"", ""Name"") VALUES ('A', 'first')")
         Next
         Try
             Dim oUser As New User("SBODEMOUS")
@@ -231,7 +212,7 @@ Public Class TablesJobsTests
             Assert.Equal(0, Count(sIdentity, "SBODEMOCA"))
         Finally
             For Each sCompany As String In {"SBODEMOUS", "SBODEMOCA"}
-                Hana("DROP TABLE IF EXISTS """ & sCompany & """.""@AGYSAMPLEFIX""")
+                HanaJobsTests.Hana("DROP TABLE IF EXISTS """ & sCompany & """.""@AGYSAMPLEFIX""")
             Next
         End Try
     End Sub

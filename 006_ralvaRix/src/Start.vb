@@ -7,6 +7,20 @@ Module Start
 
   Public Proxy As com.fenbenex.updater.ProductUpdater
 
+  ''' <summary>
+  ''' Gives Proxy the proxy server of the DLLRegister settings (Tools > Proxy Server), or none when
+  ''' no address is set.
+  ''' </summary>
+  Public Sub ApplyProxySettings()
+    If DLLRegister.g_sProxyAddress = "" Then
+      Proxy.Proxy = Nothing
+      Exit Sub
+    End If
+    Proxy.Proxy = New System.Net.WebProxy(If(DLLRegister.g_sProxyPort = "", DLLRegister.g_sProxyAddress, DLLRegister.g_sProxyAddress & ":" & DLLRegister.g_sProxyPort), DLLRegister.g_bByPassLocal)
+    If DLLRegister.g_bUserPassRequired Then Proxy.Proxy.Credentials = New System.Net.NetworkCredential(DLLRegister.g_sProxyUser, DLLRegister.g_sProxyPassword)
+    Proxy.Timeout = 300000 '(5 minutes)
+  End Sub
+
   Public g_oCurrentLookAndFeel As New UserLookAndFeel(VariantType.Null)
 
   <STAThread()>

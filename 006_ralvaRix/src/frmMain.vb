@@ -89,11 +89,7 @@ Partial Public Class frmMain
         GetProxy()
 
         Start.Proxy = New com.fenbenex.updater.ProductUpdater
-        If g_sProxyAddress <> "" Then
-            Start.Proxy.Proxy = New System.Net.WebProxy(If(g_sProxyPort = "", g_sProxyAddress, g_sProxyAddress & ":" & g_sProxyPort), g_bByPassLocal)
-            If g_bUserPassRequired Then Start.Proxy.Proxy.Credentials = New System.Net.NetworkCredential(g_sProxyUser, g_sProxyPassword)
-            Start.Proxy.Timeout = 300000 '(5 minutes)
-        End If
+        Start.ApplyProxySettings()
 
         ' Self-update: RalvaRixRenew is brought up to date, then started to replace this program.
         If CheckUpdater() Then

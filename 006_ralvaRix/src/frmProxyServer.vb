@@ -84,8 +84,7 @@ Public Class frmProxyServer
             DLLRegister.g_sProxyPort = txtPort.Text
             ' Start.Proxy was built with the values of the start: its calls take the new ones too,
             ' and no proxy once the address is cleared.
-            Start.Proxy.Proxy = If(txtAddress.Text = "", Nothing, New System.Net.WebProxy(If(txtPort.Text = "", txtAddress.Text, txtAddress.Text & ":" & txtPort.Text), chkBypass.Checked))
-            If chkUserPass.Checked AndAlso Start.Proxy.Proxy IsNot Nothing Then Start.Proxy.Proxy.Credentials = New System.Net.NetworkCredential(txtUser.Text, txtPass.Text)
+            Start.ApplyProxySettings()
 
             SetProxy()
 
