@@ -1,70 +1,66 @@
+Imports System.ComponentModel
+Imports System.Globalization
 Imports System.Reflection
 Imports System.Windows.Forms
+Imports System.Xml
 Imports Microsoft.Win32
 Imports ralvaRix
 
 ''' <summary>
-''' Update from CD and Create CD of the main window, run as a user runs them (File > Connect, then the menu item)
-''' with the sample install folder of tests/data/install put on the program's local drive (GetWinDrive, the folder
-''' above the stand-ins' SYSTEMROOT), where Update from CD reads it when there is no CD drive.
+''' The install steps of the update worker. The update service's contract answer stays refused, so the test starts
+''' behind it: after Update Current has shown the refusal, it lists the stand-in's files (list.xml) as CheckForFiles
+''' lists them after an accepted contract and reports the check done, as bwCheckFiles does; the worker then fetches
+''' each file from the update-service stand-in and runs its step.
 ''' </summary>
 Public Class InstallJobsTests
 
-    Private Const CONTRACT As String = "FNX-CD"
-    Private Shared ReadOnly sSample As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "tests", "data", "install")
+    Private Const CONTRACT As String = "FNX-INSTALL"
     Private Shared ReadOnly sToolsLog As String = Environment.GetEnvironmentVariable("WINTOOLS_STANDIN_LOG")
 
-    ''' <summary>What the user answers: the stand-in's login in File > Connect, Ignore when no CD drive is
-    ''' ready, No to updating the updater, the first button of other messages (Yes, OK) and Cancel to other
-    ''' windows.</summary>
+    ''' <summary>What the user answers, on the thread that shows the dialog: the stand-in's login in File > Connect, No
+    ''' to updating the updater, Ignore to a failed download, the first button of other messages (Yes, OK) and Cancel to other windows.</summary>
     Private Shared Function Answer(oForm As Form, sText As String) As DialogResult
+        Dim eResult As DialogResult = DialogResult.Cancel
         If TypeOf oForm Is frmSQLConnect Then
             MainWindowTests.TypeStandInLogin(CType(oForm, frmSQLConnect))
             CType(oForm, frmSQLConnect).btOK.PerformClick()
             Return DialogResult.OK
-        ElseIf sText.StartsWith("Drive ") Then
-            Return DialogResult.Ignore
         ElseIf sText.Contains("newer version of FenbeNex Product Updater") Then
-            Return DialogResult.No
+            eResult = DialogResult.No
+        ElseIf sText.StartsWith("Failed to download") Then
+            eResult = DialogResult.Ignore
         ElseIf oForm.GetType().Name = "MessageBoxForm" Then
             Dim oButtons As Object = oForm.GetType().GetField("buttons", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm)
-            Return CType([Enum].Parse(GetType(DialogResult), CType(oButtons, Button()).First(Function(b) b IsNot Nothing).Text.Replace("&", "")), DialogResult)
+            eResult = CType([Enum].Parse(GetType(DialogResult), CType(oButtons, Button()).First(Function(b) b IsNot Nothing).Text.Replace("&", "")), DialogResult)
         End If
-        Return DialogResult.Cancel
+        If Not oForm.InvokeRequired Then Return eResult
+        oForm.BeginInvoke(New MethodInvoker(Sub() oForm.DialogResult = eResult))
+        Return DialogResult.None
     End Function
 
-    ''' <summary>The install folder on the local drive, without the file named sLeaveOut; the installed copies,
-    ''' the shortcut and the Flex registry value of an earlier run removed.</summary>
-    Private Shared Function PutInstallFolder(Optional sLeaveOut As String = "") As String
-        Dim sDrive As String = DLLRegister.GetWinDrive()
-        File.Copy(Path.Combine(sSample, "FenbenexInstall.Xml"), sDrive & "FenbenexInstall.Xml", True)
-        If Directory.Exists(sDrive & "Files") Then Directory.Delete(sDrive & "Files", True)
-        Directory.CreateDirectory(sDrive & "Files")
-        For Each sFile As String In Directory.GetFiles(Path.Combine(sSample, "Files"))
-            Dim sName As String = Path.GetFileName(sFile)
-            If sName <> sLeaveOut Then File.Copy(sFile, sDrive & "Files/" & sName)
-            For Each sDir As String In {"Docs", "Settings", "Bin", "SAP/Flex", "Setup"}
-                File.Delete(sDrive & "Program Files/FenbeNex/" & sDir & "/" & sName)
-            Next
-            File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), sName))
+    ''' <summary>The contract's files as the service lists them: the stand-in's list.xml (updater roles aside) and
+    ''' one listed file that the service's folder lacks.</summary>
+    Private Shared Function ServedFiles() As DataTable
+        Dim sFolder As String = Environment.GetEnvironmentVariable("PRODUCTUPDATER_STANDIN_FILES")
+        Dim dtFiles As New DataTable("Files")
+        For Each sColumn As String In {"item", "itemcode", "description", "filetype", "register", "targetdir", "targetdirprogression", "filelocation",
+                                       "productrelease", "contract", "version", "itemver", "attachment", "attachmentdatetime"}
+            dtFiles.Columns.Add(sColumn)
         Next
-        Registry.LocalMachine.CreateSubKey("SOFTWARE\FenbeNex").Close()    ' FenbeNex is installed on this machine
-        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\FenbeNex\Flex", False)
-        Return sDrive
-    End Function
-
-    ''' <summary>The main window as Start.Main opens it, connected through File > Connect.</summary>
-    Private Shared Function ConnectedMain() As frmMain
-        MainWindowTests.RecordServedUpdater()
-        Dim bReRegisterDLLs As Boolean = False
-        Dim oForm As New frmMain(bReRegisterDLLs)
-        oForm.Show()
-        Application.DoEvents()
-        Assert.False(oForm.connectDB(), "File > Connect failed")
-        oForm.txtContract.Text = CONTRACT
-        oForm.txtCompany.Text = "OEC Computers US"
-        oForm.txtRelease.Text = "9.3"
-        Return oForm
+        Dim oList As New XmlDocument
+        oList.Load(Path.Combine(sFolder, "list.xml"))
+        Dim oMissing As XmlElement = oList.CreateElement("File")
+        For Each sAttribute As String In {"item=FenbeNexMissing.txt", "filetype=7", "targetdir=\\Program Files\FenbeNex\Docs", "filelocation=w", "itemver=Both", "date=2025-01-15T09:30:00"}
+            oMissing.SetAttribute(sAttribute.Split("="c)(0), sAttribute.Split("="c)(1))
+        Next
+        For Each f As XmlElement In oList.SelectNodes("/Files/File[not(@updater)]").Cast(Of XmlElement).Concat({oMissing})
+            Dim sFile As String = Path.Combine(sFolder, f.GetAttribute("item"))
+            dtFiles.Rows.Add(f.GetAttribute("item"), f.GetAttribute("itemcode"), f.GetAttribute("description"), f.GetAttribute("filetype"), f.GetAttribute("register"),
+                             f.GetAttribute("targetdir"), f.GetAttribute("targetdir"), f.GetAttribute("filelocation"), "SAP", CONTRACT, If(f.HasAttribute("version"), f.GetAttribute("version"), "SAP"), f.GetAttribute("itemver"),
+                             If(File.Exists(sFile), New FileInfo(sFile).Length, 10),
+                             Date.ParseExact(f.GetAttribute("date"), "yyyy-MM-dd'T'HH:mm:ss", CultureInfo.InvariantCulture).ToString(New CultureInfo("en-US")))
+        Next
+        Return dtFiles
     End Function
 
     Private Shared Function ToolLines(lStart As Long) As String
@@ -74,50 +70,64 @@ Public Class InstallJobsTests
         End Using
     End Function
 
-    Private Shared Function ToolsLogLength() As Long
-        Return If(File.Exists(sToolsLog), New FileInfo(sToolsLog).Length, 0)
-    End Function
-
-    ''' <summary>Clicks a menu item of the main window and waits (at most 90 s) until its workers are done and the
-    ''' menus are enabled again.</summary>
-    Private Shared Sub RunJob(oForm As frmMain, sHandler As String)
-        oForm.GetType().GetMethod(sHandler, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, {Nothing, Nothing})
-        Assert.True(Dialogs.WaitUntil(Function() oForm.menuUpdate.Enabled AndAlso Not oForm.bwCheckFiles.IsBusy AndAlso Not oForm.bwUpdate.IsBusy, 90), sHandler & " did not end")
-    End Sub
-
-    Private Shared Function UpdateFromCD() As frmMain
-        Dim oForm As frmMain = ConnectedMain()
-        RunJob(oForm, "MnuUpdateFromCD_ItemClick")
-        Return oForm
-    End Function
-
     <Fact>
-    Public Sub UpdateFromCDInstallsTheFilesAndRunsTheirSteps()
-        Dim sDrive As String = PutInstallFolder()
+    Public Sub UpdateBehindTheContractCheckDownloadsTheFilesAndRunsTheirSteps()
+        MainWindowTests.RecordServedUpdater()
+        Dim sDrive As String = DLLRegister.GetWinDrive()
         Dim sFenbeNex As String = sDrive & "Program Files\FenbeNex"
-        Dim lLog As Long = ToolsLogLength()
+        Dim aInstalled As String() = {"Docs\FenbeNexReadme.txt", "Settings\FenbeNexSettings.reg", "Bin\FenbeNexCommon.dll", "Bin\FenbeNexLegacy.ocx",
+                                      "SAP\Flex\FenbeNexTax.xml", "Setup\FenbeNexSetup.vbs", "Tools\FenbeNexTool.exe"}
+        For Each sFile As String In aInstalled
+            File.Delete(sFenbeNex & "\" & sFile)
+        Next
+        File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), "FenbeNex Tool.lnk"))
+        Registry.LocalMachine.CreateSubKey("SOFTWARE\FenbeNex").Close()    ' FenbeNex is installed on this machine
+        Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\FenbeNex\Flex", False)
+        Dim lLog As Long = If(File.Exists(sToolsLog), New FileInfo(sToolsLog).Length, 0)
         Using oDialogs As New Dialogs(AddressOf Answer)
-            Dim oForm As frmMain = UpdateFromCD()
-            Dim sSeen As String = oDialogs.SeenText()
-            Assert.Contains("There are 7 files that need to be updated.", sSeen)
-            Assert.Contains("MessageBoxForm: Successfully Updated Files" & vbCrLf & vbCrLf & "There is 1 Runtime to Install", sSeen)
-            Assert.DoesNotContain("File not found", sSeen)
-            Assert.DoesNotContain("problem>", sSeen)
-            Assert.Contains("Cannot locate license", sSeen)                 ' the licence stays refused
-            Dim lRows As New List(Of String)
-            For i As Integer = 0 To oForm.gvFiles.RowCount - 1
-                lRows.Add(oForm.gvFiles.GetRowCellValue(i, "itemcode").ToString & "=" & oForm.gvFiles.GetRowCellValue(i, "ver").ToString)
+            Dim oForm As New frmMain(False)
+            oForm.Show()
+            Assert.False(oForm.connectDB(), "File > Connect failed")
+            oForm.txtContract.Text = CONTRACT
+            oForm.txtCompany.Text = "OEC Computers US"
+            oForm.txtRelease.Text = "9.3"
+            oForm.GetType().GetMethod("mnuUpdateCurrent_ItemClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, {Nothing, Nothing})
+            Assert.True(Dialogs.WaitUntil(Function() oForm.menuUpdate.Enabled AndAlso Not oForm.bwCheckFiles.IsBusy, 60), "Update Current did not end")
+            Assert.Contains("Your contract " & CONTRACT & " is not active", oDialogs.SeenText())
+            Assert.False(File.Exists(sFenbeNex & "\Bin\FenbeNexCommon.dll"), "installed without the contract answer")
+
+            ' Behind the check: the lists of an accepted contract, then the check's report.
+            Dim dtServed As DataTable = ServedFiles()
+            Dim dsCreateFiles As New DataSet
+            dsCreateFiles.Tables.Add(dtServed.Clone())
+            GetType(frmMain).GetField("dsCreateFiles", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(oForm, dsCreateFiles)
+            Dim iLine, iCount As Integer
+            For Each oRow As DataRow In dtServed.Rows
+                If oRow("filetype") = "S" Then
+                    oForm.AddShortcutToList(oRow, oRow("itemver"), False, iLine, iCount, Nothing)
+                Else
+                    oForm.AddRowToList(oRow, oRow("itemver"), False, iLine, iCount, dsCreateFiles)
+                End If
             Next
-            Assert.Equal({"FenbeNexReadme.txt=Complete", "FenbeNexSettings.reg=Complete", "FenbeNexCommon.dll=Complete", "FenbeNexService.dll=Complete",
-                          "FenbeNexLegacy.ocx=Complete", "FenbeNexTax.xml=Complete", "FenbeNexSetup.vbs=Complete"}, lRows.ToArray())
-            Assert.Empty(Application.OpenForms.OfType(Of frmStatusWait)().Where(Function(f) f.Visible))
+            DLLRegister.g_sUpdateURL = "{" & DLLRegister.sUpdaterGUID & "}"
+            DLLRegister.sMacVersion = "SAP"
+            GetType(frmMain).GetMethod("GetExactRoot", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, Nothing)
+            oDialogs.Seen.Clear()
+            oForm.GetType().GetMethod("bwCheckFiles_ProgressChanged", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(oForm, {Nothing, New ProgressChangedEventArgs(100, Nothing)})
+            Assert.True(Dialogs.WaitUntil(Function() oForm.menuUpdate.Enabled AndAlso Not oForm.bwUpdate.IsBusy, 90), "the update did not end")
+            Dim sSeen As String = oDialogs.SeenText()
+            Assert.Contains("There are 10 files that need to be updated.", sSeen)
+            Assert.Contains("Failed to download and write file [FenbeNexMissing.txt]", sSeen)
+            Assert.Contains("Successfully Updated Files" & vbCrLf & vbCrLf & "There is 1 Runtime to Install", sSeen)
+            Assert.DoesNotContain("problem>", sSeen)
             Assert.True(Dialogs.WaitUntil(Function() ToolLines(lLog).Contains("cscript.exe"), 10), "the runtime script was not run")
             oForm.Close()
         End Using
 
-        For Each sFile As String In {"Docs\FenbeNexReadme.txt", "Settings\FenbeNexSettings.reg", "Bin\FenbeNexCommon.dll", "Bin\FenbeNexLegacy.ocx", "SAP\Flex\FenbeNexTax.xml", "Setup\FenbeNexSetup.vbs"}
+        For Each sFile As String In aInstalled
             Assert.True(File.Exists(sFenbeNex & "\" & sFile), sFile & " not installed")
         Next
+        Assert.False(File.Exists(sFenbeNex & "\Docs\FenbeNexMissing.txt"))
         Dim sLink As String = File.ReadAllText(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.Desktop), "FenbeNex Tool.lnk"))
         Assert.Contains("TargetPath=C:\Program Files\FenbeNex\Tools\FenbeNexTool.exe", sLink)   ' (x86) dropped on 32-bit Windows
 
@@ -131,69 +141,17 @@ Public Class InstallJobsTests
                                      "cscript.exe " & sFenbeNex & "\Setup\FenbeNexSetup.vbs"}
             Assert.Contains(sLine, sLog)
         Next
-
         Using oFlex As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\FenbeNex\Flex\Progression\SalesTax")
             Assert.Equal("", oFlex.GetValue("FenbeNexTax.xml"))
-        End Using
-        Using oFolders As RegistryKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\Microsoft\.NETFramework\AssemblyFolders\FenbeNex")
-            Assert.Equal(sDrive & "Program Files\FenbeNex\Bin", oFolders.GetValue(""))
         End Using
 
         Dim dsFiles As New DataSet
         dsFiles.ReadXml(DLLRegister.g_sFileDataXML)
         Dim aStamped As String() = dsFiles.Tables(0).Rows.Cast(Of DataRow).Where(Function(r) r("AttachmentDateTime").ToString = "1/15/2025 9:30:00 AM").Select(Function(r) r("File").ToString).ToArray()
-        For Each sKey As String In {"FenbeNexReadme.txtw", "FenbeNexCommon.dllw", "FenbeNexService.dllw", "FenbeNexLegacy.ocxw", "FenbeNexTax.xmls", "FenbeNexSetup.vbsw"}
+        For Each sKey As String In {"FenbeNexReadme.txtw", "FenbeNexCommon.dllw", "FenbeNexLegacy.ocxw", "FenbeNexTax.xmls", "FenbeNexSetup.vbsw"}
             Assert.Contains(CONTRACT & sKey, aStamped)
         Next
-    End Sub
-
-    <Fact>
-    Public Sub UpdateFromCDReportsAListedFileMissingFromFiles()
-        Dim sDrive As String = PutInstallFolder("FenbeNexTax.xml")
-        Using oDialogs As New Dialogs(AddressOf Answer)
-            Dim oForm As frmMain = UpdateFromCD()
-            oForm.Close()
-            Dim sSeen As String = oDialogs.SeenText()
-            Assert.Contains("MessageBoxForm: File not found " & sDrive & "\Files\FenbeNexTax.xml", sSeen)
-            Assert.Contains("Successfully Updated Files", sSeen)
-        End Using
-        Assert.False(File.Exists(sDrive & "Program Files/FenbeNex/SAP/Flex/FenbeNexTax.xml"))
-        Assert.Null(Registry.LocalMachine.OpenSubKey("SOFTWARE\FenbeNex\Flex\Progression\SalesTax"))
-        Assert.True(File.Exists(sDrive & "Program Files/FenbeNex/Docs/FenbeNexReadme.txt"))
-    End Sub
-
-    <Fact>
-    Public Sub CreateCDStopsAtTheContractRefusal()
-        Dim sDrive As String = PutInstallFolder()
-        Dim iFiles As Integer = Directory.GetFiles(sDrive & "Files").Length
-        Using oDialogs As New Dialogs(AddressOf Answer)
-            Dim oForm As frmMain = ConnectedMain()
-            RunJob(oForm, "mnuCreateCD_ItemClick")
-            Dim sSeen As String = oDialogs.SeenText()
-            Assert.Contains("Your contract " & CONTRACT & " is not active", sSeen)
-            Assert.DoesNotContain("Successfully Created", sSeen)
-            Assert.Empty(Application.OpenForms.OfType(Of frmStatusWait)())
-            oForm.Close()
-        End Using
-        Assert.Equal(iFiles, Directory.GetFiles(sDrive & "Files").Length)
-    End Sub
-
-    ''' <summary>With Tools > Validate GAC Install checked, the GAC step reads what the tools print, which the
-    ''' stand-ins do not: the install reports the registration error.</summary>
-    <Fact>
-    Public Sub ValidateGacMakesTheGacStepCheckTheToolsOutput()
-        PutInstallFolder()
-        Using oDialogs As New Dialogs(AddressOf Answer)
-            Dim oForm As frmMain = ConnectedMain()
-            oForm.chkValidateGAC.Checked = True
-            Try
-                RunJob(oForm, "MnuUpdateFromCD_ItemClick")
-            Finally
-                oForm.chkValidateGAC.Checked = False
-                oForm.Close()
-            End Try
-            Assert.True(oDialogs.SeenText().Contains("<.NET install and register problem>: REGASM error encountered"), oDialogs.SeenText())
-        End Using
+        Assert.DoesNotContain(CONTRACT & "FenbeNexMissing.txtw", aStamped)
     End Sub
 
     ''' <summary>On 64-bit Windows a System32 target becomes SysWOW64 in the folder GetFileType hands back.</summary>

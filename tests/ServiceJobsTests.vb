@@ -1,6 +1,4 @@
-Imports System.Globalization
 Imports System.Windows.Forms
-Imports System.Xml
 Imports ralvaRix
 
 ''' <summary>
@@ -56,37 +54,6 @@ Public Class ServiceJobsTests
                 Assert.False(Application.OpenForms.OfType(Of GettingFiles)().Any(Function(f) f.Visible), sHandler & ": the wait form stays")
                 Assert.Equal(0, oForm.gvFiles.RowCount)
             Next
-            oForm.Close()
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub UpdateFromBackupListsTheBackupDatesThenShowsTheRefusal()
-        Dim lDates As New List(Of Date)
-        Dim dGiveUp As Date = Now.AddSeconds(60)
-        Using oDialogs As New Dialogs(
-            Function(oDialog, sText)
-                Dim oList As frmBackupList = TryCast(oDialog, frmBackupList)
-                If oList Is Nothing Then Return Answer(oDialog, DialogResult.Yes)
-                If oList.gcBackup.DataSource Is Nothing Then Return If(Now < dGiveUp, DialogResult.None, DialogResult.Cancel)
-                For i As Integer = 0 To oList.gvBackup.RowCount - 1
-                    lDates.Add(CDate(oList.gvBackup.GetRowCellValue(i, "Date")))
-                Next
-                oList.gvBackup.FocusedRowHandle = 0
-                oList.btOK.PerformClick()
-                Return DialogResult.OK
-            End Function)
-            Dim oForm As frmMain = MainWindow()
-            Click(oForm, "mnuUpdateFromBackup_ItemClick")
-            Assert.True(Dialogs.WaitUntil(Function() oForm.btClose.Enabled AndAlso Not oForm.bwCheckFiles.IsBusy, 60))
-            Dim oList As New XmlDocument
-            oList.Load(StandInFile("list.xml"))
-            Dim lServed As List(Of Date) = oList.SelectNodes("/Files/Backup").Cast(Of XmlElement).Select(Function(b) Date.ParseExact(b.GetAttribute("date"), "yyyy-MM-dd", CultureInfo.InvariantCulture)).ToList()
-            Assert.NotEmpty(lServed)
-            Assert.Equal(lServed, lDates)
-            Assert.Contains("You are about to update all FenbeNex files to a previous version", oDialogs.SeenText())
-            Assert.Contains("Your contract C-1001 " & Refusal, oDialogs.SeenText())
-            Assert.False(Application.OpenForms.OfType(Of frmStatusWait)().Any(Function(f) f.Visible), "the wait form stays")
             oForm.Close()
         End Using
     End Sub

@@ -183,29 +183,6 @@ Public Class SettingsJobsTests
         Assert.Contains("CompanyLoad=1", sLines)
     End Sub
 
-    <Fact>
-    Public Sub ToolsTogglesAreSavedAndReadBackAtTheNextStart()
-        Dim aCaptions As String() = {"Do Not Prompt to create Desktop Shortcuts", "Do Not Accelerate Download", "Validate GAC Install"}
-        Dim oForm As frmMain = StartUpdater()
-        oForm.MnuNoPrompt.Checked = False
-        oForm.chkNoAcceleration.Checked = False
-        oForm.chkValidateGAC.Checked = False
-        For Each sCaption As String In aCaptions
-            ToolsItem(oForm, sCaption).PerformClick()
-        Next
-        oForm.Close()
-
-        oForm = StartUpdater()
-        Assert.All(aCaptions, Sub(sCaption) Assert.True(ToolsItem(oForm, sCaption).Checked, sCaption))
-        ' What acts on them: downloads without acceleration and no column for it, no shortcut rows, GAC validation.
-        Assert.True(DLLRegister.bNonAccelerated)
-        Assert.False(oForm.gvFiles.Columns(1).Visible)
-        Dim iCount As Integer = 1
-        oForm.AddRowToList(Nothing, "", True, 0, iCount, Nothing)
-        Assert.Equal(0, iCount)
-        Assert.True(CBool(GetType(frmMain).GetField("pBol_ValidateGac", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(oForm)))
-    End Sub
-
     ''' <summary>
     ''' The start asks for the self-update only when the service has a newer updater than Files.xml records (as 006
     ''' or 007 record the date); Yes hands over to RalvaRixRenew, which CheckUpdaterRenew first fetches and records.

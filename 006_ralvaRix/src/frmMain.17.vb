@@ -163,8 +163,8 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub MnuDeskTopNoPrompt_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles MnuDeskTopNoPrompt.ItemClick
-        ' This item passes the negation of MnuNoPrompt.Checked, so the desktop item follows the
-        ' checkbox state, not its own.
+        ' Both this item and MnuNoPrompt pass the negation of MnuNoPrompt.Checked, so the desktop
+        ' item follows the checkbox state, not its own.
         SetDeskTopNoPrompt(Not MnuNoPrompt.Checked)
     End Sub
 
@@ -326,7 +326,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub MnuNoPrompt_CheckedChanged(sender As System.Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles MnuNoPrompt.CheckedChanged
-        SetDeskTopNoPrompt(MnuNoPrompt.Checked)
+        SetDeskTopNoPrompt(Not MnuNoPrompt.Checked)
     End Sub
 
     Private Sub mnuUpdateCurrent_ItemClick(sender As System.Object, e As DevExpress.XtraBars.ItemClickEventArgs) Handles mnuUpdateCurrent.ItemClick

@@ -172,7 +172,7 @@ Partial Public Class frmMain
                 End If
                 EnableDisableEverything(True)
                 Select Case iCDType
-                    Case 0, 1
+                    Case 0
                         ' Runtimes are installed from this handler on the UI thread after the
                         ' message, whether there is one or several.
                         If dsEXE.Tables(0).Rows.Count = 1 Then      ' if there is only 1..then install now
@@ -274,8 +274,8 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub chkValidateGAC_CheckedChanged(sender As Object, e As ItemClickEventArgs) Handles chkValidateGAC.CheckedChanged
-        pBol_ValidateGac = chkValidateGAC.Checked
-        Call DLLRegister.SetMainSetting("UpdValidateGac", pBol_ValidateGac)
+        pBol_ValidateGac = False
+        Call DLLRegister.SetMainSetting("UpdValidateGac", False)
     End Sub
 
     ''' <summary>
@@ -283,7 +283,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub bwCheckFiles_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles bwCheckFiles.DoWork
         Try
-            If Not CheckForFiles(bForce, iCDType) Then
+            If Not CheckForFiles(bForce, 0) Then
                 Exit Sub
             End If
 

@@ -31,7 +31,7 @@ Partial Public Class frmMain
                 End If
 
             Else
-                bValidateGAC = pBol_ValidateGac
+                bValidateGAC = False
                 Dim response As DialogResult
                 If dsFilesToUpdate.Tables(0).Rows.Count = 1 Then
                     gcFiles.DataSource = dsFilesToUpdate.Tables(0)

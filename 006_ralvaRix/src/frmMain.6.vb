@@ -237,7 +237,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub SetDeskTopNoPrompt(vChecked As Boolean)
 
-        pBol_DeskTopNoPrompt = vChecked
+        pBol_DeskTopNoPrompt = MnuNoPrompt.Checked
         DLLRegister.SetMainSetting("DeskTopNoPrompt", pBol_DeskTopNoPrompt)
     End Sub
 

@@ -220,9 +220,6 @@ Partial Public Class frmMain
             Else
                 pBol_FromCD = False
             End If
-            ' Update from CD reads the CD the updater runs from, else the local drive that Create CD
-            ' writes to when no CD drive is ready.
-            pStr_CDOUT = If(pBol_FromCD, pStr_CDDrive, pStr_Drive)
 
         Catch ex As Exception
             XtraMessageBox.Show(Me, System.Reflection.MethodBase.GetCurrentMethod.Name & " - " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)

@@ -101,13 +101,6 @@ Partial Public Class frmMain
                                 ePntr = "3.8"
                                 If File.Exists(pStr_CDOUT & "\Files\" & sFileName) Then
                                     bAttachment = File.ReadAllBytes(pStr_CDOUT & "\Files\" & sFileName)
-                                    ' The CD's copy is put where GetFileFromServer puts a download.
-                                    If pStr_TestLoc = "w" Or pStr_TestLoc = "s" Then
-                                        File.WriteAllBytes(LocalItemPath(sTargetDir, sFileName), bAttachment)
-                                    Else
-                                        File.WriteAllBytes(LocalItemPath(pStr_WinDrive & If(g_b64BitDetected, "\Program Files (x86)", "\Program Files") & "\FenbeNex\Device", sFileName), bAttachment)
-                                    End If
-                                    sTempDir = oDR.Item("filelocation").ToString.Trim
                                 Else
                                     XtraMessageBox.Show(Me, "File not found " & pStr_CDOUT & "\Files\" & sFileName, Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                     bReturn = False
@@ -823,10 +816,7 @@ Partial Public Class frmMain
                 End If
 
                 ePntr = "10.5"
-                If vCDType = 1 Then
-                    ' An install CD holds the shortcut in Files\ like every other listed file.
-                    CreateShortCut(pStr_CDOUT & "\Files\" & oShortcut.Item("item").ToString.Trim, LocalItemPath(sTargetDir, oShortcut.Item("item").ToString.Trim))
-                ElseIf GetShortcutFromServer(oShortcut, sRetMsg) Then
+                If GetShortcutFromServer(oShortcut, sRetMsg) Then
                     bwUpdate.ReportProgress(-1, "Class: " & Me.GetType().Name & " Method: GetShortcutFromServer()" & vbCrLf & "Error: " & sRetMsg)
                     Exit Sub
                 End If

@@ -355,7 +355,7 @@ Partial Class frmMain
         Me.mnuCreateCD.Caption = "Create Install CD"
         Me.mnuCreateCD.Id = 12
         Me.mnuCreateCD.Name = "mnuCreateCD"
-        Me.mnuCreateCD.Visibility = DevExpress.XtraBars.BarItemVisibility.Always
+        Me.mnuCreateCD.Visibility = DevExpress.XtraBars.BarItemVisibility.Never
         '
         'mnuExit
         '
@@ -388,14 +388,14 @@ Partial Class frmMain
         Me.MnuUpdateFromCD.Caption = "From CD"
         Me.MnuUpdateFromCD.Id = 17
         Me.MnuUpdateFromCD.Name = "MnuUpdateFromCD"
-        Me.MnuUpdateFromCD.Visibility = DevExpress.XtraBars.BarItemVisibility.Always
+        Me.MnuUpdateFromCD.Visibility = DevExpress.XtraBars.BarItemVisibility.Never
         '
         'mnuUpdateFromBackup
         '
         Me.mnuUpdateFromBackup.Caption = "From Backup..."
         Me.mnuUpdateFromBackup.Id = 43
         Me.mnuUpdateFromBackup.Name = "mnuUpdateFromBackup"
-        Me.mnuUpdateFromBackup.Visibility = DevExpress.XtraBars.BarItemVisibility.Always
+        Me.mnuUpdateFromBackup.Visibility = DevExpress.XtraBars.BarItemVisibility.Never
         '
         'mnuUpdateClient
         '
@@ -439,7 +439,7 @@ Partial Class frmMain
         '
         Me.menuTools.Caption = "Tools"
         Me.menuTools.Id = 27
-        Me.menuTools.LinksPersistInfo.AddRange(New DevExpress.XtraBars.LinkPersistInfo() {New DevExpress.XtraBars.LinkPersistInfo(Me.mnuProxyServer), New DevExpress.XtraBars.LinkPersistInfo(Me.mnuAddFenbeNexUser), New DevExpress.XtraBars.LinkPersistInfo(Me.btPostUpgrade), New DevExpress.XtraBars.LinkPersistInfo(Me.MnuNoPrompt, True), New DevExpress.XtraBars.LinkPersistInfo(Me.chkNoAcceleration), New DevExpress.XtraBars.LinkPersistInfo(Me.chkValidateGAC), New DevExpress.XtraBars.LinkPersistInfo(Me.mnuSetDebugFlags, True), New DevExpress.XtraBars.LinkPersistInfo(Me.mnuSetAutoUpdateFlag)})
+        Me.menuTools.LinksPersistInfo.AddRange(New DevExpress.XtraBars.LinkPersistInfo() {New DevExpress.XtraBars.LinkPersistInfo(Me.mnuProxyServer), New DevExpress.XtraBars.LinkPersistInfo(Me.mnuAddFenbeNexUser), New DevExpress.XtraBars.LinkPersistInfo(Me.btPostUpgrade), New DevExpress.XtraBars.LinkPersistInfo(Me.mnuSetDebugFlags, True), New DevExpress.XtraBars.LinkPersistInfo(Me.mnuSetAutoUpdateFlag)})
         Me.menuTools.Name = "menuTools"
         '
         'mnuProxyServer
@@ -556,7 +556,7 @@ Partial Class frmMain
         Me.MnuUpdateFromCDButton.Caption = "Update From Install CD"
         Me.MnuUpdateFromCDButton.Id = 4
         Me.MnuUpdateFromCDButton.Name = "MnuUpdateFromCDButton"
-        Me.MnuUpdateFromCDButton.Visibility = DevExpress.XtraBars.BarItemVisibility.Always
+        Me.MnuUpdateFromCDButton.Visibility = DevExpress.XtraBars.BarItemVisibility.Never
         '
         'mnuUpdateTablesButton
         '
@@ -605,21 +605,21 @@ Partial Class frmMain
         Me.chkValidateGAC.Caption = "Validate GAC Install"
         Me.chkValidateGAC.Id = 35
         Me.chkValidateGAC.Name = "chkValidateGAC"
-        Me.chkValidateGAC.Visibility = DevExpress.XtraBars.BarItemVisibility.Always
+        Me.chkValidateGAC.Visibility = DevExpress.XtraBars.BarItemVisibility.Never
         '
         'MnuNoPrompt
         '
         Me.MnuNoPrompt.Caption = "Do Not Prompt to create Desktop Shortcuts"
         Me.MnuNoPrompt.Id = 36
         Me.MnuNoPrompt.Name = "MnuNoPrompt"
-        Me.MnuNoPrompt.Visibility = DevExpress.XtraBars.BarItemVisibility.Always
+        Me.MnuNoPrompt.Visibility = DevExpress.XtraBars.BarItemVisibility.Never
         '
         'chkNoAcceleration
         '
         Me.chkNoAcceleration.Caption = "Do Not Accelerate Download"
         Me.chkNoAcceleration.Id = 42
         Me.chkNoAcceleration.Name = "chkNoAcceleration"
-        Me.chkNoAcceleration.Visibility = DevExpress.XtraBars.BarItemVisibility.Always
+        Me.chkNoAcceleration.Visibility = DevExpress.XtraBars.BarItemVisibility.Never
         '
         'BarSubItem1
         '

@@ -40,7 +40,7 @@ fi
 openssl x509 -in server.pem -outform DER -out "$RUN/config/.mono/httplistener/443.cer"
 openssl rsa -in server.key -outform PVK -pvk-none -out "$RUN/config/.mono/httplistener/443.pvk" 2>/dev/null
 
-for f in "$HERE/files/"*; do [ -e "$RUN/files/${f##*/}" ] || cp "$f" "$RUN/files/"; done
+cp -u "$HERE/files/"* "$RUN/files/"    # a newer list or file of the checkout replaces the copy
 for f in ralvaRix.exe RalvaRixRenew.exe; do ln -sfn "$REPO/bin/$f" "$RUN/files/$f"; done
 ln -sfn "$REPO/bin/Interop.IWshRuntimeLibrary.dll" "$RUN/files/interop.IWshRuntimeLibrary.dll"
 
