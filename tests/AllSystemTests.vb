@@ -208,6 +208,17 @@ Public Class AllSystemTests
     End Sub
 
     <Fact>
+    Public Sub MacolaConnectionDoesNotTakeTheOpenOfAnUndeterminedSystem()
+        ' OpenFenbenexConnection runs its SQL Server open only for SystemType.Unknown; a connection
+        ' already set up as Macola opens nothing there.
+        Dim oConn As New ConnectionInfo, sErr As String = ""
+        oConn.Parameters("localhost", "DATA_01")
+        Assert.Equal(SystemType.Macola, oConn.SystemType)
+        Assert.Equal(0, oConn.OpenFenbenexConnection(False, sErr))
+        Assert.Equal("", sErr)
+    End Sub
+
+    <Fact>
     Public Sub ZplLabelPrintsToPdfAndRepositoryPrintNeedsAJobOrShipment()
         Dim sDir As String = Path.Combine(Path.GetTempPath(), "AllSystemTests"), sErr As String = ""
         Directory.CreateDirectory(sDir)

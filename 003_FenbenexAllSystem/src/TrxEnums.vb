@@ -20,17 +20,19 @@ Public Class TrxEnums
         Macola
         SAP
         HANA
-        ' Other names the callers use for the SQL Server (Macola) system.
+        ' Names the callers test that no caller shows to be one of the systems above.
+        Unknown
+        SqlCompact
+        DataBase
+        PES
+        SQLSERVER
+        ECI
+        ' The processor's SQL Server branch, which the Macola queries of cDocuments and TrxCommon
+        ' go through.
         SQL = Macola
-        SQLSERVER = Macola
-        DataBase = Macola
-        CompanyData = Macola
-        AllSystem = Macola
         Normal = Macola
-        ECI = Macola
-        PES = Macola
-        Unknown = Macola
-        SqlCompact = Macola
+        AllSystem = Macola
+        CompanyData = Macola
     End Enum
 
     Enum Action
@@ -769,7 +771,7 @@ Public Class TrxEnums
         CompanyData = 0
         Maclock
         Fenbenex
-        Trx = Fenbenex
+        Trx
     End Enum
 
     Enum CycleCountPKGPostAction
