@@ -215,11 +215,8 @@ Public Class HanaJobsTests
         End Using
     End Sub
 
-    ''' <summary>003's HANA Fenbenex database needs a company in wsCompany (Update Tables' scripts make it).</summary>
+    ''' <summary>003's HANA Fenbenex database needs a company in wsCompany (the stand-in's seed makes it empty; the first Update Tables fills it).</summary>
     Private Shared Sub RegisterACompany()
-        If CInt(Hana("SELECT COUNT(*) FROM SYS.OBJECTS WHERE SCHEMA_NAME = 'FENBENEX' AND OBJECT_NAME = 'WSCOMPANY'")) = 0 Then
-            Hana("CREATE COLUMN TABLE ""FENBENEX"".""WSCOMPANY"" (""COMPANYDB"" NVARCHAR(30), ""COMPANYNAME"" NVARCHAR(100), ""SYSTEMTYPE"" NVARCHAR(20), ""TENANTNAME"" NVARCHAR(50), ""TENANTPORT"" NVARCHAR(10), ""LOGINSSO"" TINYINT, ""DISABLEDBLOGIN"" TINYINT)")
-        End If
         If CInt(Hana("SELECT COUNT(*) FROM FENBENEX.WSCOMPANY")) = 0 Then
             Hana("INSERT INTO FENBENEX.WSCOMPANY (COMPANYDB, COMPANYNAME, SYSTEMTYPE, LOGINSSO, DISABLEDBLOGIN) VALUES ('SBODEMOUS', 'OEC Computers US', 'HANA', 0, 0)")
         End If

@@ -37,6 +37,20 @@ INSERT INTO sbodemous.oadm SELECT 'OEC Computers US', '1 Main Street, Chicago', 
 INSERT INTO sbodemoca.oadm SELECT 'OEC Computers Canada', '1 King Street, Toronto', 'CA', 'CAD'
   WHERE NOT EXISTS (SELECT 1 FROM sbodemoca.oadm);
 
+-- The Fenbenex database's company and user tables, which the product's own install makes: empty, with
+-- the columns that 003's ConnectionInfo reads on HANA (SetSAPHANAServerParameters, the SSO user) and
+-- that 006's first Update Tables fills (frmChooseCompany.WriteInitialCompanyRecords).
+CREATE TABLE IF NOT EXISTS fenbenex.wscompany (companydb varchar(30), companyname varchar(100),
+  systemtype varchar(20), tenantname varchar(50), tenantport varchar(10), loginsso smallint,
+  disabledblogin smallint);
+CREATE TABLE IF NOT EXISTS fenbenex.wsusers (userid varchar(36), username varchar(50),
+  domainusername varchar(100), password varchar(256), fullname varchar(100), admin smallint,
+  securitylvl smallint, useadforpassword smallint, isamuser smallint, isaeuser smallint,
+  isawuser smallint, blockaccess smallint, createdby varchar(50), createddate timestamp,
+  lastmodifiedby varchar(50), lastmodifieddate timestamp, isdeleted smallint);
+ALTER TABLE fenbenex.wscompany OWNER TO system;
+ALTER TABLE fenbenex.wsusers OWNER TO system;
+
 -- SYS: HANA's catalog views and DUMMY, over the PostgreSQL catalog. Unqualified names (DUMMY,
 -- TABLE_COLUMNS) find them because "sys" is last in every search_path.
 CREATE SCHEMA IF NOT EXISTS sys AUTHORIZATION system;
@@ -113,6 +127,10 @@ CREATE OR REPLACE VIEW sys.columns AS
   SELECT schema_name, view_name, column_name, position, data_type_name FROM sys.view_columns;
 CREATE OR REPLACE VIEW sys.users AS
   SELECT sys.hana_name(rolname) AS user_name, oid::bigint AS user_id FROM pg_roles WHERE rolcanlogin AND rolname <> 'postgres';
+-- M_DATABASE: the server's version (here PostgreSQL's), as HANA gives it, e.g. 2.00.059.00.1636014262.
+CREATE OR REPLACE VIEW sys.m_database AS
+  SELECT upper(current_database())::varchar(256) AS database_name, pg_postmaster_start_time()::timestamp AS start_time,
+         split_part(current_setting('server_version'), ' ', 1)::varchar(32) AS version;
 GRANT USAGE ON SCHEMA sys TO PUBLIC;
 GRANT SELECT ON ALL TABLES IN SCHEMA sys TO PUBLIC;
 
