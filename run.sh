@@ -1,7 +1,8 @@
 #!/usr/bin/env bash
-# Starts one of the two programs from bin/ under Mono, with the stand-ins of stubs/ started:
-#   bash run.sh ralvaRix        (the Product Updater)
-#   bash run.sh RalvaRixRenew   (its renewal)
+# Starts one of the programs from bin/ under Mono, with the stand-ins of stubs/ started:
+#   bash run.sh ralvaRix            (the Product Updater)
+#   bash run.sh RalvaRixRenew       (its renewal)
+#   bash run.sh AllSystemExample    (the example for 003; host and port may follow)
 # Run as root after the build. Without a DISPLAY it opens a virtual one, :99 (Xvfb with the openbox window
 # manager, which Mono needs to raise a form's Activated event); look at it with `DISPLAY=:99 import -window root x.png`.
 set -euo pipefail
