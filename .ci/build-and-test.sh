@@ -4,10 +4,16 @@
 set -euo pipefail
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
-if [ -f stubs/start-standins.sh ]; then bash stubs/start-standins.sh; fi
-if [ -f stubs/standins.env ]; then set -a; . stubs/standins.env; set +a; fi
 dotnet build BackEnd.slnx -nologo -v:q
 runner=$(ls ~/.nuget/packages/xunit.runner.console/*/tools/net48/xunit.console.exe | tail -1)
+# The tests (and the stand-ins' registry keys) get a config, desktop and registry of their own, so that the
+# user's settings, desktop and Mono registry stay as they were.
+own=$(mktemp -d /tmp/backend-tests.XXXXXX)
+trap 'rm -rf "$own"' EXIT
+export HOME="$own" XDG_CONFIG_HOME="$own/config" XDG_DATA_HOME="$own/data" XDG_DESKTOP_DIR="$own/Desktop" MONO_REGISTRY_PATH="$own/registry"
+mkdir -p "$XDG_DESKTOP_DIR"
+if [ -f stubs/start-standins.sh ]; then bash stubs/start-standins.sh; fi
+if [ -f stubs/standins.env ]; then set -a; . stubs/standins.env; set +a; fi
 rc=0
 # The forms need a window manager that tells Mono which window is active (Activated events): openbox.
 xvfb-run -a -s "-screen 0 1280x1024x24" bash -c 'openbox >/dev/null 2>&1 & sleep 1; mono "$0" bin/BackEnd.Tests.dll -parallel none -noshadow -xml bin/test-results.xml' "$runner" || rc=$?

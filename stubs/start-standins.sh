@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
-# Starts the stand-ins for the outside hosts the programs call (see /work/shared/PLAN.md), all on
-# this machine. Run as root; installs nothing (.ci/run installs the packages); safe to run again.
+# Starts the stand-ins for the outside hosts the programs call, all on this machine. Run as root;
+# installs nothing (.ci/run installs the packages); safe to run again.
 # Each stand-in has its own section below: a start_<name> function that starts it and adds what
 # the programs need to stubs/standins.env, which the start commands source.
 set -euo pipefail

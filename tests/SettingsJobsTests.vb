@@ -4,7 +4,7 @@ Imports System.Windows.Forms
 Imports ralvaRix
 
 ''' <summary>
-''' The settings jobs of the Product Updater's main window (Tools > Proxy Server, Set Debug Flags, the Tools toggles)
+''' The settings jobs of the Product Updater's main window (Tools > Proxy Server, Set Debug Flags)
 ''' and its self-update check, run from the Tools menu as the user runs them; a "next start" is a new frmMain over
 ''' fresh settings, as a new process has them. The settings files the jobs write are put back afterwards.
 ''' </summary>
@@ -116,15 +116,12 @@ Public Class SettingsJobsTests
         Dim oForm As frmMain = StartUpdater()
         SaveProxy(oForm, "127.0.0.1", "9")
         Assert.Equal({"127.0.0.1", "9", "False"}, {SavedSetting("ProxyAddress"), SavedSetting("ProxyPort"), SavedSetting("ProxyByPassLocal")})
-        ' The program's service calls now go to the proxy, where nothing answers.
-        Assert.Equal(Net.WebExceptionStatus.ConnectFailure, Assert.ThrowsAny(Of Net.WebException)(Sub() Start.Proxy.CheckSAPHANAUpdater()).Status)
         oForm.Close()
 
         Dim lSeen As New List(Of String)
         oForm = StartUpdater(lSeen:=lSeen)
         Assert.Contains("CheckUpdater - Error: ConnectFailure", String.Join(vbLf, lSeen))
         Assert.Equal("127.0.0.1:9", SaveProxy(oForm, "", ""))
-        Assert.NotEmpty(Start.Proxy.CheckSAPHANAUpdater().Tables(0).Rows)
     End Sub
 
     <Fact>

@@ -218,7 +218,7 @@ Public Class TablesJobsTests
     End Sub
 
     ''' <summary>
-    ''' Job 21: an image project (file type 21) imported as UpdateFiles hands it to frmUpdateTables, into the tables
+    ''' An image project (file type 21) imported as UpdateFiles hands it to frmUpdateTables, into the tables
     ''' that the update creates; then read and deleted through 005.
     ''' </summary>
     <Fact>
