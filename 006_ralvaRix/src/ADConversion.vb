@@ -57,7 +57,7 @@ Public Class ADConversion
                              " 'EXTERNAL'," &
                              "'OBJ_TRX') "
 
-            sReturnVal = SQLControl.GetOneValuewDB(sSql, c_sDatabase)
+            sReturnVal = GetOneValuewDB(sSql, c_sDatabase)
             If Not String.IsNullOrWhiteSpace(sReturnVal) Then
                 iRtnTotalObjCount = Convert.ToInt32(sReturnVal)
             End If
@@ -87,7 +87,7 @@ Public Class ADConversion
             sSql = "select ProcessID, ProjectID, Name, Description, SubType, Visible, XML " &
                    "from wsProcess where Type in (" & "'EXTERNAL', 'OBJ_TRX')"
 
-            ds = SQLControl.GetDataSetwDB(sSql, c_sDatabase)
+            ds = GetDataSetwDB(sSql, c_sDatabase)
             ' A missing dataset, a missing table or zero rows all count as nothing to convert, not
             ' as an error.
             If ds Is Nothing OrElse ds.Tables.Count = 0 OrElse ds.Tables(0).Rows.Count <= 0 Then
@@ -175,6 +175,7 @@ Public Class ADConversion
 
                 ds.Tables("Header").Rows(0)("ObjectFullName") = sNameVal
                 ds.Tables("Header").Rows(0)("AttachmentPath") = sAttachmentPathVal
+                iRtnCode = SaveProcessRecord(oConversionResult.ProcessId, ds, sRtnErrMsg)
 
             End If
 
@@ -319,7 +320,7 @@ Public Class ADConversion
                     cmd.Parameters.Add("@ProcessId", SqlDbType.NVarChar, 36).Value = sProcessId
                 End If
 
-                SQLControl.ExecuteSQLwDB(cmd.ToString, c_sDatabase, "Fenbenex Product Updater")
+                ExecuteSQLwDB(cmd, c_sDatabase, "Fenbenex Product Updater")
             End Using
 
         Catch ex As Exception
@@ -329,6 +330,21 @@ Public Class ADConversion
 
         Return iRtnCode
 
+    End Function
+
+    ''' <summary>
+    ''' The database calls of this class, on SQL Server. ADConversionHANA makes them on HANA.
+    ''' </summary>
+    Protected Overridable Function GetOneValuewDB(ByVal sSQL As String, ByVal sCatalog As String) As String
+        Return SQLControl.GetOneValuewDB(sSQL, sCatalog)
+    End Function
+
+    Protected Overridable Function GetDataSetwDB(ByVal sSQL As String, ByVal sCatalog As String) As DataSet
+        Return SQLControl.GetDataSetwDB(sSQL, sCatalog)
+    End Function
+
+    Protected Overridable Function ExecuteSQLwDB(ByVal CMD As SqlCommand, ByVal sCatalog As String, ByVal vFileName As String) As String
+        Return SQLControl.ExecuteSQLwDB(CMD, sCatalog, vFileName)
     End Function
 
     ''' <summary>

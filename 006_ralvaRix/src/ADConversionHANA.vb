@@ -1,6 +1,6 @@
 ''' <summary>
 ''' ADConversion under the name the version 5 project conversion (frmMain.10) uses for SAP HANA
-''' companies.
+''' companies: its reads and writes go to the company's HANA schema.
 ''' </summary>
 Public Class ADConversionHANA
     Inherits ADConversion
@@ -8,4 +8,16 @@ Public Class ADConversionHANA
     Public Sub New(ByVal sDatabase As String, ByVal eERPSystemType As ERPSystemType)
         MyBase.New(sDatabase, eERPSystemType)
     End Sub
+
+    Protected Overrides Function GetOneValuewDB(ByVal sSQL As String, ByVal sCatalog As String) As String
+        Return SQLControl.GetOneValuewDBODBC(sSQL, sCatalog)
+    End Function
+
+    Protected Overrides Function GetDataSetwDB(ByVal sSQL As String, ByVal sCatalog As String) As DataSet
+        Return SQLControl.GetDataSetwDBODBC(sSQL, sCatalog)
+    End Function
+
+    Protected Overrides Function ExecuteSQLwDB(ByVal CMD As SqlClient.SqlCommand, ByVal sCatalog As String, ByVal vFileName As String) As String
+        Return SQLControl.ExecuteSQLwDBODBC(CMD, sCatalog, vFileName)
+    End Function
 End Class

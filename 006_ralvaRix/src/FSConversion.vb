@@ -18,7 +18,7 @@ Public Class FSConversion
     Event FormProcessedEvent(ByVal oConversionResult As ConversionResult, ByVal sender As Object)
 
 
-    Private c_sDatabase As String = "", c_eERPSystemType As ERPSystemType
+    Protected c_sDatabase As String = "", c_eERPSystemType As ERPSystemType
     ''' <summary>
     ''' Off by default. When on, a failed backup stops that form from being converted.
     ''' </summary>
@@ -37,7 +37,7 @@ Public Class FSConversion
         Dim iRtnCode As Integer = 0, sFormCount = ""
         iTotalFormCount = 0
         Try
-            sFormCount = SQLControl.GetOneValuewDB("select count(*) as TotalForms from wsProcess where Type = 'UserForm' ", c_sDatabase)
+            sFormCount = GetOneValuewDB("select count(*) as TotalForms from wsProcess where Type = 'UserForm' ", c_sDatabase)
 
             ' A blank result leaves the count at 0.
             If Not String.IsNullOrWhiteSpace(sFormCount) Then
@@ -59,7 +59,7 @@ Public Class FSConversion
 
         Try
             Dim oFormDataRows As DataSet = Nothing
-            oFormDataRows = SQLControl.GetDataSetwDB("select ProcessID, ProjectID, Name, Description, SubType, Visible, XML from wsProcess where Type = 'UserForm'", c_sDatabase)
+            oFormDataRows = GetDataSetwDB("select ProcessID, ProjectID, Name, Description, SubType, Visible, XML from wsProcess where Type = 'UserForm'", c_sDatabase)
 
             ' With no UserForm rows, returns 0 with an empty list and raises no events.
             If oFormDataRows Is Nothing OrElse oFormDataRows.Tables.Count = 0 OrElse oFormDataRows.Tables(0).Rows.Count <= 0 Then Return 0
@@ -177,7 +177,7 @@ Public Class FSConversion
         Return iRtnCode
     End Function
     Private Function BackupForm(ByVal oWsProcessRow As DataRow, ByVal dsFormDefinition As DataSet, ByRef sRtnErrMsg As String) As Integer
-        Dim iRtnCode As Integer = 0, oFSExportForm As New FSExportForm(c_sDatabase, c_eERPSystemType), oFSFormImportObject As New WsProcessForm
+        Dim iRtnCode As Integer = 0, oFSFormImportObject As New WsProcessForm
         Try
             ' ConvertForm only passes SubType 4 or 5, so the final branch is not reached from
             ' there.
@@ -207,7 +207,7 @@ Public Class FSConversion
                 Dim sCategoryId As String = ""
                 ' Single quotes in the id are doubled because the id is concatenated into an SQL
                 ' string literal.
-                sCategoryId = SQLControl.GetOneValuewDB("Select name from wscategory where categoryid = '" & oFSFormImportObject.CategoryId.Replace("'", "''") & "'", c_sDatabase)
+                sCategoryId = GetOneValuewDB("Select name from wscategory where categoryid = '" & oFSFormImportObject.CategoryId.Replace("'", "''") & "'", c_sDatabase)
                 oFSFormImportObject.CategoryName = sCategoryId.ToString().Trim
             End If
 
@@ -225,7 +225,7 @@ Public Class FSConversion
                 sBackupFolder = BackupFormPath
             End If
             Dim sBackupFilePath = Path.Combine(sBackupFolder, sBackupFileName)
-            iRtnCode = oFSExportForm.ExportForm(sBackupFilePath, oFSFormImportObject, sRtnErrMsg)
+            iRtnCode = ExportForm(sBackupFilePath, oFSFormImportObject, sRtnErrMsg)
             If iRtnCode <> 0 Then Return iRtnCode
         Catch ex As Exception
             sRtnErrMsg = ex.Message
@@ -257,13 +257,29 @@ Public Class FSConversion
                 Else
                     oSqlCommand.Parameters.Add("@ProcessId", SqlDbType.NVarChar, 36).Value = sProcessId
                 End If
-                SQLControl.ExecuteSQLwDB(oSqlCommand, c_sDatabase, "Fenbenex Product Updater")
+                ExecuteSQLwDB(oSqlCommand, c_sDatabase, "Fenbenex Product Updater")
             End Using
         Catch ex As Exception
             sRtnErrMsg = ex.Message
             iRtnCode = -1
         End Try
         Return iRtnCode
+    End Function
+    ''' <summary>
+    ''' The database calls and the backup export of this class, on SQL Server. FSConversionHANA makes them on
+    ''' HANA.
+    ''' </summary>
+    Protected Overridable Function GetOneValuewDB(ByVal sSQL As String, ByVal sCatalog As String) As String
+        Return SQLControl.GetOneValuewDB(sSQL, sCatalog)
+    End Function
+    Protected Overridable Function GetDataSetwDB(ByVal sSQL As String, ByVal sCatalog As String) As DataSet
+        Return SQLControl.GetDataSetwDB(sSQL, sCatalog)
+    End Function
+    Protected Overridable Function ExecuteSQLwDB(ByVal CMD As SqlCommand, ByVal sCatalog As String, ByVal vFileName As String) As String
+        Return SQLControl.ExecuteSQLwDB(CMD, sCatalog, vFileName)
+    End Function
+    Protected Overridable Function ExportForm(ByVal sFilename As String, ByVal oWsProcessForm As WsProcessForm, ByRef sRtnErrMsg As String) As Integer
+        Return New FSExportForm(c_sDatabase, c_eERPSystemType).ExportForm(sFilename, oWsProcessForm, sRtnErrMsg)
     End Function
     Private Function ConvertAPIVersion4ToVersion5(ByVal oDataRow As DataRow) As Boolean
         Dim blnIsUpdated As Boolean = False

@@ -346,7 +346,8 @@ Module SQLControl
     End Function
     Public Function ExecuteSQLwDBODBC(ByVal sSQL As String, _
                                   ByVal sCatalog As String, _
-                                  Optional ByVal vFileName As String = "Fenbenex Product Updater") As String
+                                  Optional ByVal vFileName As String = "Fenbenex Product Updater",
+                                  Optional ByVal aParams() As OdbcParameter = Nothing) As String
         Dim odbcconn As OdbcConnection
         Dim sReturn As String = ""
         Dim sPID As String = ""
@@ -366,6 +367,8 @@ Module SQLControl
 
             odbccmd.CommandTimeout = 600
             odbccmd.CommandText = sSQL
+            ' aParams are bound in order to the "?" markers of sSQL.
+            If aParams IsNot Nothing Then odbccmd.Parameters.AddRange(aParams)
             odbccmd.ExecuteNonQuery()
 
         Catch se As SqlException
@@ -385,6 +388,24 @@ Module SQLControl
             End If
             ExecuteSQLwDBODBC = sReturn
         End Try
+    End Function
+
+    ''' <summary>
+    ''' The HANA counterpart of ExecuteSQLwDB(SqlCommand): the command's text runs with each of its @name
+    ''' parameters as a "?" marker, bound in the order the names appear in the text. Other @ words (such as
+    ''' "@TABLE" user table names) stay as they are.
+    ''' </summary>
+    Public Function ExecuteSQLwDBODBC(ByVal CMD As SqlCommand, _
+                                  ByVal sCatalog As String, _
+                                  Optional ByVal vFileName As String = "Fenbenex Product Updater") As String
+        Dim lParams As New List(Of OdbcParameter)
+        Dim sSQL As String = Text.RegularExpressions.Regex.Replace(CMD.CommandText, "@\w+",
+            Function(oMatch)
+                If Not CMD.Parameters.Contains(oMatch.Value) Then Return oMatch.Value
+                lParams.Add(New OdbcParameter(oMatch.Value, CMD.Parameters(oMatch.Value).Value))
+                Return "?"
+            End Function)
+        Return ExecuteSQLwDBODBC(sSQL, sCatalog, vFileName, lParams.ToArray())
     End Function
 
     Public Function GetOneValuewDB(ByVal sSQL As String, ByVal sCatalog As String) As String

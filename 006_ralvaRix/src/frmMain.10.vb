@@ -31,7 +31,7 @@ Partial Public Class frmMain
                 If Not String.IsNullOrEmpty(aCompany(i)) Then
                     ' Only companies whose OBJECTCONVERTEDTO5 setting reads 0 are converted, so a
                     ' company that already has the flag is skipped on later runs.
-                    If CInt(SQLControl.GetOneValuewDB("select ""INTVALUE"" from wssettings_sql where SettingGroup = 'SYSTEM' and SettingName = 'OBJECTCONVERTEDTO5'", aCompany(i))) = 0 Then
+                    If CInt(SQLControl.GetOneValuewDBODBC("select ""INTVALUE"" from wssettings_sql where SettingGroup = 'SYSTEM' and SettingName = 'OBJECTCONVERTEDTO5'", aCompany(i))) = 0 Then
                         bCanConvert = True
                         Dim adConvert As ADConversionHANA = New ADConversionHANA(aCompany(i), ADConversionHANA.ERPSystemType.SAPHANA)
                         ' The shared results list is emptied before each converter so earlier
