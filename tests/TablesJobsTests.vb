@@ -218,6 +218,50 @@ Public Class TablesJobsTests
     End Sub
 
     ''' <summary>
+    ''' The version 5 project conversion that the update runs for each HANA company (after its contract check): a
+    ''' designer object and a form of version 4 in wsProcess are converted once, and the company marked converted.
+    ''' </summary>
+    <Fact>
+    Public Sub ProjectsAreConvertedToVersion5OnceOnHana()
+        Dim dsDesigner As New DataSet
+        dsDesigner.Tables.Add("Header").Columns.Add("ObjectFullName")
+        dsDesigner.Tables("Header").Columns.Add("AttachmentPath")
+        dsDesigner.Tables("Header").Rows.Add("FenbeNex.SAPDocument, Version=1.0.0.0, Culture=neutral, PublicKeyToken=null", "C:\Forms\FenbeNex.SAPDocument.dll")
+        Dim oDesigner As New StringWriter
+        dsDesigner.WriteXml(oDesigner, XmlWriteMode.WriteSchema)
+        Dim sForm As String = "<NewDataSet><Actions><ActionID>A1</ActionID><ActionType>Agility Obj Trx</ActionType>" &
+            "<AgilityTrxObject>FenbeNex.SAPInventory, Version=1.0.0.0, Culture=neutral, PublicKeyToken=null</AgilityTrxObject></Actions></NewDataSet>"
+        HanaIfThere("DROP TABLE IF EXISTS ""SBODEMOUS"".""WSPROCESS""", "DROP TABLE IF EXISTS ""SBODEMOUS"".""WSSETTINGS_SQL""")
+        HanaJobsTests.Hana("CREATE COLUMN TABLE ""SBODEMOUS"".""WSPROCESS"" (""PROCESSID"" NVARCHAR(36), ""PROJECTID"" NVARCHAR(36), ""TYPE"" NVARCHAR(20), ""NAME"" NVARCHAR(100), ""DESCRIPTION"" NVARCHAR(254), ""SUBTYPE"" SMALLINT, ""VISIBLE"" SMALLINT, ""XML"" NCLOB)")
+        HanaJobsTests.Hana("CREATE COLUMN TABLE ""SBODEMOUS"".""WSSETTINGS_SQL"" (""SETTINGGROUP"" NVARCHAR(50), ""SETTINGNAME"" NVARCHAR(50), ""VALUETYPE"" SMALLINT, ""STRINGVALUE"" NVARCHAR(254), ""INTVALUE"" INTEGER, ""DECIMALVALUE"" DECIMAL(19,6), ""DATEVALUE"" TIMESTAMP, ""LONGVALUE"" NCLOB, ""DBLVALUE"" DOUBLE)")
+        Dim sXml As String = "SELECT ""XML"" FROM ""SBODEMOUS"".""WSPROCESS"" WHERE ""PROCESSID"" = ?"
+        Dim sReset As String = "UPDATE ""SBODEMOUS"".""WSPROCESS"" SET ""XML"" = ? WHERE ""PROCESSID"" = ?"
+        Try
+            HanaJobsTests.Hana("INSERT INTO ""SBODEMOUS"".""WSPROCESS"" VALUES ('D1', 'P1', 'EXTERNAL', 'Designer object', '', NULL, 1, ?)", oDesigner.ToString)
+            HanaJobsTests.Hana("INSERT INTO ""SBODEMOUS"".""WSPROCESS"" VALUES ('F1', 'P1', 'UserForm', 'Form', '', 4, 1, ?)", sForm)
+            Dim oUser As New User("SBODEMOUS")
+            Using oDialogs As New Dialogs(AddressOf oUser.Answer)
+                Dim oForm As frmMain = ConnectedMain(oDialogs)
+                oForm.bwUpdate.WorkerReportsProgress = True
+                Dim oConvert As MethodInfo = GetType(frmMain).GetMethod("ConvertProjectsToVer5", BindingFlags.NonPublic Or BindingFlags.Instance)
+                Assert.Equal(0, oConvert.Invoke(oForm, {New String() {"SBODEMOUS"}, ""}))
+                Assert.Contains("<ObjectFullName>FenbeNex.SAPDocument.v5.0, Version=5.0.0.0, Culture=neutral, PublicKeyToken=null</ObjectFullName>", HanaJobsTests.Hana(sXml, "D1").ToString)
+                Assert.Contains("<AgilityTrxObject>FenbeNex.SAPInventory.v5.0, Version=5.0.0.0, Culture=neutral, PublicKeyToken=null</AgilityTrxObject>", HanaJobsTests.Hana(sXml, "F1").ToString)
+                ' Run again on version 4 rows: the company is marked converted, so they stay as they are.
+                HanaJobsTests.Hana(sReset, oDesigner.ToString, "D1")
+                HanaJobsTests.Hana(sReset, sForm, "F1")
+                Assert.Equal(0, oConvert.Invoke(oForm, {New String() {"SBODEMOUS"}, ""}))
+                oForm.Close()
+                Assert.Equal(oDesigner.ToString, HanaJobsTests.Hana(sXml, "D1"))
+                Assert.Equal(sForm, HanaJobsTests.Hana(sXml, "F1"))
+                Assert.Equal(1, Count("SELECT COUNT(*) FROM ""SBODEMOUS"".""WSSETTINGS_SQL"" WHERE ""SETTINGGROUP"" = 'SYSTEM' AND ""SETTINGNAME"" = 'OBJECTCONVERTEDTO5' AND ""INTVALUE"" = 1"))
+            End Using
+        Finally
+            HanaIfThere("DROP TABLE IF EXISTS ""SBODEMOUS"".""WSPROCESS""", "DROP TABLE IF EXISTS ""SBODEMOUS"".""WSSETTINGS_SQL""")
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' Job 21: an image project (file type 21) imported as UpdateFiles hands it to frmUpdateTables, into the tables
     ''' that the update creates; then read and deleted through 005.
     ''' </summary>
