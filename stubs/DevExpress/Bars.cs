@@ -219,8 +219,15 @@ namespace DevExpress.XtraBars
             foreach (var link in links)
             {
                 if (link.Item == null) continue;
-                if (link.BeginGroup && target.Count > 0) target.Add(new ToolStripSeparator());
-                target.Add(link.Item.NewView(inStatusBar));
+                var view = link.Item.NewView(inStatusBar);
+                if (link.BeginGroup && target.Count > 0)
+                {
+                    // A group's separator shows while its first item does.
+                    var separator = new ToolStripSeparator { Available = view.Available };
+                    view.AvailableChanged += (s, e) => separator.Available = view.Available;
+                    target.Add(separator);
+                }
+                target.Add(view);
             }
         }
 
