@@ -19,7 +19,8 @@ if [ -z "${DISPLAY:-}" ]; then
         (Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &)
         sleep 1
     fi
-    pgrep -x openbox >/dev/null || (openbox >/dev/null 2>&1 &)
+    # A window manager on this display (any openbox of another display does not count).
+    xprop -root _NET_SUPPORTING_WM_CHECK 2>/dev/null | grep -q "window id" || (openbox >/dev/null 2>&1 &)
 fi
 cd "$root/bin"
 exec mono "${1:-ralvaRix}.exe" "${@:2}"
