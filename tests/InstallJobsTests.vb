@@ -72,7 +72,6 @@ Public Class InstallJobsTests
 
     <Fact>
     Public Sub UpdateBehindTheContractCheckDownloadsTheFilesAndRunsTheirSteps()
-        MainWindowTests.RecordServedUpdater()
         Dim sDrive As String = DLLRegister.GetWinDrive()
         Dim sFenbeNex As String = sDrive & "Program Files\FenbeNex"
         Dim aInstalled As String() = {"Docs\FenbeNexReadme.txt", "Settings\FenbeNexSettings.reg", "Bin\FenbeNexCommon.dll", "Bin\FenbeNexLegacy.ocx",
@@ -85,9 +84,7 @@ Public Class InstallJobsTests
         Registry.LocalMachine.DeleteSubKeyTree("SOFTWARE\FenbeNex\Flex", False)
         Dim lLog As Long = If(File.Exists(sToolsLog), New FileInfo(sToolsLog).Length, 0)
         Using oDialogs As New Dialogs(AddressOf Answer)
-            Dim oForm As New frmMain(False)
-            oForm.Show()
-            Assert.False(oForm.connectDB(), "File > Connect failed")
+            Dim oForm As frmMain = TablesJobsTests.ConnectedMain(oDialogs)
             oForm.txtContract.Text = CONTRACT
             oForm.txtCompany.Text = "OEC Computers US"
             oForm.txtRelease.Text = "9.3"

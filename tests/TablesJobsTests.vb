@@ -45,7 +45,7 @@ Public Class TablesJobsTests
     End Sub
 
     ''' <summary>The main window as Start.Main opens it, connected through File > Connect.</summary>
-    Private Shared Function ConnectedMain(oDialogs As Dialogs) As frmMain
+    Friend Shared Function ConnectedMain(oDialogs As Dialogs) As frmMain
         MainWindowTests.RecordServedUpdater()
         ' The settings as a new start of the program finds them (not those of an earlier window of this process).
         DLLRegister.dsSettings = New DataSet("UpdaterSettings")
