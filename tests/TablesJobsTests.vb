@@ -144,12 +144,16 @@ Public Class TablesJobsTests
                         "DELETE FROM """ & sCompany & """.""OUKD"" WHERE ""TableName"" = '@AGYSAMPLEQUEUE'",
                         "DELETE FROM """ & sCompany & """.""WSHISTUPDATER"" WHERE ""CONTRACT"" = 'SAMPLEASSORT'")
         Next
-        ' The batch the program last installed, which Update Tables records in each company.
-        HanaJobsTests.Hana("INSERT INTO ""FENBENEX"".""WSHISTUPDATER"" (""CONTRACT"", ""FNAME"", ""FSIZE"", ""FVERSION"", ""FDATE"", ""FDESC"", ""FSTATUS"", ""FDONE"") VALUES ('SAMPLEASSORT', '2024-05-01', '42', '3.0', 'Update', '2024-05-02', 'Update', '')")
+        ' The company list links its logins to their companies only while no administrator is recorded yet.
+        HanaJobsTests.Hana("DELETE FROM FENBENEX.WSUSERS WHERE SECURITYLVL >= 50")
+        HanaJobsTests.Hana("DELETE FROM FENBENEX.WSUSERCOMPANY WHERE USERNAME = 'manager'")
         Try
             Dim oUser As New User("SBODEMOUS", "SBODEMOCA")
             Using oDialogs As New Dialogs(AddressOf oUser.Answer)
                 Dim oForm As frmMain = ConnectedMain(oDialogs)
+                ' The batch the program last installed (in the history table an install makes), which Update Tables records in each company.
+                SQLControl.CreateHistDB("FENBENEX")
+                HanaJobsTests.Hana("INSERT INTO ""FENBENEX"".""WSHISTUPDATER"" (""CONTRACT"", ""FNAME"", ""FSIZE"", ""FVERSION"", ""FDATE"", ""FDESC"", ""FSTATUS"", ""FDONE"") VALUES ('SAMPLEASSORT', '2024-05-01', '42', '3.0', 'Update', '2024-05-02', 'Update', '')")
                 oForm.txtRelease.Text = "3.0"
                 ClickMenu(oForm, "mnuUpdateTables_ItemClick")
                 oForm.Close()
@@ -166,9 +170,10 @@ Public Class TablesJobsTests
                 Assert.Equal(1, Count("SELECT COUNT(*) FROM """ & sCompany & """.""OUKD"" WHERE ""TableName"" = '@AGYSAMPLEQUEUE' AND ""Elements"" = 'ITEMCODE'"))
                 Assert.Equal(1, Count("SELECT COUNT(*) FROM SYS.VIEWS WHERE SCHEMA_NAME = ? AND VIEW_NAME = 'WSSAMPLEQUEUE'", sCompany))
                 Assert.Equal("42", HanaJobsTests.Hana("SELECT ""FSIZE"" FROM """ & sCompany & """.""WSHISTUPDATER"" WHERE ""CONTRACT"" = 'SAMPLEASSORT' AND ""FDATE"" = 'Update'").ToString.Trim)
+                Assert.Equal(1, Count("SELECT COUNT(*) FROM FENBENEX.WSUSERCOMPANY WHERE USERNAME = 'manager' AND COMPANYDB = ?", sCompany))
             Next
         Finally
-            HanaJobsTests.Hana("DELETE FROM ""FENBENEX"".""WSHISTUPDATER"" WHERE ""CONTRACT"" = 'SAMPLEASSORT'")
+            HanaIfThere("DELETE FROM ""FENBENEX"".""WSHISTUPDATER"" WHERE ""CONTRACT"" = 'SAMPLEASSORT'")
         End Try
     End Sub
 

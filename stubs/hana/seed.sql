@@ -37,9 +37,10 @@ INSERT INTO sbodemous.oadm SELECT 'OEC Computers US', '1 Main Street, Chicago', 
 INSERT INTO sbodemoca.oadm SELECT 'OEC Computers Canada', '1 King Street, Toronto', 'CA', 'CAD'
   WHERE NOT EXISTS (SELECT 1 FROM sbodemoca.oadm);
 
--- The Fenbenex database's company and user tables, which the product's own install makes: empty, with
--- the columns that 003's ConnectionInfo reads on HANA (SetSAPHANAServerParameters, the SSO user) and
--- that 006's first Update Tables fills (frmChooseCompany.WriteInitialCompanyRecords).
+-- The Fenbenex database's company, user and user-company tables, which the product's own install makes:
+-- empty, with the columns that 003's ConnectionInfo and frmNewServer read on HANA (SetSAPHANAServerParameters,
+-- the SSO user, a user's companies) and that 006's first Update Tables fills
+-- (frmChooseCompany.WriteInitialCompanyRecords).
 CREATE TABLE IF NOT EXISTS fenbenex.wscompany (companydb varchar(30), companyname varchar(100),
   systemtype varchar(20), tenantname varchar(50), tenantport varchar(10), loginsso smallint,
   disabledblogin smallint);
@@ -48,8 +49,12 @@ CREATE TABLE IF NOT EXISTS fenbenex.wsusers (userid varchar(36), username varcha
   securitylvl smallint, useadforpassword smallint, isamuser smallint, isaeuser smallint,
   isawuser smallint, blockaccess smallint, createdby varchar(50), createddate timestamp,
   lastmodifiedby varchar(50), lastmodifieddate timestamp, isdeleted smallint);
+CREATE TABLE IF NOT EXISTS fenbenex.wsusercompany (companydb varchar(30), username varchar(50),
+  isdefault smallint, lastused timestamp, color integer, lastmodifiedby varchar(50),
+  lastmodifieddate timestamp);
 ALTER TABLE fenbenex.wscompany OWNER TO system;
 ALTER TABLE fenbenex.wsusers OWNER TO system;
+ALTER TABLE fenbenex.wsusercompany OWNER TO system;
 
 -- SYS: HANA's catalog views and DUMMY, over the PostgreSQL catalog. Unqualified names (DUMMY,
 -- TABLE_COLUMNS) find them because "sys" is last in every search_path.
