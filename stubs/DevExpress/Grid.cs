@@ -419,7 +419,7 @@ namespace DevExpress.XtraGrid.Views.Base
             var drv = item as DataRowView;
             if (drv != null) drv.Row[fieldName] = value ?? DBNull.Value;
             else if (item != null) TypeDescriptor.GetProperties(item)[fieldName]?.SetValue(item, value);
-            Grid?.InvalidateRow(rowHandle);
+            if (item != null) Grid?.InvalidateRow(rowHandle);   // a handle with no row sets nothing
         }
 
         public void SetRowCellValue(int rowHandle, GridColumn column, object value) { SetRowCellValue(rowHandle, column.FieldName, value); }
