@@ -37,26 +37,16 @@ Partial Public Class frmMain
     ''' </summary>
     Public Function CreateWsImageThemesAndTags(ByRef sRtnErr As String) As Integer
 
-        If SQLControl.GetOneValuewDBODBC("select count(1) from sys.objects where schema_name = 'FENBENEX' and object_name = 'WSIMAGETHEME'", "") = "0" Then
-            sRtnErr = SQLControl.ExecuteSQLwDBODBC("CREATE COLUMN TABLE ""FENBENEX"".""WSIMAGETHEME""(""NAME"" VARCHAR(50), ""ISENABLED"" BOOLEAN) ", "", "Fenbenex Product Updater")
-            If sRtnErr <> "" Then
-                Return -1
+        For Each aTable As String() In {({"WSIMAGETHEME", "(""NAME"" VARCHAR(50), ""ISENABLED"" BOOLEAN)"}),
+                                        ({"WSIMAGETAG", "(""NAME"" VARCHAR(50))"}),
+                                        ({"WSIMAGETAGLINK", "(""IMAGEID"" INTEGER, ""TAGNAME"" VARCHAR(50))"})}
+            If SQLControl.GetOneValuewDBODBC("select count(1) from sys.objects where schema_name = 'FENBENEX' and object_name = '" & aTable(0) & "'", "") = "0" Then
+                sRtnErr = SQLControl.ExecuteSQLwDBODBC("CREATE COLUMN TABLE ""FENBENEX"".""" & aTable(0) & """" & aTable(1) & " ", "", "Fenbenex Product Updater")
+                If sRtnErr <> "" Then
+                    Return -1
+                End If
             End If
-        End If
-
-        If SQLControl.GetOneValuewDBODBC("select count(1) from sys.objects where schema_name = 'FENBENEX' and object_name = 'WSIMAGETAG'", "") = "0" Then
-            sRtnErr = SQLControl.ExecuteSQLwDBODBC("CREATE COLUMN TABLE ""FENBENEX"".""WSIMAGETAG""(""NAME"" VARCHAR(50)) ", "", "Fenbenex Product Updater")
-            If sRtnErr <> "" Then
-                Return -1
-            End If
-        End If
-
-        If SQLControl.GetOneValuewDBODBC("select count(1) from sys.objects where schema_name = 'FENBENEX' and object_name = 'WSIMAGETAGLINK'", "") = "0" Then
-            sRtnErr = SQLControl.ExecuteSQLwDBODBC("CREATE COLUMN TABLE ""FENBENEX"".""WSIMAGETAGLINK""(""IMAGEID"" INTEGER, ""TAGNAME"" VARCHAR(50)) ", "", "Fenbenex Product Updater")
-            If sRtnErr <> "" Then
-                Return -1
-            End If
-        End If
+        Next
 
         Return 0
 
