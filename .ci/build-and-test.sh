@@ -14,12 +14,17 @@ export HOME="$own" XDG_CONFIG_HOME="$own/config" XDG_DATA_HOME="$own/data" XDG_D
 mkdir -p "$XDG_DESKTOP_DIR"
 if [ -f stubs/start-standins.sh ]; then bash stubs/start-standins.sh; fi
 if [ -f stubs/standins.env ]; then set -a; . stubs/standins.env; set +a; fi
-rc=0
+rm -f bin/test-results.xml
 # The forms need a window manager that tells Mono which window is active (Activated events): openbox.
-xvfb-run -a -s "-screen 0 1280x1024x24" bash -c 'openbox >/dev/null 2>&1 & sleep 1; mono "$0" bin/BackEnd.Tests.dll -parallel none -noshadow -xml bin/test-results.xml' "$runner" || rc=$?
+xvfb-run -a -s "-screen 0 1280x1024x24" bash -c 'openbox >/dev/null 2>&1 & sleep 1; mono "$0" bin/BackEnd.Tests.dll -parallel none -noappdomain -xml bin/test-results.xml' "$runner" || true
+# The results file decides: the runner without a test AppDomain can still exit non-zero after writing it, when Mono's
+# timer thread is aborted at process exit.
 python3 - bin/test-results.xml <<'PY'
-import sys, xml.etree.ElementTree as ET
+import os, sys, xml.etree.ElementTree as ET
+if not os.path.exists(sys.argv[1]):
+    sys.exit(f"no {sys.argv[1]}: the tests did not finish")
 a = ET.parse(sys.argv[1]).getroot().find('assembly')
-print(f"{a.get('passed')} passed, {int(a.get('failed')) + int(a.get('errors', 0))} failed, {a.get('skipped')} skipped")
+passed, failed = int(a.get('passed')), int(a.get('failed')) + int(a.get('errors', 0))
+print(f"{passed} passed, {failed} failed, {a.get('skipped')} skipped")
+sys.exit(1 if failed or not passed else 0)
 PY
-exit $rc

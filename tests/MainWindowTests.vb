@@ -5,12 +5,15 @@ Imports ralvaRix
 ''' <summary>The main window of the Product Updater, started as Start.Main starts it.</summary>
 Public Class MainWindowTests
 
+    ''' <summary>bin, where the test assembly and the program's files are.</summary>
+    Friend Shared ReadOnly sBin As String = IO.Path.GetDirectoryName(GetType(MainWindowTests).Assembly.Location)
+
     ''' <summary>
     ''' Records the updater files in Files.xml with the dates the update service reports, so that the start finds
     ''' no newer updater; the program runs from bin, where the files are.
     ''' </summary>
     Friend Shared Sub RecordServedUpdater()
-        Environment.CurrentDirectory = AppDomain.CurrentDomain.BaseDirectory
+        Environment.CurrentDirectory = sBin
         Dim sFilesXml As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Fenbenex\Updater\Files.xml"
         If Not IO.File.Exists(IO.Path.GetDirectoryName(sFilesXml) & "\Updater.xml") Then
             ' A first start writes the settings and an empty Files.xml; its update offer is declined.

@@ -128,7 +128,7 @@ Public Class ServiceJobsTests
     Public Sub RalvaRixRenewFetchesRecordsAndStartsTheUpdater()
         Dim sWork As String = IO.Path.Combine(IO.Path.GetTempPath(), "renew-" & Guid.NewGuid().ToString("N"))
         IO.Directory.CreateDirectory(sWork)
-        For Each sDll As String In IO.Directory.GetFiles(AppDomain.CurrentDomain.BaseDirectory, "*.dll")
+        For Each sDll As String In IO.Directory.GetFiles(MainWindowTests.sBin, "*.dll")
             IO.File.Copy(sDll, IO.Path.Combine(sWork, IO.Path.GetFileName(sDll)))
         Next
         Dim sFilesXml As String = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Fenbenex\Updater\Files.xml"

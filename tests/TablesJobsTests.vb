@@ -11,7 +11,7 @@ Imports ralvaRix
 ''' </summary>
 Public Class TablesJobsTests
 
-    Private Shared ReadOnly sSamples As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "tests", "data", "tables")
+    Private Shared ReadOnly sSamples As String = Path.Combine(MainWindowTests.sBin, "..", "tests", "data", "tables")
 
     Private Shared Function Count(sSql As String, ParamArray aValues() As Object) As Integer
         Return CInt(HanaJobsTests.Hana(sSql, aValues))
