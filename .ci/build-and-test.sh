@@ -11,7 +11,7 @@ runner=$(ls ~/.nuget/packages/xunit.runner.console/*/tools/net48/xunit.console.e
 own=$(mktemp -d /tmp/backend-tests.XXXXXX)
 trap 'rm -rf "$own"' EXIT
 export HOME="$own" XDG_CONFIG_HOME="$own/config" XDG_DATA_HOME="$own/data" XDG_DESKTOP_DIR="$own/Desktop" MONO_REGISTRY_PATH="$own/registry"
-mkdir -p "$XDG_DESKTOP_DIR"
+mkdir -p "$XDG_DESKTOP_DIR" "$XDG_CONFIG_HOME" "$XDG_DATA_HOME"
 if [ -f stubs/start-standins.sh ]; then bash stubs/start-standins.sh; fi
 if [ -f stubs/standins.env ]; then set -a; . stubs/standins.env; set +a; fi
 rm -f bin/test-results.xml
