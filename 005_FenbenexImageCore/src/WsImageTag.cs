@@ -279,6 +279,7 @@ namespace Fenbenex.ImageCore
                         sRtnErrMsg = "Wsimagetag: Update: " + sRtnErrMsg;
                         return iRetVal;
                     } // if ...
+                    objParams.Add("@OldName", SqlDbType.VarChar, 50).Value = sName;
 
                     iRetVal = c_oDataConnection.SqlProcessor.ProcessSQL(objSQLCmd, bInTransaction, ref sRtnErrMsg);
                     if (iRetVal != 0)
@@ -485,7 +486,7 @@ namespace Fenbenex.ImageCore
             System.Text.StringBuilder sSQL = new System.Text.StringBuilder();
             sSQL.AppendLine("UPDATE wsimagetag ");
             sSQL.AppendLine("SET     Name = @Name ");
-            sSQL.AppendLine("WHERE   Name = @Name ");
+            sSQL.AppendLine("WHERE   Name = @OldName ");
             return sSQL.ToString();
         } // GetUpdateSQL
 
