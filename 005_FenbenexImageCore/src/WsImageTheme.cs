@@ -201,6 +201,7 @@ namespace Fenbenex.ImageCore
 
                 // User for pass-through that a Read() is being performed for the update
                 this.c_bIsUpdate = true;
+                base.Name = sName;
 
                 iRtnValue = Read(
                     sName,
