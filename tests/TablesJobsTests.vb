@@ -280,8 +280,8 @@ Public Class TablesJobsTests
             Assert.Equal(0, oForm.CreateWsImageThemesAndTags(sErr))
             HanaIfThere("DELETE FROM ""FENBENEX"".""WSIMAGETAGLINK"" WHERE ""IMAGEID"" = 9001",
                         "DELETE FROM ""FENBENEX"".""WSIMAGES"" WHERE ""IMAGEID"" = 9001",
-                        "DELETE FROM ""FENBENEX"".""WSIMAGETAG"" WHERE ""NAME"" = 'SampleTag'",
-                        "DELETE FROM ""FENBENEX"".""WSIMAGETHEME"" WHERE ""NAME"" = 'SampleTheme'")
+                        "DELETE FROM ""FENBENEX"".""WSIMAGETAG"" WHERE ""NAME"" LIKE 'SampleTag%'",
+                        "DELETE FROM ""FENBENEX"".""WSIMAGETHEME"" WHERE ""NAME"" LIKE 'SampleTheme%'")
             ' The installed-files list as CheckForFiles reads it before UpdateFiles runs.
             oForm.InitializeFileSettings()
             DLLRegister.dsFiles.ReadXml(DLLRegister.g_sFileDataXML)
@@ -326,11 +326,22 @@ Public Class TablesJobsTests
             bFound = False
             Assert.Equal(0, oTheme.Read("SampleTheme", False, bFound, oRow, sErr))
             Assert.True(bFound AndAlso oTheme.IsEnabled = True, sErr)
+            ' Update changes the theme it is given, not the one the instance held, and renames a tag to its Name.
+            Assert.Equal(0, oTheme.Insert("SampleTheme2", False, sErr))
+            oTheme.IsEnabled = False
+            Assert.Equal(0, oTheme.Update("SampleTheme", False, sErr))
+            Assert.Equal(0, oTheme.Read("SampleTheme", False, bFound, oRow, sErr))
+            Assert.False(oTheme.IsEnabled)
+            oTag.Name = "SampleTag2"
+            Assert.Equal(0, oTag.Update("SampleTag", False, sErr))
+            Assert.Equal(0, oTag.Read("SampleTag2", False, bFound, oRow, sErr))
+            Assert.True(bFound, sErr)
 
             Assert.Equal(0, oLink.Delete(9001, "SampleTag", False, sErr))
             Assert.Equal(0, oImage.Delete(9001, "SampleTheme", False, sErr))
-            Assert.Equal(0, oTag.Delete("SampleTag", False, sErr))
+            Assert.Equal(0, oTag.Delete("SampleTag2", False, sErr))
             Assert.Equal(0, oTheme.Delete("SampleTheme", False, sErr))
+            Assert.Equal(0, oTheme.Delete("SampleTheme2", False, sErr))
             bFound = True
             Assert.Equal(0, oImage.Read(9001, "SampleTheme", False, bFound, oRow, sErr))
             Assert.False(bFound)
