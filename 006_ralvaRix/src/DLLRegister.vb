@@ -159,11 +159,11 @@ Module DLLRegister
     'End Start kit changes
     'Flex - Telemetry
     Public Function IsWoW64() As Boolean
-        Dim sWindir As String = String.Empty
+        Dim sProgramFiles As String = String.Empty
         Try
-            sWindir = Environment.GetEnvironmentVariable("PROGRAMFILES")
-            If Not String.IsNullOrEmpty(sWindir) Then
-                If LCase(sWindir).Contains("(x86)") Then Return True
+            sProgramFiles = Environment.GetEnvironmentVariable("PROGRAMFILES")
+            If Not String.IsNullOrEmpty(sProgramFiles) Then
+                If LCase(sProgramFiles).Contains("(x86)") Then Return True
             End If
         Catch ex As Exception
             'do nothing
@@ -454,7 +454,7 @@ Module DLLRegister
         Dim lngAddress As Long
         Dim lngThread As Long
         Dim lngThreadID As Long
-        Dim lngLoadResult As Boolean
+        Dim bLoadResult As Boolean
         Dim strFunctionName As String
 
         strFunctionName = IIf(bUnReg = True, "DllUnregisterServer", "DllRegisterServer")
@@ -491,11 +491,11 @@ Module DLLRegister
                     Call GetExitCodeThread(lngThread, ExitCode)
                     ' Now lets exit that thread
                     Call ExitThread(ExitCode)
-                    lngLoadResult = False ' ECTST_REGISTER_FAIL
+                    bLoadResult = False ' ECTST_REGISTER_FAIL
                     Exit Function
                 Else
                     ' Thread has finished running
-                    lngLoadResult = True ' ECTST_REGISTER_OK
+                    bLoadResult = True ' ECTST_REGISTER_OK
                     'Close Handle since it will not close by itself.
                     Call CloseHandle(lngThread)
                     ' Now Free the library
@@ -507,7 +507,7 @@ Module DLLRegister
                 MsgBox(ex.Message)
             End Try
 
-            RegSvr32 = lngLoadResult
+            RegSvr32 = bLoadResult
 
         End If
 

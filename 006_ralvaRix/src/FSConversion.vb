@@ -204,11 +204,11 @@ Public Class FSConversion
             oFSFormImportObject.CategoryId = dsFormDefinition.Tables("Form").Rows(0)("category").ToString().Trim
 
             If Not String.IsNullOrWhiteSpace(oFSFormImportObject.CategoryId) Then
-                Dim sCategoryId As String = ""
+                Dim sCategoryName As String = ""
                 ' Single quotes in the id are doubled because the id is concatenated into an SQL
                 ' string literal.
-                sCategoryId = GetOneValuewDB("Select name from wscategory where categoryid = '" & oFSFormImportObject.CategoryId.Replace("'", "''") & "'", c_sDatabase)
-                oFSFormImportObject.CategoryName = sCategoryId.ToString().Trim
+                sCategoryName = GetOneValuewDB("Select name from wscategory where categoryid = '" & oFSFormImportObject.CategoryId.Replace("'", "''") & "'", c_sDatabase)
+                oFSFormImportObject.CategoryName = sCategoryName.ToString().Trim
             End If
 
             ' The timestamp runs to milliseconds (17 digits), so repeated backups of the same form

@@ -241,7 +241,7 @@ Partial Public Class frmMain
             End With
 
             Dim cProx As WebProxy
-            Dim ahugeArray As String
+            Dim sServerMsg As String
             Dim cChkAdd As String
             Dim nRet As Integer
             Dim aRet As Integer
@@ -273,7 +273,7 @@ Partial Public Class frmMain
                 webUpd.Proxy = cProx
                 webUpd.Timeout = 300000
             End If
-            ahugeArray = ""
+            sServerMsg = ""
             nRet = 0
 
 
@@ -281,7 +281,7 @@ Partial Public Class frmMain
                 m_dsAttachments = New DataSet
                 m_dsAttachments.ReadXml(pStr_CDOUT & "\FenbenexInstall.Xml")
 
-                ahugeArray = ""
+                sServerMsg = ""
             Else
                 Dim cCompany As String = SQL_Str(txtCompany.Text)
 
@@ -295,16 +295,16 @@ Partial Public Class frmMain
                     machineVersion = GetServerBuildNumber()
 
                     m_dsAttachments = webUpd.GetServerFileListwCheckEnhancedVersion3(txtContract.Text(), txtRelease.Text(),
-                                                                               cCompany, sUpdaterGUID, ahugeArray, EnhancedFeedback(Me.ProductVersion), "", machineName,
+                                                                               cCompany, sUpdaterGUID, sServerMsg, EnhancedFeedback(Me.ProductVersion), "", machineName,
                                                                                machineVersion, nRet)
 
                     g_sUpdateURL = "{" & sUpdaterGUID & "}"
 
-                    ' A non-zero nRet means ahugeArray holds the server's error text instead of a
+                    ' A non-zero nRet means sServerMsg holds the server's error text instead of a
                     ' date.
                     If (nRet <> 0) Then
 
-                        XtraMessageBox.Show(ahugeArray, "FenbeNex Product Updater", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                        XtraMessageBox.Show(sServerMsg, "FenbeNex Product Updater", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                         bGetList = False
                         bwCheckFiles.ReportProgress(-1, "")
                         Return bGetList
@@ -313,32 +313,32 @@ Partial Public Class frmMain
 
                 Else
 
-                    m_dsAttachments = webUpd.GetServerFileListFromBackup(txtContract.Text(), txtRelease.Text(), cCompany, dBackupDate, ahugeArray)
+                    m_dsAttachments = webUpd.GetServerFileListFromBackup(txtContract.Text(), txtRelease.Text(), cCompany, dBackupDate, sServerMsg)
                     g_sUpdateURL = "{" & txtContract.Text.Replace(":", "-") & "}/" & dBackupDate.ToLongDateString
 
                 End If
 
             End If
 
-            ' A non-empty ahugeArray is the contract status. A leading "Y" is a rejection;
+            ' A non-empty sServerMsg is the contract status. A leading "Y" is a rejection;
             ' otherwise it must be a date followed by a "12:00..." time.
-            If (ahugeArray <> "") Then
+            If (sServerMsg <> "") Then
 
-                If (Mid(ahugeArray, 1, 1) = "Y") Then
+                If (Mid(sServerMsg, 1, 1) = "Y") Then
 
-                    XtraMessageBox.Show(Me, ahugeArray & vbCr & vbCr & "Make sure the company name is spelled exactly as it was sent to you." & vbCr & vbCr & "Please contact the FenbeNex sales office if you are having difficulties.", "FenbeNex Product Updater", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    XtraMessageBox.Show(Me, sServerMsg & vbCr & vbCr & "Make sure the company name is spelled exactly as it was sent to you." & vbCr & vbCr & "Please contact the FenbeNex sales office if you are having difficulties.", "FenbeNex Product Updater", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     bGetList = False
                     bwCheckFiles.ReportProgress(-1, "")
                     Return bGetList
 
                 End If
 
-                Dim aExpiredDate As Short = 0
-                aExpiredDate = InStr(ahugeArray, "12:00")
+                Dim iTimePos As Short = 0
+                iTimePos = InStr(sServerMsg, "12:00")
 
-                If aExpiredDate = 0 Then
+                If iTimePos = 0 Then
 
-                    XtraMessageBox.Show(Me, "Error on the FenbeNex Server" & vbCr & vbCr & ahugeArray & vbCrLf & vbCrLf & "Please contact FenbeNex support.", "FenbeNex Product Updater", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                    XtraMessageBox.Show(Me, "Error on the FenbeNex Server" & vbCr & vbCr & sServerMsg & vbCrLf & vbCrLf & "Please contact FenbeNex support.", "FenbeNex Product Updater", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                     bGetList = False
                     bwCheckFiles.ReportProgress(-1, "")
                     Return bGetList
@@ -347,10 +347,10 @@ Partial Public Class frmMain
 
                 ' This cuts the time and the separating space. For a 9-character date, "12:00"
                 ' starts at 11, so 11 - 2 = 9 characters are kept.
-                ahugeArray = Mid(ahugeArray, 1, aExpiredDate - 2)
+                sServerMsg = Mid(sServerMsg, 1, iTimePos - 2)
 
                 ' Any layout other than M/d/yyyy throws here and is reported by the outer catch.
-                Dim strDate As DateTime = DateTime.ParseExact(ahugeArray, "M/d/yyyy", CultureInfo.InvariantCulture)
+                Dim strDate As DateTime = DateTime.ParseExact(sServerMsg, "M/d/yyyy", CultureInfo.InvariantCulture)
 
                 ' The contract stays valid through its expiry day; it is refused only from the
                 ' next day.

@@ -753,9 +753,8 @@ LC:     CreateSAPTable = icheck
                                         ByRef sRtnErr As String) As Integer
 
         Dim iErr As Integer
-        Dim iIndex As Integer
 
-        iIndex = 0
+        iErr = 0
 
         oUserFieldsMD.Name = sFieldName
         oUserFieldsMD.Description = sFieldName
@@ -791,12 +790,12 @@ LC:     CreateSAPTable = icheck
                 oUserFieldsMD.Type = SAPbobsCOM.BoFieldTypes.db_Memo
                 oUserFieldsMD.SubType = SAPbobsCOM.BoFldSubTypes.st_None
         End Select
-        iIndex = oUserFieldsMD.Add()
+        iErr = oUserFieldsMD.Add()
 
         ' Unlike CreateSAPTable, every non-zero result, including -1, counts as a failure here.
         ' The open DI transaction is rolled back before the message is shown.
-        If iIndex <> 0 Then
-            DLLRegister.g_oCompany.GetLastError(iIndex, sRtnErr)
+        If iErr <> 0 Then
+            DLLRegister.g_oCompany.GetLastError(iErr, sRtnErr)
             DLLRegister.g_oCompany.EndTransaction(SAPbobsCOM.BoWfTransOpt.wf_RollBack)
             XtraMessageBox.Show("Error Adding Field to Hist Updater Table:" & sRtnErr, "DB: " & sDB, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             AddSAPFieldToTable = -1

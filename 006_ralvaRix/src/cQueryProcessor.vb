@@ -312,7 +312,7 @@ Public Class cQueryProcessor
     Public Function ProcessSql(ByVal oCmdObject As OdbcCommand, ByVal bInTransaction As Boolean, ByRef oRtnDataSet As DataSet, ByRef sRtnErr As String) As Long
         Dim oSQLCommand As OdbcCommand
         Dim oDataset As New DataSet
-        Dim oDA_ChangeCase As New OdbcDataAdapter
+        Dim oDataAdapter As New OdbcDataAdapter
 
         Try
 
@@ -331,9 +331,9 @@ Public Class cQueryProcessor
                 oCmdObject.Transaction = c_oSql_Trans
             End If
 
-            oDA_ChangeCase.SelectCommand = oCmdObject
+            oDataAdapter.SelectCommand = oCmdObject
             oDataset = New DataSet
-            oDA_ChangeCase.Fill(oDataset)
+            oDataAdapter.Fill(oDataset)
 
             oRtnDataSet = oDataset
             Return 0
@@ -475,7 +475,7 @@ Public Class cQueryProcessor
     Public Function ProcessSql(ByVal sSQL As String, ByVal bInTransaction As Boolean, ByRef oRtnDataSet As DataSet, ByRef sRtnErr As String) As Long
         Dim oSQLCommand As OdbcCommand
         Dim oDataset As New DataSet
-        Dim oDA_ChangeCase As New OdbcDataAdapter
+        Dim oDataAdapter As New OdbcDataAdapter
 
         Try
 
@@ -495,9 +495,9 @@ Public Class cQueryProcessor
                 c_oCommandObject.Transaction = c_oSql_Trans
             End If
 
-            oDA_ChangeCase.SelectCommand = c_oCommandObject
+            oDataAdapter.SelectCommand = c_oCommandObject
             oDataset = New DataSet
-            oDA_ChangeCase.Fill(oDataset)
+            oDataAdapter.Fill(oDataset)
 
             oRtnDataSet = oDataset
             Return 0

@@ -115,7 +115,7 @@ Public Class clsIIS
     ''' and returns 2.
     ''' </summary>
     Private Function CreateNestedFoldersByPath(completeDirectory As String) As Integer
-        Dim securityatrributes As SECURITY_ATTRIBUTES
+        Dim securityAttributes As SECURITY_ATTRIBUTES
         Dim iCnt As Integer
         Dim drive As String
         Dim completeDir As String
@@ -154,8 +154,8 @@ Public Class clsIIS
         Do
             iCnt = iCnt + 1
             completeDir = completeDir & al(iCnt)
-            securityatrributes.nLength = Len(securityatrributes)
-            CreateDirectory(completeDir, securityatrributes)
+            securityAttributes.nLength = Len(securityAttributes)
+            CreateDirectory(completeDir, securityAttributes)
         Loop While iCnt <> al.Count - 1
 
 

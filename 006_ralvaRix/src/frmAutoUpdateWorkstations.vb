@@ -73,7 +73,7 @@ Public Class frmAutoUpdateWorkstations
         Me.Close()
     End Sub
 
-    Private Sub frmDebug_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub frmAutoUpdateWorkstations_Load(sender As Object, e As EventArgs) Handles Me.Load
         Try
             LoadFlag()
         Catch ex As Exception

@@ -15,7 +15,7 @@ Public Class frmChooseCompany
     Public Function LoadCompanies(ByVal sMacVersion As String, ByVal vVisible As Boolean,
                                   ByVal sContract As String, ByRef vCreated As Boolean) As Array
         Dim sCompany As String = ""
-        Dim sDescription As String = ""
+        Dim sBatch As String = ""
         Try
             ' Call this once per form instance. Adding the same column names a second time throws
             ' a DuplicateNameException, which the outer Catch reports.
@@ -56,7 +56,7 @@ Public Class frmChooseCompany
                     ' Cycle through and add the company to the grid
                     For Each row In ds.Tables(0).Rows
                         sCompany = ""
-                        sDescription = ""
+                        sBatch = ""
                         sCompany = SQLControl.GetOneValuewDBODBC("SELECT ""CompnyName"" as name FROM OADM", row.Item("name").ToString)
                         Dim drNewRow As DataRow
                         drNewRow = dtCompanies.NewRow()
@@ -65,8 +65,8 @@ Public Class frmChooseCompany
                         ' A schema whose OADM query returns Nothing gets an empty description.
                         If IsNothing(sCompany) Then sCompany = ""
                         drNewRow("description") = sCompany
-                        sDescription = SQLControl.GetOneValuewDBODBC("SELECT top 1 fSize FROM wsHistUpdater WHERE FDate = 'Update' order by contract", row.Item("name").ToString)
-                        drNewRow("batch") = sDescription
+                        sBatch = SQLControl.GetOneValuewDBODBC("SELECT top 1 fSize FROM wsHistUpdater WHERE FDate = 'Update' order by contract", row.Item("name").ToString)
+                        drNewRow("batch") = sBatch
                         ' Image 2 is mm-Pause, the untested state. Image 0 (Delete-Red) marks a
                         ' failed test and image 1 (Tick) a successful one.
                         drNewRow("connected") = ImageList1.Images(2)

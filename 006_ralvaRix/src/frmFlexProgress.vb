@@ -340,8 +340,8 @@ Public Class frmFlexProgress
     Private Sub ESFlexLoad()
         Dim ds As DataSet
         ds = New DataSet
-        Dim i As Integer, ConRel As String
-        ConRel = ""
+        Dim i As Integer, sCurrentTable As String
+        sCurrentTable = ""
 
         Dim rsFlexData As ADODB.Recordset = New ADODB.Recordset()
         Dim rsSQLData As ADODB.Recordset = New ADODB.Recordset()
@@ -398,7 +398,7 @@ Public Class frmFlexProgress
 
                 rsSQLData.AddNew()
 
-                ConRel = rsFlexData.Fields(1).Value
+                sCurrentTable = rsFlexData.Fields(1).Value
 
                 ' Fields 0 to 5 are copied by position, so both recordsets must keep the same
                 ' column order.
@@ -415,7 +415,7 @@ Public Class frmFlexProgress
             rsFlexData.Close()
 
             'Do the screens here.
-            ConRel = " "
+            sCurrentTable = " "
 
             rsSCRFIL.Open(sTargetDir & "\" & "sdscrfil.xml")
 
@@ -430,9 +430,9 @@ Public Class frmFlexProgress
                 ' space means no table is open yet. When the table changes, the previous recordset
                 ' is closed and the new table's rows for this group are deleted. If a table's rows
                 ' are not grouped together, its next run deletes rows this loop has just inserted.
-                If rsSCRFIL.Fields(0).Value <> ConRel Then
+                If rsSCRFIL.Fields(0).Value <> sCurrentTable Then
 
-                    If Not ConRel = " " Then
+                    If Not sCurrentTable = " " Then
                         ' The recordset object is reused for each table and must be closed before
                         ' it is opened on the next one.
                         rsSQLData.Close()
@@ -440,14 +440,14 @@ Public Class frmFlexProgress
 
                     rsSQLData.Open("select * from " & QuoteTableName(rsSCRFIL.Fields(0).Value), cn.ConnectionString, ADODB.CursorTypeEnum.adOpenDynamic, ADODB.LockTypeEnum.adLockOptimistic, ADODB.CommandTypeEnum.adCmdText)
 
-                    ConRel = rsSCRFIL.Fields(0).Value
+                    sCurrentTable = rsSCRFIL.Fields(0).Value
 
                     Refresh()
 
-                    sSQL = "select 1 from " & QuoteTableName(ConRel) & " where screen_user_id = '" & Replace(LTrim(RTrim(rsSCRFIL.Fields(2).Value)), "'", "''") & "'"
+                    sSQL = "select 1 from " & QuoteTableName(sCurrentTable) & " where screen_user_id = '" & Replace(LTrim(RTrim(rsSCRFIL.Fields(2).Value)), "'", "''") & "'"
                     If Not cn.Execute(sSQL).EOF Then
 
-                        sSQL = "delete from " & QuoteTableName(ConRel) & " where screen_user_id = '" & Replace(LTrim(RTrim(rsSCRFIL.Fields(2).Value)), "'", "''") & "'"
+                        sSQL = "delete from " & QuoteTableName(sCurrentTable) & " where screen_user_id = '" & Replace(LTrim(RTrim(rsSCRFIL.Fields(2).Value)), "'", "''") & "'"
                         cn.Execute(sSQL)
 
                     End If
@@ -463,7 +463,7 @@ Public Class frmFlexProgress
                     'Loop through each user and update the recordset
                     For i = 0 To UBound(aUsers)
 
-                        sFullUserUpdates = "User ID = " & Trim(aUsers(i)) & vbCrLf & ConRel & " > Screen Name = " & rsSCRFIL.Fields(1).Value & " > Group = " & rsSCRFIL.Fields(2).Value
+                        sFullUserUpdates = "User ID = " & Trim(aUsers(i)) & vbCrLf & sCurrentTable & " > Screen Name = " & rsSCRFIL.Fields(1).Value & " > Group = " & rsSCRFIL.Fields(2).Value
 
                         lblUpdate.Text = "Updating: " & UCase(rsSCRFIL.Fields(1).Value)
                         Refresh()
@@ -471,7 +471,7 @@ Public Class frmFlexProgress
                         rsFlexUsers.AddNew()
                         rsFlexUsers.Fields(0).Value = Trim(aUsers(i))
                         ' Only the first two characters of the table name are stored.
-                        rsFlexUsers.Fields(1).Value = Mid(ConRel, 1, 2)
+                        rsFlexUsers.Fields(1).Value = Mid(sCurrentTable, 1, 2)
                         rsFlexUsers.Fields(2).Value = rsSCRFIL.Fields(1).Value
                         rsFlexUsers.Fields(3).Value = rsSCRFIL.Fields(2).Value
 

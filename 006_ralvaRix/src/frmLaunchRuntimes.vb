@@ -205,12 +205,12 @@ Public Class frmLaunchRuntimes
 		Dim cn As SqlConnection
 		Dim iLoop As Integer
 		Dim sOutput As String = ""
-		Dim iLengthOfFile As Integer, iCounterVoid As Integer
+		Dim iLengthOfFile As Integer, iRtn As Integer
 		Dim ssError As String = ""
 		Dim imgbytes As Byte()
-		Dim sContractAdsdtional As String = ""
-		Dim bAdditonalEXE As Boolean = False
-		Dim bytHeader As Byte()
+		Dim sContractAdditional As String = ""
+		Dim bAdditionalEXE As Boolean = False
+		Dim bytFile As Byte()
 		Dim sLocation As String = ""
 		Dim iCheck As Integer = 0
 
@@ -253,21 +253,21 @@ Public Class frmLaunchRuntimes
 
 					Dim fs = New FileStream(pStr_WinDrive & m_sProgramFilesTempPath & "\" & drEXE.Item("item").ToString.Trim, FileMode.Create, FileAccess.Write)
 
-					iCounterVoid = GetFileFromServer(drEXE, iLoop, sLocation, imgbytes, iLengthOfFile, cn, fs)
+					iRtn = GetFileFromServer(drEXE, iLoop, sLocation, imgbytes, iLengthOfFile, cn, fs)
 
 				Else
-					iCounterVoid = GetFileFromServerNonAccelerated(drEXE, ssError)
+					iRtn = GetFileFromServerNonAccelerated(drEXE, ssError)
 				End If
 
-				If iCounterVoid = 0 Then
+				If iRtn = 0 Then
 					Dim fInfo As New IO.FileInfo(sTargetDir & "\" & sOutput)
 					Dim numBytes As Long
 					Dim fStream As System.IO.FileStream = fInfo.OpenRead()
 					numBytes = fStream.Length
 
 					If numBytes > 0 Then
-						ReDim bytHeader(numBytes - 1)
-						fStream.Read(bytHeader, 0, numBytes)
+						ReDim bytFile(numBytes - 1)
+						fStream.Read(bytFile, 0, numBytes)
 						fStream.Flush()
 						fStream.Close()
 					End If
@@ -275,24 +275,24 @@ Public Class frmLaunchRuntimes
 					cn.Close()
 					iComplete = -1
 
-					sContractAdsdtional = drEXE.Item("filelocation").ToString.Trim
-					bAdditonalEXE = False
+					sContractAdditional = drEXE.Item("filelocation").ToString.Trim
+					bAdditionalEXE = False
 
 					If drEXE.Item("FileType") = "S" Or drEXE.Item("FileType") = "M" Then
-						sContractAdsdtional = drEXE.Item("FileType").ToString.Trim
-						bAdditonalEXE = True
+						sContractAdditional = drEXE.Item("FileType").ToString.Trim
+						bAdditionalEXE = True
 					End If
 
-					If SetFileDateTime(sContract & drEXE.Item("item") & sContractAdsdtional, drEXE.Item("attachmentdatetime"), ssError) <> 0 Then
+					If SetFileDateTime(sContract & drEXE.Item("item") & sContractAdditional, drEXE.Item("attachmentdatetime"), ssError) <> 0 Then
 						XtraMessageBox.Show(Me, System.Reflection.MethodInfo.GetCurrentMethod.Name & " - " & ssError, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 						ReportError(sCompany, sContract, sRelease, "Class: " & Me.GetType.Name & " Method: " & System.Reflection.MethodInfo.GetCurrentMethod.ToString & vbNewLine & "Error: " & ssError, ssError, Me.ProductVersion)
 						Exit Sub
 					End If
 
-					Call UpdateProductUpdaterTable(drEXE, bytHeader)
+					Call UpdateProductUpdaterTable(drEXE, bytFile)
 
-					If bAdditonalEXE = True Then
-						If SetFileDateTime(drEXE.Item("item").ToString.Trim & sContractAdsdtional, drEXE.Item("attachmentdatetime"), ssError) <> 0 Then
+					If bAdditionalEXE = True Then
+						If SetFileDateTime(drEXE.Item("item").ToString.Trim & sContractAdditional, drEXE.Item("attachmentdatetime"), ssError) <> 0 Then
 							XtraMessageBox.Show(Me, System.Reflection.MethodInfo.GetCurrentMethod.Name & " - " & ssError, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
 							ReportError(sCompany, sContract, sRelease, "Class: " & Me.GetType.Name & " Method: " & System.Reflection.MethodInfo.GetCurrentMethod.ToString & vbNewLine & "Error: " & ssError, ssError, Me.ProductVersion)
 							Exit Sub

@@ -46,10 +46,10 @@ Partial Public Class frmMain
                             bCanConvert = False
                         End If
 
-                        Dim frstConvert As FSConversionHANA = New FSConversionHANA(aCompany(i), FSConversionHANA.ERPSystemType.SAPHANA)
+                        Dim fsConvert As FSConversionHANA = New FSConversionHANA(aCompany(i), FSConversionHANA.ERPSystemType.SAPHANA)
                         alConvertResults.Clear()
                         bwUpdate.ReportProgress(0, "Updating Agility Form Studio Projects")
-                        If frstConvert.ConvertAgilityObjectTransactions(alConvertResults, sTemp) <> 0 Then
+                        If fsConvert.ConvertAgilityObjectTransactions(alConvertResults, sTemp) <> 0 Then
                             bCanConvert = False
                         End If
                         ' The flag is written only when both converters returned 0. Otherwise the

@@ -26,7 +26,7 @@ Partial Public Class frmMain
         Dim par As Object
         Dim row As System.Data.DataRow
         Dim iTermsId As Integer = 0
-        Dim sngColLength As Short = 0
+        Dim iIncludeInView As Short = 0
         Dim iErr As Integer
         Dim iFuncErr As Integer
 
@@ -87,13 +87,13 @@ Partial Public Class frmMain
                 cmd.Parameters.Add(par)
 
                 If row("includeinview").ToString = "True" Or row("includeinview").ToString = "1" Then
-                    sngColLength = 1
+                    iIncludeInView = 1
                 Else
-                    sngColLength = 0
+                    iIncludeInView = 0
                 End If
                 par = GetNewHANAParameter(iFuncErr, sRtnErr)
                 par.HanaDbType = GetHANADbType("TinyInt", iFuncErr, sRtnErr)
-                par.Value = sngColLength
+                par.Value = iIncludeInView
                 cmd.Parameters.Add(par)
 
                 Try
@@ -267,7 +267,7 @@ Partial Public Class frmMain
         Dim sInput As String = String.Empty
         Dim sOutput As String = String.Empty
         Dim iExitCode As Integer = 0
-        Dim bReturnVal As Integer = -1
+        Dim iReturnVal As Integer = -1
 
         Try
             sDebugErrorPoint = "1.0"
@@ -327,9 +327,9 @@ Partial Public Class frmMain
             sRtnErr = "Error Point: " & sDebugErrorPoint & vbNewLine & ex.ToString
         End Try
 
-        If iExitCode = -1 Then bReturnVal = 0
+        If iExitCode = -1 Then iReturnVal = 0
 
-        Return bReturnVal
+        Return iReturnVal
     End Function
 
     Public Sub GetCleanupFileFromServerBAK(ByVal row As System.Data.DataRow, ByVal iLoop As Integer, ByVal sFileLocation As String, ByVal localpointer As Byte(), ByVal AttachmentSize As Long, ByVal cn As SqlClient.SqlConnection, ByVal fs As System.IO.FileStream)

@@ -66,19 +66,19 @@ Partial Public Class frmMain
                     req.KeepAlive = False
                     req.Method = "GET"
                     If DLLRegister.g_sProxyAddress <> "" Then
-                        Dim iGood As Net.WebProxy
+                        Dim oProxy As Net.WebProxy
                         Dim sProxyString As String = ""
                         If DLLRegister.g_sProxyPort = "" Then
                             sProxyString = DLLRegister.g_sProxyAddress
                         Else
                             sProxyString = DLLRegister.g_sProxyAddress & ":" & DLLRegister.g_sProxyPort
                         End If
-                        iGood = New Net.WebProxy(sProxyString, DLLRegister.g_bByPassLocal)
+                        oProxy = New Net.WebProxy(sProxyString, DLLRegister.g_bByPassLocal)
                         If DLLRegister.g_bUserPassRequired Then
                             Dim nc As New Net.NetworkCredential(DLLRegister.g_sProxyUser, DLLRegister.g_sProxyPassword)
-                            iGood.Credentials = nc
+                            oProxy.Credentials = nc
                         End If
-                        req.Proxy = iGood
+                        req.Proxy = oProxy
                         req.Timeout = 300000 'five minutes
                     End If
 

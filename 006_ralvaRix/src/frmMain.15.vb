@@ -15,14 +15,14 @@ Partial Public Class frmMain
         ' database stay, and the companies after it in the array are not processed.
         Try
             Dim i As Integer
-            Dim lUpdateCount As Boolean = False
+            Dim bMenuChanged As Boolean = False
             For i = 0 To UBound(aCompany)
 
                 ' Pick Tickets is added if either the Shipping or the Pick Pack module is
                 ' licensed.
                 If DLLRegister.bShipping Or DLLRegister.bPickPack Then
                     If CInt(SQLControl.GetOneValuewDB("select count(mnu_id) from sysmnu where descr64 = 'WMS Pick Tickets'", aCompany(i))) = 0 Then
-                        lUpdateCount = True
+                        bMenuChanged = True
                         ' Siblings under Picking move up one so that seq_no 0 is free for the new
                         ' entry; this must run before the sysmnu insert. For example, siblings
                         ' 0,1,2 become 1,2,3 and the new entry takes 0. Rows with a negative
@@ -45,14 +45,14 @@ Partial Public Class frmMain
                                       "and prnt_id = (select mnu_id from sysmnu where descr64 = 'Billing/Picking/Shipping' and m_type = 'M')), 0, 'F', '66960000010', 'WMS Pick Tickets', 'W' ,4  ", aCompany(i), "Fenbenex Product Updater")
                     Else
                         ' When the entry already exists, it is only moved to tree_level 4. This
-                        ' path does not set lUpdateCount.
+                        ' path does not set bMenuChanged.
                         SQLControl.ExecuteSQLwDB("update sysmnu set tree_level = 4 where descr64 = 'WMS Pick Tickets'", aCompany(i), "Fenbenex Product Updater")
                     End If
                 End If
 
                 If DLLRegister.bShipping Then
                     If CInt(SQLControl.GetOneValuewDB("select count(mnu_id) from sysmnu where descr64 = 'WMS Shipping'", aCompany(i))) = 0 Then
-                        lUpdateCount = True
+                        bMenuChanged = True
                         ' Same shift as for Pick Tickets, but under the 'Shipping' submenu. The
                         ' new entry takes seq_no 0 there.
                         SQLControl.ExecuteSQLwDB("update sysmnu set seq_no = seq_no + 1 " &
@@ -73,7 +73,7 @@ Partial Public Class frmMain
 
                 If DLLRegister.bPickPack Then
                     If CInt(SQLControl.GetOneValuewDB("select count(mnu_id) from sysmnu where descr64 = 'WMS Pick Pack'", aCompany(i))) = 0 Then
-                        lUpdateCount = True
+                        bMenuChanged = True
                         ' Pick Pack also goes to seq_no 0 under 'Shipping' and runs after WMS
                         ' Shipping. If both are new in the same run, Pick Pack ends at 0 and WMS
                         ' Shipping at 1.
@@ -93,7 +93,7 @@ Partial Public Class frmMain
                     ' Ship Address goes under the 'Customers' menu of A/R. It is matched by a menu
                     ' row that has a non-null fnc_id.
                     If CInt(SQLControl.GetOneValuewDB("select count(mnu_id) from sysmnu where descr64 = 'WMS Ship Address'", aCompany(i))) = 0 Then
-                        lUpdateCount = True
+                        bMenuChanged = True
                         ' This shift has no seq_no filter, so every child of Customers moves up
                         ' one. The insert below then uses the fixed seq_no 3.
                         SQLControl.ExecuteSQLwDB("update sysmnu set seq_no = seq_no + 1 where prnt_id = " &
@@ -108,7 +108,7 @@ Partial Public Class frmMain
                     End If
 
                     If CInt(SQLControl.GetOneValuewDB("select count(mnu_id) from sysmnu where descr64 = 'WMS Third Party Account'", aCompany(i))) = 0 Then
-                        lUpdateCount = True
+                        bMenuChanged = True
                         SQLControl.ExecuteSQLwDB("update sysmnu set seq_no = seq_no + 1 where prnt_id = " &
                                       "(select top 1 mnu_id from sysmnu where descr64 = 'Customers' and m_type = 'M' and fnc_id is not null and prnt_id = (select max(mnu_id) from sysmnu where descr64 = 'A/R' and m_type = 'M')) ", aCompany(i), "Fenbenex Product Updater")
                         ' Uses the same executable as Ship Address and WMS Setup, told apart only
@@ -126,7 +126,7 @@ Partial Public Class frmMain
 
                 If DLLRegister.bDist Then
                     If CInt(SQLControl.GetOneValuewDB("select count(mnu_id) from sysmnu where descr64 = 'WMS Tag Deployment'", aCompany(i))) = 0 Then
-                        lUpdateCount = True
+                        bMenuChanged = True
                         ' Only entries above seq_no 2 move, so positions 0 to 2 keep their place.
                         ' For example, 0,1,2,3,4 become 0,1,2,4,5 and Tag Deployment takes 3.
                         SQLControl.ExecuteSQLwDB("update sysmnu set seq_no = seq_no + 1 where prnt_id = " &
@@ -145,7 +145,7 @@ Partial Public Class frmMain
                 ' The Setup, User Setup and Documents entries have no license check and are
                 ' checked for every company.
                 If CInt(SQLControl.GetOneValuewDB("select count(mnu_id) from sysmnu where descr64 = 'WMS Setup'", aCompany(i))) = 0 Then
-                    lUpdateCount = True
+                    bMenuChanged = True
                     ' Entries above seq_no 3 under 'System Settings' move up one, which frees
                     ' position 4 for WMS Setup. The parent is picked with max(mnu_id), while the
                     ' insert's lookup expects a single 'System Settings' row.
@@ -162,7 +162,7 @@ Partial Public Class frmMain
                 End If
 
                 If CInt(SQLControl.GetOneValuewDB("select count(mnu_id) from sysmnu where descr64 = 'WMS User Setup'", aCompany(i))) = 0 Then
-                    lUpdateCount = True
+                    bMenuChanged = True
                     ' The shift frees positions from 4 upward, but this entry is placed at the
                     ' fixed seq_no 10 and not at the freed slot.
                     SQLControl.ExecuteSQLwDB("update sysmnu set seq_no = seq_no + 1 where prnt_id = " &
@@ -176,7 +176,7 @@ Partial Public Class frmMain
                 End If
 
                 If CInt(SQLControl.GetOneValuewDB("select count(mnu_id) from sysmnu where descr64 = 'WMS Documents'", aCompany(i))) = 0 Then
-                    lUpdateCount = True
+                    bMenuChanged = True
                     SQLControl.ExecuteSQLwDB("update sysmnu set seq_no = seq_no + 1 where prnt_id = " &
                                   "(select max(mnu_id) from sysmnu where descr64 = 'System Settings')" &
                                   " and seq_no > 3", aCompany(i), "Fenbenex Product Updater")
@@ -194,7 +194,7 @@ Partial Public Class frmMain
                 ' named 'POP' from being taken as the parent.
                 If DLLRegister.bPOP Then
                     If CInt(SQLControl.GetOneValuewDB("select count(mnu_id) from sysmnu where descr64 = 'WMS POP Pick Tickets'", aCompany(i))) = 0 Then
-                        lUpdateCount = True
+                        bMenuChanged = True
                         ' Same rule as Tag Deployment: entries above seq_no 2 move and the new
                         ' entry takes seq_no 3.
                         SQLControl.ExecuteSQLwDB("update sysmnu set seq_no = seq_no + 1 where prnt_id = " &
@@ -212,9 +212,9 @@ Partial Public Class frmMain
 
                 If DLLRegister.bPOP Then
                     ' The obsolete Backfill entry is removed from the POP menu when present.
-                    ' Because this changes the menu, it sets lUpdateCount.
+                    ' Because this changes the menu, it sets bMenuChanged.
                     If CInt(SQLControl.GetOneValuewDB("select count(mnu_id) from sysmnu where descr64 = 'WMS POP Backfill'", aCompany(i))) > 0 Then
-                        lUpdateCount = True
+                        bMenuChanged = True
 
                         Dim res As Integer = CInt(SQLControl.GetOneValuewDB("Delete sysmnu where descr64 = 'WMS POP Backfill'", aCompany(i)))
                     End If
@@ -225,7 +225,7 @@ Partial Public Class frmMain
                     ' If both are new in the same run, WMS POP ends at 3 and POP Pick Tickets at
                     ' 4.
                     If CInt(SQLControl.GetOneValuewDB("select count(mnu_id) from sysmnu where descr64 = 'WMS POP'", aCompany(i))) = 0 Then
-                        lUpdateCount = True
+                        bMenuChanged = True
                         SQLControl.ExecuteSQLwDB("update sysmnu set seq_no = seq_no + 1 where prnt_id = " &
                                       "(select max(mnu_id) from sysmnu where descr64 = 'Entries' " &
                                       "and prnt_id = (select max(mnu_id) from sysmnu where descr64 = 'POP' and m_type = 'M' and tree_level = 1)) and seq_no > 2 ", aCompany(i), "Fenbenex Product Updater")
@@ -240,9 +240,9 @@ Partial Public Class frmMain
                 End If
 
                 ' ewfCrc is the menu cache counter; raising it marks the menu tables as changed.
-                ' It is only bumped once lUpdateCount is set, which requires an insert or a
+                ' It is only bumped once bMenuChanged is set, which requires an insert or a
                 ' delete. tree_level repairs alone never set it.
-                If lUpdateCount Then
+                If bMenuChanged Then
                     SQLControl.ExecuteSQLwDB("UPDATE syscrc SET ewfCrc = ewfCrc + 1", aCompany(i), "Fenbenex Product Updater")
                 End If
             Next

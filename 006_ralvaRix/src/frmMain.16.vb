@@ -479,7 +479,7 @@ Partial Public Class frmMain
     ''' </summary>
     Public Function UpdateProgressionMenu(ByVal aUser() As String, ByVal sFileName As String) As Boolean
         Dim sProgMenu As String
-        Dim sPromMenuReplaced As String
+        Dim sProgMenuReplaced As String
         Dim iCounter As Integer
         Dim sReturn As String = ""
 
@@ -499,12 +499,12 @@ Partial Public Class frmMain
             For iCounter = 0 To UBound(aUser)
                 ' Every occurrence of the literal token <username> is replaced. The match is
                 ' case-sensitive, so a token spelled any other way reaches SQL unchanged.
-                sPromMenuReplaced = sProgMenu.Replace("<username>", aUser(iCounter))
+                sProgMenuReplaced = sProgMenu.Replace("<username>", aUser(iCounter))
 
                 If ScreensDB <> "" Then
-                    sReturn = SQLControl.ExecuteSQLwDB(sPromMenuReplaced, ScreensDB, "Fenbenex Product Updater")
+                    sReturn = SQLControl.ExecuteSQLwDB(sProgMenuReplaced, ScreensDB, "Fenbenex Product Updater")
                 Else
-                    sReturn = SQLControl.ExecuteSQLwDB(sPromMenuReplaced, "SCREENS", "Fenbenex Product Updater")
+                    sReturn = SQLControl.ExecuteSQLwDB(sProgMenuReplaced, "SCREENS", "Fenbenex Product Updater")
                 End If
 
                 ' A non-empty return from ExecuteSQLwDB is taken as a failure.

@@ -89,7 +89,7 @@ Partial Public Class frmMain
     Private Function GetAllSystemVersion() As Integer
         Dim sResult As String = String.Empty
         Dim sFileVersion As String = String.Empty
-        Dim iPos As Integer = 0
+        Dim iBuild As Integer = 0
 
         Try
             ' The path is built from the process's current directory, not from the executable's
@@ -97,19 +97,19 @@ Partial Public Class frmMain
             If File.Exists(System.Environment.CurrentDirectory & "\..\bin\Fenbenex.AllSystem.v4.1.dll") Then
                 Dim versionInfo1 = FileVersionInfo.GetVersionInfo(System.Environment.CurrentDirectory & "\..\bin\Fenbenex.AllSystem.v4.1.dll")
                 Dim parts1() As String = (versionInfo1.FileVersion).Split(".")
-                iPos = CType(CStr(parts1.GetValue(parts1.Length - 1)), Integer)
+                iBuild = CType(CStr(parts1.GetValue(parts1.Length - 1)), Integer)
             ElseIf File.Exists(System.Environment.CurrentDirectory & "\..\bin\Fenbenex.AllSystem.v3.0.dll") Then
                 Dim versionInfo2 = FileVersionInfo.GetVersionInfo(System.Environment.CurrentDirectory & "\..\bin\Fenbenex.AllSystem.v3.0.dll")
                 Dim parts2() As String = (versionInfo2.FileVersion).Split(".")
-                iPos = CType(CStr(parts2.GetValue(parts2.Length - 1)), Integer)
+                iBuild = CType(CStr(parts2.GetValue(parts2.Length - 1)), Integer)
             Else
-                iPos = -1
+                iBuild = -1
             End If
         Catch ex As Exception
             ReportError(txtCompany.Text, txtContract.Text, txtRelease.Text, "Class: " & Me.GetType.Name & " Method: " & MethodBase.GetCurrentMethod.ToString() & vbCrLf & "Error: " & ex.Message & vbCrLf & "Stack Trace: " & ex.StackTrace.ToString, sResult, ProductVersion)
         End Try
 
-        Return iPos
+        Return iBuild
     End Function
 
     Private Sub MinimumRequiredVersion()

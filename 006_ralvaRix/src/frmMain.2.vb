@@ -88,10 +88,10 @@ Partial Public Class frmMain
 
             ' The download runs on this thread, so the wait dialog needs a thread of its own to
             ' show meanwhile.
-            Dim Test As New Threading.Thread(AddressOf ShowDownloadingForm)
-            Test.Start()
+            Dim oWaitThread As New Threading.Thread(AddressOf ShowDownloadingForm)
+            oWaitThread.Start()
             SelfHealForMissingPURequiredFiles = GetiWshRuntimeLibraryFromServer(p_sRtnErr)
-            Test.Abort()
+            oWaitThread.Abort()
             ' A nonzero result from the download is passed back unchanged.
             If SelfHealForMissingPURequiredFiles <> 0 Then
                 DevExpress.XtraEditors.XtraMessageBox.Show(Me, _

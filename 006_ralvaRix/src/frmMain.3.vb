@@ -313,14 +313,14 @@ Partial Public Class frmMain
     ''' </summary>
     Private Function UpdateBatchTable(ByVal vAssortment As String, ByVal vVer As String, ByVal vBatch As String, ByVal vDate As String, ByVal vInstall As String, _
                                       ByVal vDB As String) As String
-        Dim vSQL, sVer, sAssortment, sBatch, sDate, sInstall As String
+        Dim sRtnErr, sVer, sAssortment, sBatch, sDate, sInstall As String
 
         sAssortment = vAssortment.Trim
         sVer = vVer.Trim
         sBatch = vBatch.Trim
         sDate = vDate.Trim
         sInstall = vInstall.Trim
-        vSQL = ""
+        sRtnErr = ""
         Try
             ' Only releases 3.0, 3.0c and 3.0d write a batch row. Any other release leaves
             ' wsHistUpdater unchanged.
@@ -337,11 +337,11 @@ Partial Public Class frmMain
                         ' FDate='Update', FDesc=install, FVersion=version and FDone=''. This order
                         ' differs from UpdateHistory.
                         sSQL = sSQL & " (contract,FStatus,FSize,FName,FDate,FDesc,FVersion,FDone ) values('" & sAssortment.Replace("'", "''") & "','Update','" & sBatch.Replace("'", "''") & "','" & sDate.Replace("'", "''") & "','Update','" & sInstall.Replace("'", "''") & "','" & sVer.Replace("'", "''") & "','')"
-                        vSQL = SQLControl.ExecuteSQLwDBODBC(sSQL, vDB)
+                        sRtnErr = SQLControl.ExecuteSQLwDBODBC(sSQL, vDB)
                     End If
             End Select
 
-            Return vSQL
+            Return sRtnErr
 
         Catch ex As Exception
             Dim strRtnVal As String = ""

@@ -214,7 +214,7 @@ ExitSub:
         Dim sConn As String = ""
         Dim sRtnConn As String = ""
         Dim bRtnConn As Boolean = True
-        Dim bRollback As Boolean = True
+        Dim bSuccess As Boolean = True
         Dim sTrans As String = ""
         Dim objCP As New cQueryProcessor
         Dim dsProjFavorites As New DataSet
@@ -257,7 +257,7 @@ ExitSub:
                             bFavorites = pObj_Project.GetFavorites(objCP, dsProjFavorites, sRtnConn)
 
                             If Not pObj_Project.ProcessProjectXML(objCP, vFileName, bIsFenbenex, sRtnConn) Then
-                                bRollback = False
+                                bSuccess = False
                                 sRtnErr = "UpdateProjectAll Error: " & sRtnConn & vbNewLine & vFileName
                                 objCP.RollbackSqlTransaction(sRtnErr)
                                 objCP.CloseConnection()
@@ -278,17 +278,17 @@ ExitSub:
                                 objCP.CloseConnection()
                             End If
                         Else
-                            bRollback = False
+                            bSuccess = False
                             sRtnErr = "Error in Connection String " & sRtnConn
                         End If
                     End If
                 Else
-                    bRollback = False
+                    bSuccess = False
                 End If
             Next
 
-            UpdateProjectAll = bRollback
-            Return (bRollback)
+            UpdateProjectAll = bSuccess
+            Return (bSuccess)
         Catch ex As Exception
             UpdateProjectAll = False
             sRtnErr = ex.Message & vbCrLf & vbCrLf & ex.StackTrace

@@ -340,10 +340,10 @@ Partial Public Class frmMain
     ''' </summary>
     Public Sub CreateProdUpdDB()
         Try
-            Dim bAnswer As String
-            bAnswer = SQLControl.GetOneValuewDBODBC("select count(1) from sys.objects where schema_name = 'FENBENEX' and object_name = 'WSPRODUCTUPDATER'", "")
+            Dim sCount As String
+            sCount = SQLControl.GetOneValuewDBODBC("select count(1) from sys.objects where schema_name = 'FENBENEX' and object_name = 'WSPRODUCTUPDATER'", "")
 
-            If bAnswer <> "0" Then Exit Sub
+            If sCount <> "0" Then Exit Sub
 
             SQLControl.ExecuteSQLwDBODBC("CREATE COLUMN TABLE FENBENEX.WSPRODUCTUPDATER(ITEMCODE VARCHAR(100),FILEVERSION Char(35),ATTACHMENT BLOB,REGISTER Char(1),TARGETDIR Char(100),CONTRACT Char(20),RELEASE Char(10),FILETYPE Char(1),WEBSERVICE Char(5)) UNLOAD PRIORITY 5 AUTO MERGE", "", "Fenbenex Product Updater")
         Catch ex As Exception

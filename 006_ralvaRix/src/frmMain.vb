@@ -81,7 +81,7 @@ Partial Public Class frmMain
             txtContract.Text = .Item("contract").ToString
             txtCompany.Text = .Item("company").ToString
             txtRelease.Text = .Item("release").ToString
-            ' The Tools toggles as saved; each one's CheckedChanged sets the flag that the jobs read.
+            ' The Tools toggles as saved; each one's CheckedChanged sets the flag that the updates read.
             MnuNoPrompt.Checked = .Item("DeskTopNoPrompt").ToString = "True"
             chkNoAcceleration.Checked = .Item("NoAcceleration").ToString = "True"
             chkValidateGAC.Checked = .Item("UpdValidateGac").ToString = "True"
