@@ -117,7 +117,7 @@ Public Class frmChooseCompany
             Return aCompanies
 
         Catch ex As Exception
-            DevExpress.XtraEditors.XtraMessageBox.Show(Me, CStr(System.Reflection.MethodInfo.GetCurrentMethod.Name) & " - " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            DevExpress.XtraEditors.XtraMessageBox.Show(Me, System.Reflection.MethodInfo.GetCurrentMethod.Name & " - " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Dim sError As String = ""
             DLLRegister.ReportError(DLLRegister.g_sCompany, DLLRegister.g_sContract, DLLRegister.g_sRelease, "Class: " & Me.GetType().Name() & " Method: " & System.Reflection.MethodInfo.GetCurrentMethod.ToString & vbNewLine & "Error: " & ex.Message & vbNewLine & "Stack Trace: " & ex.StackTrace.ToString, sError, Me.ProductVersion)
         End Try

@@ -307,7 +307,7 @@ CleanUp:
 
             ' New forms are always inserted as active (1).
             sSQL = "insert into wsforms (project,formid,formname,formdescription,formtype,category,XML,image,active) values (@Project,@FormID, @formname,@formdescription,@formtype,@category,@XML,@Image,"
-            sSQL = sSQL & CType(1, String) & ")"
+            sSQL = sSQL & "1)"
 
 
             Dim sqCmd As New SqlClient.SqlCommand(sSQL, Cnn)

@@ -741,7 +741,7 @@ Public Class frmUpdateTables
 
                 bwUpdateTables.ReportProgress(iRow)
 
-                If ImportImageProject(drFile.Item("fullpath".ToString.Trim), sError) = 0 Then
+                If ImportImageProject(drFile.Item("fullpath"), sError) = 0 Then
                     bSuccess = True
                 Else
                     bSuccess = False
@@ -992,8 +992,8 @@ Public Class frmUpdateTables
                 objImages.XXXHDPI = If(String.IsNullOrWhiteSpace(drImage.Item("XXXHDPI")), Nothing, Convert.FromBase64String(drImage.Item("XXXHDPI")))
                 ' Blank Width and Height become 0. Other values must fit in Int16, so 40000 throws
                 ' and the import returns -1.
-                objImages.Width = CShort(If(String.IsNullOrWhiteSpace(drImage.Item("Width")), 0S, Convert.ToInt16(drImage.Item("Width"))))
-                objImages.Height = CShort(If(String.IsNullOrWhiteSpace(drImage.Item("Height")), 0S, Convert.ToInt16(drImage.Item("Height"))))
+                objImages.Width = If(String.IsNullOrWhiteSpace(drImage.Item("Width")), 0S, Convert.ToInt16(drImage.Item("Width")))
+                objImages.Height = If(String.IsNullOrWhiteSpace(drImage.Item("Height")), 0S, Convert.ToInt16(drImage.Item("Height")))
 
                 iResult = objImages.Insert(CType(drImage.Item("ImageId"), Integer), CType(drImage.Item("Theme"), String), c_oConnectionInfo.SqlTransactionInUse, iNewImageId, sRtnErrMsg)
                 If iResult <> 0 Then
