@@ -207,7 +207,7 @@ Public Class TableMaint
                         ' iSize is used only for char. With iSize 10 this gives "char(10) null".
                         ' The server rejects sizes it does not allow, and that error comes back as
                         ' -1.
-                        sSQL = sTarget & " char(" & CType(iSize, Integer) & ") null"
+                        sSQL = sTarget & " char(" & iSize & ") null"
                     Case SqlDbType.DateTime
                         sSQL = sTarget & " DateTime null"
                     Case SqlDbType.Float

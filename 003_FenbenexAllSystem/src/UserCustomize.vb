@@ -1545,7 +1545,7 @@ Public Class UserCustomize
                                     Dim oUID As New Guid(sViewGuid)
                                     .Item("@ProcessID").Value = oUID
                                 Else
-                                    .Item("@ProcessID").Value = sViewGuid.ToString.ToUpper
+                                    .Item("@ProcessID").Value = sViewGuid.ToUpper
                                 End If
                             End If
                             .Item("@LanguageCode").Value = sLangCode.Replace("-", "_")
@@ -2381,7 +2381,7 @@ Public Class UserCustomize
                 Dim oProcessID = New Guid(sProcessID)
                 c_cmdReadByProIdLayoutName.Parameters("@ProcessID").Value = oProcessID
             Else
-                c_cmdReadByProIdLayoutName.Parameters("@ProcessID").Value = sProcessID.ToString.ToUpper
+                c_cmdReadByProIdLayoutName.Parameters("@ProcessID").Value = sProcessID.ToUpper
             End If
 
             c_cmdReadByProIdLayoutName.Parameters("@Name").Value = sLayoutName

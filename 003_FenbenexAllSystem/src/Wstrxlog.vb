@@ -603,7 +603,7 @@ Option Explicit On
 
                 oCommand.CommandText = GetReadSQL()
 
-                oCommand.Parameters.Add("@Id", SqlDbType.Int, 4).Value = CInt(iId)
+                oCommand.Parameters.Add("@Id", SqlDbType.Int, 4).Value = iId
 
                 iReturn = c_oDataConnection.SqlProcessor.ReturnSingleRow(oCommand, _
                                                                          bInTransaction, _
@@ -703,7 +703,7 @@ Option Explicit On
                 End If
 
                 'Get record primary key from collection object
-                oParamColl.Add("@Id", SqlDbType.Int, 4).Value = CInt(iId)
+                oParamColl.Add("@Id", SqlDbType.Int, 4).Value = iId
 
                 iReturn = c_oDataConnection.SqlProcessor.ProcessSQL(oCommand, _
                                                                     bInTransaction, _
@@ -755,7 +755,7 @@ Option Explicit On
 
                 oCommand.CommandText = GetDeleteSQL()
 
-                oCommand.Parameters.Add("@Id", SqlDbType.Int, 4).Value = CInt(iId)
+                oCommand.Parameters.Add("@Id", SqlDbType.Int, 4).Value = iId
 
                 iReturn = c_oDataConnection.SqlProcessor.ProcessSQL(oCommand, _
                                                                     bInTransaction, _

@@ -107,7 +107,7 @@ Namespace Global.Fenbenex.AllPrint
                 Dim eDocType As DocumentTypeEnum = DocumentTypeEnum.PDFReport
                 If sExt = "LBL" Then eDocType = DocumentTypeEnum.NiceLabelReport
                 If sExt = "WLB" OrElse sExt = "ZPL" Then eDocType = DocumentTypeEnum.ZPLReport
-                Dim iCopies As Integer = Math.Max(CInt(NumberOfCopies), 1)
+                Dim iCopies As Integer = Math.Max(NumberOfCopies, 1)
 
                 If Destination = DestinationEnum.crDTDefault Then
                     If eDocType = DocumentTypeEnum.ZPLReport Then
