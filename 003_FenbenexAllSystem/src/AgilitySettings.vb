@@ -294,6 +294,6 @@ Public Class SettingsAudit
     Private c_dtDateValue As Date = Nothing
     Private c_iLongValue As Integer = Nothing
     Private c_dDblValue As Double = Nothing
-    Private c_dUserName As String = Nothing
+    Private c_sUserName As String = Nothing
 
 End Class

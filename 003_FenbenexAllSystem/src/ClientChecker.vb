@@ -8,8 +8,8 @@ Public Class ClientChecker
     Private Const CLOCKSDB = "MSLLOCKDB"
     Private bUpdate As Boolean = False
     Private c_bDebugMode As Boolean = False
-    Dim StargetDir As String             'Documents Path
-    Dim sEpStr_Server As String = ""
+    Dim sTargetDir As String             'Documents Path
+    Dim sESServer As String = ""
     Dim sESDrive As String               'ES Drive
     Dim sESPath As String = ""               'Exact Path
     Dim sProgServer As String = ""
@@ -66,7 +66,7 @@ Public Class ClientChecker
             pCls_Sql = New Cls_SQLControl
 
             pCls_Update.GetSystemDate()
-            pCls_Update.GetESInfo(sEpStr_Server, sESPath, sESDrive)
+            pCls_Update.GetESInfo(sESServer, sESPath, sESDrive)
             pCls_Update.GetProgressionInfo(sProgServer, sProgPath, sProgDrive)
             pStr_WinDrive = pCls_Update.GetWinDrive
             regKey = pCls_Update.CreateFenbenexReg()

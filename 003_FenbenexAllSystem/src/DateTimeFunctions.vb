@@ -661,7 +661,7 @@
                     sAMPM = "AM"
                     Dim iHours As Short
                     iHours = Val(Left(sTempTime, 2))
-                    ' Hours above 12 are moved to the PM half, so 143005 becomes " 2:30:05 PM"
+                    ' Hours of 12 and above are moved to the PM half, so 143005 becomes " 2:30:05 PM"
                     ' before CDate parses it.
                     If iHours >= 12 Then
                         iHours = iHours - 12
@@ -709,10 +709,10 @@ OopsError:
 
             Dim sDateFormat As String = Space(2)
             Dim sTimeFormat As String = Space(2)
-            Dim TMPADDRESS As Long
+            Dim lUserLcid As Long
             Dim TMPVALUE As Long
 
-            TMPADDRESS = GetUserDefaultLCID()
+            lUserLcid = GetUserDefaultLCID()
 
             TMPVALUE = 1
 

@@ -1385,19 +1385,19 @@ Imports System.IO
    Public Function CheckDatabaseVersion(ByVal sConnString As String,
                                         ByRef eRtnDataBaseVersion As TrxEnums.MacolaVersion, ByRef sRtnErrMsg As String) As Integer
       '********************************************************************************
-      Dim icmpyCmpd As SqlClient.SqlCommand
+      Dim oCicmpyCmd As SqlClient.SqlCommand
       Dim cSqlClient As SqlClient.SqlConnection
 
-      icmpyCmpd = New SqlClient.SqlCommand("select table_name from INFORMATION_SCHEMA.tables where table_name = 'cicmpy'")
+      oCicmpyCmd = New SqlClient.SqlCommand("select table_name from INFORMATION_SCHEMA.tables where table_name = 'cicmpy'")
       cSqlClient = New SqlClient.SqlConnection(sConnString)
 
       Try
          Dim sResult As String
          'Attach the command object to the SQL connection.
-         icmpyCmpd.Connection = cSqlClient
+         oCicmpyCmd.Connection = cSqlClient
          '**Open the SQL Connection.
-         If icmpyCmpd.Connection.State <> ConnectionState.Open Then icmpyCmpd.Connection.Open()
-         sResult = CStr(icmpyCmpd.ExecuteScalar() & "").Trim.ToUpper
+         If oCicmpyCmd.Connection.State <> ConnectionState.Open Then oCicmpyCmd.Connection.Open()
+         sResult = CStr(oCicmpyCmd.ExecuteScalar() & "").Trim.ToUpper
          If sResult = "cicmpy".ToUpper Then
             eRtnDataBaseVersion = TrxEnums.MacolaVersion.VersionES
          Else

@@ -48,7 +48,7 @@ Public Class TrxTrace
             c_fAudit.vgStartup.DataSource = dtResults
         End If
     End Sub
-    Sub AddTextToAudit(iIndentLevel As Short, enunImagetype As frmTrxAudit.AuditImageType, sText As String, oSqlCommandObj As SqlCommand)
+    Sub AddTextToAudit(iIndentLevel As Short, eImageType As frmTrxAudit.AuditImageType, sText As String, oSqlCommandObj As SqlCommand)
         If c_bDoAuditTrail Then
             If IsNothing(c_fAudit) Then
                 c_fAudit = New frmTrxAudit
@@ -60,12 +60,12 @@ Public Class TrxTrace
             ' The total width is the length plus the indent, so exactly iIndentLevel spaces are
             ' added. For example, indent 2 turns "Save" into "  Save".
             sText = sText.PadLeft(sText.Length + iIndentLevel, " ")
-            c_fAudit.AddAuditLine(enunImagetype, sText, oSqlCommandObj)
+            c_fAudit.AddAuditLine(eImageType, sText, oSqlCommandObj)
         End If
 
     End Sub
 
-    Sub AddTextToAudit(iIndentLevel As Short, enunImagetype As frmTrxAudit.AuditImageType, sText As String)
+    Sub AddTextToAudit(iIndentLevel As Short, eImageType As frmTrxAudit.AuditImageType, sText As String)
         If c_bDoAuditTrail Then
             If IsNothing(c_fAudit) Then
                 c_fAudit = New frmTrxAudit
@@ -75,7 +75,7 @@ Public Class TrxTrace
                 End If
             End If
             sText = sText.PadLeft(sText.Length + iIndentLevel, " ")
-            c_fAudit.AddAuditLine(enunImagetype, sText)
+            c_fAudit.AddAuditLine(eImageType, sText)
         End If
     End Sub
 

@@ -893,13 +893,13 @@ Public Class WsSettings
 
                 ' The group parameter must be added before the name parameter, to match the order
                 ' of the ? markers.
-                Dim ohanaParp As Object = HANAProvider.GetNewHANAParameter(iStatus, sRtnErrMsg)
-                ohanaParp.Value = sSettingGroup
-                ohanaCmd.Parameters.Add(ohanaParp)
+                Dim ohanaParam As Object = HANAProvider.GetNewHANAParameter(iStatus, sRtnErrMsg)
+                ohanaParam.Value = sSettingGroup
+                ohanaCmd.Parameters.Add(ohanaParam)
 
-                ohanaParp = HANAProvider.GetNewHANAParameter(iStatus, sRtnErrMsg)
-                ohanaParp.Value = sSettingName
-                ohanaCmd.Parameters.Add(ohanaParp)
+                ohanaParam = HANAProvider.GetNewHANAParameter(iStatus, sRtnErrMsg)
+                ohanaParam.Value = sSettingName
+                ohanaCmd.Parameters.Add(ohanaParam)
 
                 ohanaDA.SelectCommand = ohanaCmd
                 c_oDataSet = New DataSet("Records")

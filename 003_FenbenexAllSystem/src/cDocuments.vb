@@ -600,7 +600,7 @@ Public Class cDocuments
     ''' Maps the stored NicelabelVersion to "6" or "2017"; any other value, no row, or an exception
     ''' gives "5". The setting is read again on every call, including each DoPrinting call.
     ''' </summary>
-    Private Function GetNicelLabelVerToUse() As String
+    Private Function GetNiceLabelVerToUse() As String
         Dim sCmdText As String = "select stringvalue from wssettings_sql where settingname = 'NicelabelVersion'"
         Dim drSettingsRow As System.Data.DataRow = Nothing
         Dim bRecFound As Boolean = False
@@ -611,23 +611,23 @@ Public Class cDocuments
                 If c_oSqlProcessor.ReturnSingleRow(cmdNicelabelVer, False, drSettingsRow, bRecFound, sErrMsg) = 0 Then
                     If bRecFound Then
                         If drSettingsRow("stringvalue").ToString.Trim = "6" Then
-                            GetNicelLabelVerToUse = "6"
+                            GetNiceLabelVerToUse = "6"
                             Exit Function
                         ElseIf drSettingsRow("stringvalue").ToString.Trim = "2017" Then ' FOR NICELABEL SDK V19
-                            GetNicelLabelVerToUse = "2017"
+                            GetNiceLabelVerToUse = "2017"
                             Exit Function
                         Else
-                            GetNicelLabelVerToUse = "5"
+                            GetNiceLabelVerToUse = "5"
                             Exit Function
                         End If
                     Else
-                        GetNicelLabelVerToUse = "5"
+                        GetNiceLabelVerToUse = "5"
                         Exit Function
                     End If
                 End If
             End Using
         Catch ex As Exception
-            GetNicelLabelVerToUse = "5"
+            GetNiceLabelVerToUse = "5"
         End Try
 
     End Function
@@ -676,7 +676,7 @@ Public Class cDocuments
                 End If
             End If
         End Using
-        Dim sNiceLabelVerToUse As String = GetNicelLabelVerToUse()
+        Dim sNiceLabelVerToUse As String = GetNiceLabelVerToUse()
         ' Each prefix contains '*', which Directory.GetFiles treats as a wildcard. The search for
         ' "<prefix> <tracking number>.pdf" therefore matches any run of characters at that point
         ' of the file name.
@@ -2178,7 +2178,7 @@ Public Class cDocuments
             Dim collPrinter As New Collection
 
             sStep = "PrintDocumentsInternal 12.1"
-            Dim sNicelabelToUseVersion As String = GetNicelLabelVerToUse()
+            Dim sNicelabelToUseVersion As String = GetNiceLabelVerToUse()
             sStep = "PrintDocumentsInternal 12.2"
             Dim NewReport = New Fenbenex.AllPrint.Report
             sStep = "PrintDocumentsInternal 12.3"
@@ -2983,7 +2983,7 @@ Public Class cDocuments
                                     ByVal bCollated As Boolean, _
                                     ByRef sRtnErrMsg As String) As Integer
 
-        Dim sNicelabelToUseVersion As String = GetNicelLabelVerToUse()
+        Dim sNicelabelToUseVersion As String = GetNiceLabelVerToUse()
         Dim NewReport = New Fenbenex.AllPrint.Report
         NewReport.NiceLabelVerToUse = sNicelabelToUseVersion
 
