@@ -144,8 +144,8 @@ Public NotInheritable Class HANAProvider
         Dim oSQLType As SqlDbType
         Dim iStart As Integer = 0
         Dim sStorage As String = ""
-        Dim iHANAParameterCount As Integer = 0
-        Dim sTemp As String = ""
+        Dim iRtn As Integer = 0
+        Dim sRtnErr As String = ""
 
         dtParameters.Columns.Add("Name")
         dtParameters.Columns.Add("Value")
@@ -201,7 +201,7 @@ Public NotInheritable Class HANAProvider
             ' Mid is 1-based, so "A = @Co AND" with iStart 4 becomes "A = ? AND".
             oHANACommand.CommandText = sStorage & "?" & Mid(oHANACommand.CommandText, iStart + Len(oRow("Name").ToString) + 1, Len(oHANACommand.CommandText))
 
-            Dim oHANAParameter As Object = HANAProvider.GetNewHANAParameter(iHANAParameterCount, sTemp)
+            Dim oHANAParameter As Object = HANAProvider.GetNewHANAParameter(iRtn, sRtnErr)
             ' Type was stored as Int16, so ToString gives the enum's number.
             oSQLType = CType(oRow("Type").ToString, SqlDbType)
 
@@ -321,10 +321,10 @@ Public NotInheritable Class HANAProvider
         ' A whitespace run, including tabs and newlines, becomes one space only when an even
         ' number of quote characters follows it, so "a   b 'x  y'" becomes "a b 'x  y'". Single
         ' and double quotes are counted together.
-        Dim rxListName As New Regex(sRegexPattern)
+        Dim rxWhitespace As New Regex(sRegexPattern)
         ' This step and the alias step run for both directions. Only the function renames depend
         ' on bHANA.
-        sSQL = rxListName.Replace(sSQL, " ")
+        sSQL = rxWhitespace.Replace(sSQL, " ")
 
         'Regular expressione find
         For Each oMatch In Regex.Matches(sSQL, sCleanupMatchPattern)
