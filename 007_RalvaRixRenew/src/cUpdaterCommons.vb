@@ -9,15 +9,15 @@ Public Class cUpdaterCommons
     ''' arguments are never reassigned here, so callers' strings stay unchanged.
     ''' </summary>
     Public Function StoreValueToFilesXml(ByRef sFilePath As String, _
-                                  ByRef sNodeName As String, _
+                                  ByRef sFileName As String, _
                                   ByRef sValue As String) As Boolean
         Dim bResult As Boolean = False
 
         Try
             If File.Exists(sFilePath) Then
-                bResult = UpdateFilesXml(sFilePath, sNodeName, sValue)
+                bResult = UpdateFilesXml(sFilePath, sFileName, sValue)
             Else
-                bResult = CreateFilesXml(sFilePath, sNodeName, sValue)
+                bResult = CreateFilesXml(sFilePath, sFileName, sValue)
             End If
         Catch ex As Exception
             bResult = False
@@ -29,7 +29,7 @@ Public Class cUpdaterCommons
     End Function 'StoreValueToFilesXml
 
     Public Function UpdateFilesXml(ByVal sFilePath As String, _
-                                ByVal sNodeName As String, _
+                                ByVal sFileName As String, _
                                 ByVal sValue As String) As Boolean
         Dim rows() As DataRow = Nothing
         Dim ds As DataSet = Nothing
@@ -41,22 +41,22 @@ Public Class cUpdaterCommons
             ' used below rather than looking it up by the name "Files".
             ds.ReadXml(sFilePath, XmlReadMode.Auto)
             If ds.Tables.Count = 0 Then
-                Call CreateFilesXml(sFilePath, sNodeName, sValue)
+                Call CreateFilesXml(sFilePath, sFileName, sValue)
             End If
             If ds.Tables(0).Rows.Count = 0 Then
-                Call CreateFilesXml(sFilePath, sNodeName, sValue)
+                Call CreateFilesXml(sFilePath, sFileName, sValue)
             End If
 
             ' Single quotes are doubled so a file name cannot break the filter expression, e.g.
             ' O'Brien.zip becomes File='O''Brien.zip'.
-            rows = ds.Tables(0).Select("File='" & Replace(sNodeName, "'", "''") & "'")
+            rows = ds.Tables(0).Select("File='" & Replace(sFileName, "'", "''") & "'")
 
             'if rows.Length is 0 - new value; else - old value - update
             If rows.Length > 0 Then
                 ' Only the first matching row is updated; any duplicates keep their old value.
                 rows(0).Item("AttachmentDateTime") = sValue
             Else
-                Call FilesXmlInsertEntry(ds, sNodeName, sValue)
+                Call FilesXmlInsertEntry(ds, sFileName, sValue)
             End If
 
             ds.Tables(0).AcceptChanges()
@@ -71,7 +71,7 @@ Public Class cUpdaterCommons
     End Function 'UpdateFilesXml
 
     Public Function CreateFilesXml(ByVal sFilePath As String, _
-                                ByVal sNodeName As String, _
+                                ByVal sFileName As String, _
                                 ByVal sValue As String) As Boolean
 
         Dim bReturn As Boolean = False
@@ -81,7 +81,7 @@ Public Class cUpdaterCommons
             'prepare
             ds = New DataSet
             Call Me.FilesXmlInitializeSchema(ds)
-            Call FilesXmlInsertEntry(ds, sNodeName, sValue)
+            Call FilesXmlInsertEntry(ds, sFileName, sValue)
             ds.WriteXml(sFilePath)
             bReturn = True
         Catch ex As Exception
@@ -94,15 +94,15 @@ Public Class cUpdaterCommons
 
 
 
-    Public Sub CreateFile(ByVal sTargetDir As String, _
-                             ByVal sAttachment() As Byte)
+    Public Sub CreateFile(ByVal sTargetFile As String, _
+                             ByVal arbytAttachment() As Byte)
 
         Dim iFilePosition As Integer = 0
         ' FileMode.Create overwrites an existing file at this path, so a changed attachment
         ' replaces the old copy.
-        Dim oFileStream As New FileStream(sTargetDir, FileMode.Create, FileAccess.Write)
+        Dim oFileStream As New FileStream(sTargetFile, FileMode.Create, FileAccess.Write)
 
-        oFileStream.Write(sAttachment, iFilePosition, sAttachment.Length)
+        oFileStream.Write(arbytAttachment, iFilePosition, arbytAttachment.Length)
         oFileStream.Close()
 
     End Sub 'CreateFile
@@ -184,7 +184,7 @@ Public Class cUpdaterCommons
                     ' string.
                     sValue = CType(rows(0).Item(sNodeName), String)
                     If Not IsNothing(sValue) Then
-                        Return CType(sValue, String)
+                        Return sValue
                     End If 'If Not IsNothing(sValue) Then
                 End If 'If rows.Length > 0 Then
             End If
@@ -192,7 +192,7 @@ Public Class cUpdaterCommons
             sValue = String.Empty
         End Try
 
-        Return CType(sValue, String)
+        Return sValue
     End Function 'FilesXmlFindValue
 #End Region
 

@@ -13,7 +13,7 @@ Public Class frmRenew
     Private m_oThreadLocal As Threading.Thread
     Private m_oDateFormat As IFormatProvider = New System.Globalization.CultureInfo("en-US", True)
     Private m_oCommons As cUpdaterCommons = Nothing
-    Private m_sFilesXmlDir As String = String.Empty
+    Private m_sFilesXmlPath As String = String.Empty
     Private m_sFenbenexAppDataDir As String = String.Empty
     Private dsSettings As DataSet = Nothing
 #End Region
@@ -25,7 +25,7 @@ Public Class frmRenew
         'Add any initialization after the InitializeComponent() call
         m_oCommons = New cUpdaterCommons
         m_sFenbenexAppDataDir = System.Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Fenbenex\Updater\"
-        m_sFilesXmlDir = m_sFenbenexAppDataDir & "Files.xml"
+        m_sFilesXmlPath = m_sFenbenexAppDataDir & "Files.xml"
         dsSettings = New DataSet("UpdaterSettings")
     End Sub
 #End Region
@@ -89,14 +89,13 @@ Public Class frmRenew
         Dim arbytContents() As Byte
         Dim intres As Integer
         Dim strSaveFile As String
-        Dim strRalvaRixRenew As String = String.Empty
+        Dim strRecordedDateTime As String = String.Empty
         Dim intpid As Integer
         Dim RenewReturn As String = System.Environment.CurrentDirectory
         Dim ProductUpdaterReturned As DataSet = Nothing
         Dim filename As String = ""
         Dim FilesArray(0) As String
         Dim FilesCounter As Integer = Nothing
-        Dim UpdaterVersionAvailable As String = ""
         Try
             lblUpdate.Text = "Checking Updater..."
             lblUpdate.Refresh()
@@ -131,11 +130,10 @@ Public Class frmRenew
             For Each dr In ProductUpdaterReturned.Tables(0).Rows
 
                 'Obtaining datetime from the local Files.xml
-                UpdaterVersionAvailable = m_oCommons.FilesXmlFindValue(m_sFilesXmlDir, "RalvaRix.exe", "AttachmentDateTime")
-                strRalvaRixRenew = UpdaterVersionAvailable
-                If strRalvaRixRenew <> "" Then
+                strRecordedDateTime = m_oCommons.FilesXmlFindValue(m_sFilesXmlPath, "RalvaRix.exe", "AttachmentDateTime")
+                If strRecordedDateTime <> "" Then
                     Try
-                        dtDate = Convert.ToDateTime(strRalvaRixRenew, m_oDateFormat)
+                        dtDate = Convert.ToDateTime(strRecordedDateTime, m_oDateFormat)
                     Catch ex As Exception
                         dtDate = CType("#12:00:00 AM#", Date)
                     End Try
@@ -180,7 +178,7 @@ Public Class frmRenew
                     m_oCommons.CreateFile(RenewReturn & "\" & dr("item"), arbytContents)
 
                     Try
-                        bReturn = m_oCommons.StoreValueToFilesXml(m_sFilesXmlDir, dr("item").ToString, dr("attachmentdatetime").ToString)
+                        bReturn = m_oCommons.StoreValueToFilesXml(m_sFilesXmlPath, dr("item").ToString, dr("attachmentdatetime").ToString)
                     Catch exUpdaterRenewFileSystem As Exception
                         MsgBox("Error in UpdaterRenew while working with the FileSystem (XML)." & vbNewLine & exUpdaterRenewFileSystem.Message, MsgBoxStyle.Critical)
                     End Try
