@@ -178,9 +178,9 @@ namespace SAPbobsCOM
                     table.Columns.Add(reader.GetName(i), reader.GetFieldType(i));
                 while (reader.Read())
                 {
-                    var values2 = new object[reader.FieldCount];
-                    reader.GetValues(values2);
-                    table.Rows.Add(values2);
+                    var rowValues = new object[reader.FieldCount];
+                    reader.GetValues(rowValues);
+                    table.Rows.Add(rowValues);
                 }
             }
             return table;
