@@ -15,7 +15,6 @@ Partial Public Class cSqlProcessor
                                            ByRef sRtnErrMsg As String) As Integer
 
         Dim iRtn As Integer
-        Dim oInternalCmdObject As SqlClient.SqlCommand
         Dim oInternalDataAdapter As SqlClient.SqlDataAdapter
         Dim oHANADataAdapter As Object
         Dim oHANACmdObject As Object
@@ -28,7 +27,6 @@ Partial Public Class cSqlProcessor
 
             GetTimeoutValue()
 
-            oInternalCmdObject = oCmdObject
 
             oInternalDataAdapter = New SqlClient.SqlDataAdapter
             bRtnRecordsFound = False

@@ -209,7 +209,6 @@ Public Class cSqlProcessorMacLock
 				Case Else
 					oCmdObject.Connection = oConnection
 			End Select
-			oCmdObject.CommandText = oCmdObject.CommandText
 			If oCmdObject.Connection.State <> ConnectionState.Open Then
 				oCmdObject.Connection.Open()
 			End If
@@ -236,7 +235,6 @@ Public Class cSqlProcessorMacLock
 				Case Else
 					oCmdObject.Connection = oConnection
 			End Select
-			oCmdObject.CommandText = oCmdObject.CommandText
 			If oCmdObject.Connection.State <> ConnectionState.Open Then
 				oCmdObject.Connection.Open()
 			End If

@@ -23,8 +23,7 @@ Public Class frmConnect
     Private f_sSelectedServer As String = ""
     Private f_sRtnCompanyName As String = ""
     ''' <summary>
-    ''' These hold the same values as the form heights set in Load, cmdOK, cmdCancel and cmdChange;
-    ''' keep them in step.
+    ''' The form heights that Load, cmdOK, cmdCancel and cmdChange set.
     ''' </summary>
     Private Const f_iSHOW_USER_PASSWORD As Short = 345
     Private Const f_iSHOW_SERVER_DATABASE As Short = 247
@@ -143,12 +142,12 @@ Public Class frmConnect
             End If
 
             ' 345 shows the user panel; 247 hides it.
-            Me.Height = 345
+            Me.Height = f_iSHOW_USER_PASSWORD
         Else
             f_bProgressionMode = False   'sets screen flag: not in progression user mode
             pnlFenbenexUserInfo.Visible = False
 
-            Me.Height = 247
+            Me.Height = f_iSHOW_SERVER_DATABASE
             If f_bAllowConnectionChange = False And f_bAgilityMode = False Then
                 cmbServers.Enabled = False   'if not allowed to change and not in agility mode, return database selected at login
                 cmbDataBases.Enabled = False
@@ -256,7 +255,7 @@ Public Class frmConnect
                 ' next OK click takes the Progression branch above.
                 f_bProgressionMode = True
                 pnlFenbenexUserInfo.Visible = True
-                Me.Height = 345
+                Me.Height = f_iSHOW_USER_PASSWORD
                 Me.Refresh()
 
                 ' Server and database are locked so the user is checked against the connection
@@ -283,7 +282,7 @@ Public Class frmConnect
             ' Abort is caught in FormClosing, which cancels the close.
             DialogResult = Windows.Forms.DialogResult.Abort
             f_bProgressionMode = False
-            Me.Height = 247
+            Me.Height = f_iSHOW_SERVER_DATABASE
             pnlFenbenexUserInfo.Visible = False
             ' KeepInLockMode starts True and only cmdChange clears it. After Edit was used,
             ' stepping back leaves the drop-downs editable.
@@ -476,7 +475,7 @@ Public Class frmConnect
     End Sub
     Private Sub cmdChange_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles cmdChange.Click
         f_bProgressionMode = False
-        Me.Height = 247
+        Me.Height = f_iSHOW_SERVER_DATABASE
         pnlFenbenexUserInfo.Visible = False
         ' Clearing the lock lets a later Cancel from the user step return with the drop-downs
         ' editable.
