@@ -120,7 +120,7 @@ Partial Public Class cSqlProcessor
     ''' Returns the first column of the first row of the query through the DI API recordset. Any
     ''' exception gives -1 with its message.
     ''' </summary>
-    Private Function SAPReturnSinglValue(ByVal sSQL As String, ByRef oObject As Object, ByRef sRtnErr As String) As Integer
+    Private Function SAPReturnSingleValue(ByVal sSQL As String, ByRef oObject As Object, ByRef sRtnErr As String) As Integer
         Dim iRtnCode As Integer
 
         Try
@@ -219,7 +219,7 @@ Partial Public Class cSqlProcessor
                 End If
 
                 oSqlCmd.CommandText = sSqlStatement
-                oSqlCmd.CommandTimeout = CInt(c_iDefaultTimeout)
+                oSqlCmd.CommandTimeout = c_iDefaultTimeout
 
                 If SystemType = SystemType.SAP Then
                     sTempData = oSqlCmd.ExecuteScalar

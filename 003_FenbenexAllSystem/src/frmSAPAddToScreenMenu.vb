@@ -24,10 +24,10 @@ Public Class frmSAPAddToScreenMenu
         Me.ShowDialog()
     End Function
 
-    Private Sub Form1_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        Dim sSQL As String = ""
+    Private Sub frmSAPAddToScreenMenu_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Dim sRtnErr As String = ""
         ' A nonzero result leaves the grid unbound; the error is not shown.
-        Call LoadCategories(sSQL)
+        Call LoadCategories(sRtnErr)
     End Sub
 
     ''' <summary>
@@ -37,7 +37,7 @@ Public Class frmSAPAddToScreenMenu
     Private Function LoadCategories(ByRef sRtnErr As String) As Integer
         Dim sSQL As String = ""
         Dim oDT As DataTable
-        Dim bUserQuery As Boolean = False
+        Dim bRecordsFound As Boolean = False
 
         sSQL = "select c.name as ""NAME"","
         ' Level 0 shows as Header, any other level as Detail.
@@ -51,7 +51,7 @@ Public Class frmSAPAddToScreenMenu
         sSQL = sSQL & "where p.processid = '" & Replace(c_sProcessID, "'", "''") & "' "
         sSQL = sSQL & "and c.isdeleted = 0"
 
-        LoadCategories = Conn.SqlProcessor.ReturnValues(sSQL, False, oDT, bUserQuery, sRtnErr)
+        LoadCategories = Conn.SqlProcessor.ReturnValues(sSQL, False, oDT, bRecordsFound, sRtnErr)
 
         If LoadCategories = 0 Then
             GridControl1.DataSource = oDT
@@ -66,7 +66,7 @@ Public Class frmSAPAddToScreenMenu
         Dim sRtnErr As String = ""
         Dim frmNew As New frmSAPAddB1RightClickMapping
 
-        If CShort(frmNew.LoadAdd(Conn, c_sProcessID, sRtnErr)) <> 0 Then
+        If frmNew.LoadAdd(Conn, c_sProcessID, sRtnErr) <> 0 Then
             MsgBox(sRtnErr)
         End If
 
@@ -77,7 +77,7 @@ Public Class frmSAPAddToScreenMenu
     Private Sub btDelete_Click_1(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btDelete.Click
         Dim sSQL As String = ""
         Dim sRtnErr As String = ""
-        Dim bUserQuery As Boolean = False
+        Dim bRecordsFound As Boolean = False
         Dim oCmd As New SqlClient.SqlCommand
 
         ' Both deletes run on this connection; either failing rolls back, and only both succeeding
