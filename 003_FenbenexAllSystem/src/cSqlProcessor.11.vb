@@ -28,7 +28,7 @@ Partial Public Class cSqlProcessor
         ' SqlException, so HANA and other failures leave it at 0.
         c_iSQLErrorNumber = 0
 
-        Dim g_oSqlCmd As SqlClient.SqlCommand
+        Dim oSqlCmd As SqlClient.SqlCommand
 
         Dim iRtnValue As Integer
 
@@ -37,7 +37,7 @@ Partial Public Class cSqlProcessor
             ' and 0 means no limit.
             GetTimeoutValue()
 
-            g_oSqlCmd = New SqlClient.SqlCommand
+            oSqlCmd = New SqlClient.SqlCommand
 
             Try
                 Select Case c_eDatabaseType
@@ -47,25 +47,25 @@ Partial Public Class cSqlProcessor
                             ' This call never starts a transaction; it only enlists the command in
                             ' one.
                             If Not SqlTransactionInUse(sRtnErrMsg) Then Return -1
-                            g_oSqlCmd.Connection = g_oSQLConnection
-                            g_oSqlCmd.Transaction = g_oSQLTransaction
+                            oSqlCmd.Connection = g_oSQLConnection
+                            oSqlCmd.Transaction = g_oSQLTransaction
                         Else
                             ' Filled only when empty, so a connection string set elsewhere is
                             ' kept.
                             If g_oSQLConnection2.ConnectionString.Trim = "" Then g_oSQLConnection2.ConnectionString = c_sCurrentConnString
-                            g_oSqlCmd.Connection = g_oSQLConnection2
+                            oSqlCmd.Connection = g_oSQLConnection2
                         End If
                     Case TrxEnums.DatabaseType.Maclock
                         If g_oSQLConnection2.ConnectionString.Trim = "" Then g_oSQLConnection2.ConnectionString = c_sCurrentConnString
-                        g_oSqlCmd.Connection = g_oSQLMacLockConnection
+                        oSqlCmd.Connection = g_oSQLMacLockConnection
                     Case TrxEnums.DatabaseType.Fenbenex
                         If bInTransaction Then
                             If Not SqlTransactionInUse(sRtnErrMsg) Then Return -1
-                            g_oSqlCmd.Connection = g_oSQLConnection
-                            g_oSqlCmd.Transaction = g_oSQLTransaction
+                            oSqlCmd.Connection = g_oSQLConnection
+                            oSqlCmd.Transaction = g_oSQLTransaction
                         Else
                             If g_oSQLConnection2.ConnectionString.Trim = "" Then g_oSQLConnection2.ConnectionString = c_sCurrentConnString
-                            g_oSqlCmd.Connection = g_oSQLConnection2
+                            oSqlCmd.Connection = g_oSQLConnection2
                         End If
                     Case Else
                 End Select
@@ -73,8 +73,8 @@ Partial Public Class cSqlProcessor
                 ' The open, the isolation level and the database switch happen only when the
                 ' connection is not already open. A connection reused while open keeps whatever
                 ' was set when it was first opened.
-                If Not (g_oSqlCmd.Connection.State = ConnectionState.Open) Then
-                    g_oSqlCmd.Connection.Open()
+                If Not (oSqlCmd.Connection.State = ConnectionState.Open) Then
+                    oSqlCmd.Connection.Open()
                     ' The isolation level is a session setting and lasts as long as the connection
                     ' stays open. That is why it is sent only when the non-transaction connection
                     ' is kept between calls.
@@ -87,13 +87,13 @@ Partial Public Class cSqlProcessor
                     ' c_sNewDatabase is a one-shot request. It is applied right after the
                     ' connection opens and then cleared. If the connection was already open, the
                     ' request stays pending until the next open.
-                    If Not c_sNewDatabase.Trim = "" Then g_oSqlCmd.Connection.ChangeDatabase(c_sNewDatabase)
+                    If Not c_sNewDatabase.Trim = "" Then oSqlCmd.Connection.ChangeDatabase(c_sNewDatabase)
                     c_sNewDatabase = ""
                 End If
 
-                g_oSqlCmd.CommandText = sSqlStatement
-                g_oSqlCmd.CommandTimeout = c_iDefaultTimeout
-                g_oSqlCmd.ExecuteNonQuery()
+                oSqlCmd.CommandText = sSqlStatement
+                oSqlCmd.CommandTimeout = c_iDefaultTimeout
+                oSqlCmd.ExecuteNonQuery()
                 Return 0
             Catch e As SqlException
                 c_iSQLErrorNumber = e.Number
@@ -303,56 +303,56 @@ Partial Public Class cSqlProcessor
         c_iSQLErrorNumber = 0
         ' Reset first so that every failure path reports 0 rows.
         iRtnRecordAffected = 0
-        Dim g_oSQLCmd As SqlClient.SqlCommand
+        Dim oSQLCmd As SqlClient.SqlCommand
 
         Dim iRtnValue As Integer
 
         If Me.SystemType = TrxEnums.SystemType.SQL Then
             GetTimeoutValue()
 
-            g_oSQLCmd = New SqlClient.SqlCommand
+            oSQLCmd = New SqlClient.SqlCommand
 
             Try
                 Select Case c_eDatabaseType
                     Case TrxEnums.DatabaseType.CompanyData
                         If bInTransaction Then
                             If Not SqlTransactionInUse(sRtnErrMsg) Then Return -1
-                            g_oSQLCmd.Connection = g_oSQLConnection
-                            g_oSQLCmd.Transaction = g_oSQLTransaction
+                            oSQLCmd.Connection = g_oSQLConnection
+                            oSQLCmd.Transaction = g_oSQLTransaction
                         Else
                             If g_oSQLConnection2.ConnectionString.Trim = "" Then g_oSQLConnection2.ConnectionString = c_sCurrentConnString
-                            g_oSQLCmd.Connection = g_oSQLConnection2
+                            oSQLCmd.Connection = g_oSQLConnection2
                         End If
                     Case TrxEnums.DatabaseType.Maclock
                         If g_oSQLConnection2.ConnectionString.Trim = "" Then g_oSQLConnection2.ConnectionString = c_sCurrentConnString
-                        g_oSQLCmd.Connection = g_oSQLMacLockConnection
+                        oSQLCmd.Connection = g_oSQLMacLockConnection
                     Case TrxEnums.DatabaseType.Fenbenex
                         If bInTransaction Then
                             If Not SqlTransactionInUse(sRtnErrMsg) Then Return -1
-                            g_oSQLCmd.Connection = g_oSQLConnection
-                            g_oSQLCmd.Transaction = g_oSQLTransaction
+                            oSQLCmd.Connection = g_oSQLConnection
+                            oSQLCmd.Transaction = g_oSQLTransaction
                         Else
                             If g_oSQLConnection2.ConnectionString.Trim = "" Then g_oSQLConnection2.ConnectionString = c_sCurrentConnString
-                            g_oSQLCmd.Connection = g_oSQLConnection2
+                            oSQLCmd.Connection = g_oSQLConnection2
                         End If
                     Case Else
                 End Select
 
-                If Not (g_oSQLCmd.Connection.State = ConnectionState.Open) Then
-                    g_oSQLCmd.Connection.Open()
+                If Not (oSQLCmd.Connection.State = ConnectionState.Open) Then
+                    oSQLCmd.Connection.Open()
                     If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen Then
                         Dim l_oSQLCommand As New SqlClient.SqlCommand("set transaction isolation level READ UNCOMMITTED")
                         l_oSQLCommand.Connection = g_oSQLConnection2
                         l_oSQLCommand.ExecuteNonQuery()
                     End If
-                    If Not c_sNewDatabase.Trim = "" Then g_oSQLCmd.Connection.ChangeDatabase(c_sNewDatabase)
+                    If Not c_sNewDatabase.Trim = "" Then oSQLCmd.Connection.ChangeDatabase(c_sNewDatabase)
                     c_sNewDatabase = ""
                 End If
-                g_oSQLCmd.CommandText = sSqlStatement
-                g_oSQLCmd.CommandTimeout = c_iDefaultTimeout
+                oSQLCmd.CommandText = sSqlStatement
+                oSQLCmd.CommandTimeout = c_iDefaultTimeout
                 ' ExecuteNonQuery returns -1 for statements other than INSERT, UPDATE or DELETE,
                 ' and also when SET NOCOUNT ON is active. A -1 here does not mean failure.
-                iRtnRecordAffected = g_oSQLCmd.ExecuteNonQuery()
+                iRtnRecordAffected = oSQLCmd.ExecuteNonQuery()
                 Return 0
             Catch e As SqlException
                 c_iSQLErrorNumber = e.Number

@@ -192,8 +192,8 @@ Partial Public Class cSqlProcessor
                         If oSqlCmd.Connection.State <> ConnectionState.Open Then
                             oSqlCmd.Connection.Open()
                             If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen Then
-                                Dim ocn As SqlCommand = New SqlCommand("set transaction isolation level READ UNCOMMITTED", g_oSQLConnection2)
-                                ocn.ExecuteNonQuery()
+                                Dim oReadUncommittedCmd As SqlCommand = New SqlCommand("set transaction isolation level READ UNCOMMITTED", g_oSQLConnection2)
+                                oReadUncommittedCmd.ExecuteNonQuery()
                             End If
                             If c_sNewDatabase.Trim <> "" Then
                                 oSqlCmd.Connection.ChangeDatabase(c_sNewDatabase)
@@ -283,8 +283,8 @@ Partial Public Class cSqlProcessor
                     If oSqlCmd.Connection.State <> ConnectionState.Open Then
                         oSqlCmd.Connection.Open()
                         If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen Then
-                            Dim ocn As SqlCommand = New SqlCommand("set transaction isolation level READ UNCOMMITTED", g_oSQLConnection2)
-                            ocn.ExecuteNonQuery()
+                            Dim oReadUncommittedCmd As SqlCommand = New SqlCommand("set transaction isolation level READ UNCOMMITTED", g_oSQLConnection2)
+                            oReadUncommittedCmd.ExecuteNonQuery()
                         End If
                         If c_sNewDatabase.Trim <> "" Then
                             oSqlCmd.Connection.ChangeDatabase(c_sNewDatabase)

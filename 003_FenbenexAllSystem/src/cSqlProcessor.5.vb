@@ -236,9 +236,9 @@ Partial Public Class cSqlProcessor
                         'Set the Transaction Isolation Level to Read Uncommited if Readuncommitted scope was instantiated in the calling "form"
                         '                    ...and it is a "leave open" call
 
-                        Dim iSQLCmd As New SqlClient.SqlCommand("set transaction isolation level READ UNCOMMITTED")
-                        iSQLCmd.Connection = g_oSQLConnection2
-                        iSQLCmd.ExecuteNonQuery()
+                        Dim oReadUncommittedCmd As New SqlClient.SqlCommand("set transaction isolation level READ UNCOMMITTED")
+                        oReadUncommittedCmd.Connection = g_oSQLConnection2
+                        oReadUncommittedCmd.ExecuteNonQuery()
 
                     End If
 
@@ -392,9 +392,9 @@ Partial Public Class cSqlProcessor
                                 'Set the Transaction Isolation Level to Read Uncommited if Readuncommitted scope was instantiated in the calling "form"
                                 '                    ...and it is a "leave open" call
 
-                                Dim iSQLCmd As New SqlClient.SqlCommand("set transaction isolation level READ UNCOMMITTED")
-                                iSQLCmd.Connection = g_oSQLConnection2
-                                iSQLCmd.ExecuteNonQuery()
+                                Dim oReadUncommittedCmd As New SqlClient.SqlCommand("set transaction isolation level READ UNCOMMITTED")
+                                oReadUncommittedCmd.Connection = g_oSQLConnection2
+                                oReadUncommittedCmd.ExecuteNonQuery()
 
                             End If
 
@@ -521,9 +521,9 @@ Partial Public Class cSqlProcessor
                             'Set the Transaction Isolation Level to Read Uncommited if Readuncommitted scope was instantiated in the calling "form"
                             '                    ...and it is a "leave open" call
 
-                            Dim iSQLCmd As New SqlClient.SqlCommand("set transaction isolation level READ UNCOMMITTED")
-                            iSQLCmd.Connection = g_oSQLConnection2
-                            iSQLCmd.ExecuteNonQuery()
+                            Dim oReadUncommittedCmd As New SqlClient.SqlCommand("set transaction isolation level READ UNCOMMITTED")
+                            oReadUncommittedCmd.Connection = g_oSQLConnection2
+                            oReadUncommittedCmd.ExecuteNonQuery()
 
                         End If
 

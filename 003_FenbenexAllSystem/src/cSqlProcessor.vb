@@ -337,17 +337,17 @@ Partial Public Class cSqlProcessor
             ' This date is the lowest value a SQL Server datetime can hold. It is returned when
             ' the row is not read.
             dCurrentServerDate = #1/1/1753#
-            Dim dtReader As DataRow = Nothing
-            Dim bIsEOF As Boolean = False
+            Dim drRow As DataRow = Nothing
+            Dim bRowFound As Boolean = False
             Dim sErrMsg As String = ""
             Dim sSQL As String = "select cast(getdate() as datetime)"
             If g_eSystemType = TrxEnums.SystemType.HANA Then
                 sSQL = "SELECT CURRENT_DATE ""datetime"" FROM DUMMY"
             End If
-            ReturnSingleRow(sSQL, False, dtReader, bIsEOF, sErrMsg)
-            ' The row is read only when bIsEOF comes back True.
-            If bIsEOF Then
-                dCurrentServerDate = CType(dtReader(0), DateTime)
+            ReturnSingleRow(sSQL, False, drRow, bRowFound, sErrMsg)
+            ' The row is read only when bRowFound comes back True.
+            If bRowFound Then
+                dCurrentServerDate = CType(drRow(0), DateTime)
             End If
             ' Keeps only the date part by formatting to a short date string and parsing it back,
             ' both in the current culture. If no row was read, this yields 1/1/1753 at midnight.
@@ -360,27 +360,27 @@ Partial Public Class cSqlProcessor
         Get
             Dim dCurrentServerTime As DateTime
             dCurrentServerTime = #1/1/1753#
-            Dim dtReader As DataRow = Nothing
-            Dim bIsEOF As Boolean = False
+            Dim drRow As DataRow = Nothing
+            Dim bRowFound As Boolean = False
             Dim sErrMsg As String = ""
             Dim sSQL As String = "select cast(getdate() as datetime)"
             If g_eSystemType = TrxEnums.SystemType.HANA Then
                 sSQL = "SELECT CURRENT_TIME ""datetime"" FROM DUMMY"
             End If
-            ReturnSingleRow(sSQL, False, dtReader, bIsEOF, sErrMsg)
-            ' The row is read only when bIsEOF comes back True.
-            If bIsEOF Then
+            ReturnSingleRow(sSQL, False, drRow, bRowFound, sErrMsg)
+            ' The row is read only when bRowFound comes back True.
+            If bRowFound Then
                 If g_eSystemType = TrxEnums.SystemType.HANA Then
                     ' HANA returns CURRENT_TIME as a TimeSpan. Only whole hours, minutes and
                     ' seconds are added, so 14:05:09.123 becomes 1/1/1900 14:05:09 and the
                     ' milliseconds are dropped.
                     dCurrentServerTime = DateSerial(1900, 1, 1)
-                    Dim datetimeValue As TimeSpan = CType(dtReader(0), TimeSpan)
+                    Dim datetimeValue As TimeSpan = CType(drRow(0), TimeSpan)
                     dCurrentServerTime = dCurrentServerTime.AddHours(datetimeValue.Hours)
                     dCurrentServerTime = dCurrentServerTime.AddMinutes(datetimeValue.Minutes)
                     dCurrentServerTime = dCurrentServerTime.AddSeconds(datetimeValue.Seconds)
                 Else
-                    dCurrentServerTime = CType(dtReader(0), DateTime)
+                    dCurrentServerTime = CType(drRow(0), DateTime)
                     ' Moves the time of day onto 1/1/1900 and keeps milliseconds. For example,
                     ' 2024-03-05 14:05:09.123 becomes 1/1/1900 14:05:09.123. The literal 1/1
                     ' parses the same whether the culture puts month or day first.

@@ -533,10 +533,10 @@ Class cUserCheck
 
                 Dim sVtoolsProgressData As String = GetWinDrive() & "ProgramData\Progression\Settings\vtools.ini"
                 ' Check vtools.ini in progress common folder
-                Dim oUserProfileInfo_personalsetting As New IO.DirectoryInfo(System.Environment.ExpandEnvironmentVariables("%WinDir%"))
+                Dim oWindowsDirInfo As New IO.DirectoryInfo(System.Environment.ExpandEnvironmentVariables("%WinDir%"))
 
                 Dim oUserProfileInfo As IO.DirectoryInfo = New IO.DirectoryInfo(System.Environment.ExpandEnvironmentVariables("%UserProfile%"))
-                sWindowsDir = oUserProfileInfo_personalsetting.FullName
+                sWindowsDir = oWindowsDirInfo.FullName
                 ' Try to get the path from the current user profile
                 sVtoolsUserProfile = Mid(sWindowsDir, 1, 3) & "Documents and Settings\" & oUserProfileInfo.Name & "\Windows\vtools.ini"
                 If System.IO.File.Exists(sVtoolsUserProfile) Then

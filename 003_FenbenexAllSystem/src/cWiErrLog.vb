@@ -197,25 +197,25 @@ Public Class cWiErrLog
                 ' Parameters are built on a SqlClient command because AssignFieldProperties
                 ' accepts only a SqlParameterCollection. ConvertHANACommandObject then receives
                 ' both commands before the HANA one executes.
-                Dim oHANACmd As New System.Data.SqlClient.SqlCommand
-                Dim oCmd
+                Dim oSqlCmd As New System.Data.SqlClient.SqlCommand
+                Dim oHANACmd
 
                 'get the Hana command object 
-                oCmd = GetNewHANACommand(iRet, sRtnErrMsg)
+                oHANACmd = GetNewHANACommand(iRet, sRtnErrMsg)
                 If iRet <> 0 Then Return iRet
-                oCmd.Connection = c_oHANAConnection
+                oHANACmd.Connection = c_oHANAConnection
 
-                oHANACmd.CommandText = GetInsertSQL()
+                oSqlCmd.CommandText = GetInsertSQL()
 
                 ' The HANA connection is shared across calls, so it is opened only when it is not
                 ' already open.
-                If oCmd.Connection.State <> ConnectionState.Open Then
-                    oCmd.Connection.Open()
+                If oHANACmd.Connection.State <> ConnectionState.Open Then
+                    oHANACmd.Connection.Open()
                 End If
-                iRet = AssignFieldProperties(oHANACmd.Parameters, sRtnErrMsg)
+                iRet = AssignFieldProperties(oSqlCmd.Parameters, sRtnErrMsg)
                 If iRet <> 0 Then Return iRet
-                ConvertHANACommandObject(oHANACmd, oCmd)
-                Dim iRows As Short = oCmd.ExecuteNonQuery
+                ConvertHANACommandObject(oSqlCmd, oHANACmd)
+                Dim iRows As Short = oHANACmd.ExecuteNonQuery
                 'need to release the connection after each command 
                 c_oHANAConnection.Close()
             Else
@@ -254,15 +254,15 @@ Public Class cWiErrLog
     ''' </summary>
     Public Function SaveTextToFile(ByVal strData As String, ByVal FullPath As String, Optional ByVal ErrInfo As String = "") As Boolean
         Dim bAns As Boolean = False
-        Dim objReader As System.IO.StreamWriter
+        Dim objWriter As System.IO.StreamWriter
         Try
             Dim fi As New System.IO.FileInfo(FullPath)
-            objReader = System.IO.File.AppendText(FullPath)
+            objWriter = System.IO.File.AppendText(FullPath)
 
-            objReader.WriteLine(" ")
-            objReader.Write(strData)
-            objReader.WriteLine(" ")
-            objReader.Close()
+            objWriter.WriteLine(" ")
+            objWriter.Write(strData)
+            objWriter.WriteLine(" ")
+            objWriter.Close()
             bAns = True
         Catch Ex As Exception
             ErrInfo = Ex.Message

@@ -29,8 +29,8 @@ Public Class clsNetAPI32
 
         Dim lRtnCode As Integer, lBufPtr As IntPtr, lServerInfo100 As SERVER_INFO_100
         Dim lEntriesRead As Integer, lTotalEntries As Integer
-        Dim lPrefMaxLen As Integer, lResumeHandle As Integer
-        Dim lServerTypes As Integer, lCurrentEntry As Integer
+        Dim lLevel As Integer, lResumeHandle As Integer
+        Dim lPrefMaxLen As Integer, lCurrentEntry As Integer
         Dim objSQLServer2 As Object
         Dim objSQLApp2 As Object, objSqlServersList As Object, intListCount As Short
         Dim intLoop As Short, strCurrentServer As String
@@ -78,10 +78,10 @@ Cont_Process:
 
         lRtnCode = 0
         lBufPtr = Nothing
-        lPrefMaxLen = 100
+        lLevel = 100
         lEntriesRead = 0
         lTotalEntries = 0
-        lServerTypes = -1
+        lPrefMaxLen = -1
         lCurrentEntry = 0
         lResumeHandle = 0
         colServersList = New System.Collections.Specialized.StringCollection()
@@ -89,9 +89,9 @@ Cont_Process:
         ' the SQL-DMO path failed are dropped.
         colSQLServers = New Collection
         lRtnCode = NetServerEnum(Nothing, _
-                                  lPrefMaxLen, _
+                                  lLevel, _
                                   lBufPtr, _
-                                  lServerTypes, _
+                                  lPrefMaxLen, _
                                   lEntriesRead, _
                                   lTotalEntries, _
                                   SV_TYPE_SQLSERVER, _

@@ -276,10 +276,10 @@ Public Class frmAbout
             sSQL &= "where FDate = 'Update' and ltrim(ISNULL(fsize,''))<> '' "
             oCommand = New SqlClient.SqlCommand(sSQL)
 
-            Dim bEOF As Boolean = False
+            Dim bFound As Boolean = False
             Dim sMsg As String = ""
-            If f_oDataConnection.SqlProcessor.ReturnSingleRow(oCommand, False, oDataRow, bEOF, sMsg) = 0 Then
-                If bEOF Then
+            If f_oDataConnection.SqlProcessor.ReturnSingleRow(oCommand, False, oDataRow, bFound, sMsg) = 0 Then
+                If bFound Then
                     vBatch = oDataRow("fsize").ToString.Trim
                 End If
             End If

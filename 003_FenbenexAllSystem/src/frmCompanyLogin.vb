@@ -99,14 +99,14 @@ Public Class frmCompanyLogin
     End Sub
 
     Private Sub RefreshDisplay()
-        Dim sImage As Global.System.Drawing.Image
+        Dim oImage As Global.System.Drawing.Image
         Select Case f_ePackage
-            Case FenbenexApplication.Agility : sImage = My.Resources.Resources.Agility_Login
-            Case FenbenexApplication.AgilityDesigner : sImage = My.Resources.Resources.AgilityDS_Login
-            Case FenbenexApplication.FormStudio : sImage = My.Resources.Resources.FS_Login
-            Case Else : sImage = My.Resources.Resources.Agility_Login
+            Case FenbenexApplication.Agility : oImage = My.Resources.Resources.Agility_Login
+            Case FenbenexApplication.AgilityDesigner : oImage = My.Resources.Resources.AgilityDS_Login
+            Case FenbenexApplication.FormStudio : oImage = My.Resources.Resources.FS_Login
+            Case Else : oImage = My.Resources.Resources.Agility_Login
         End Select
-        Me.picAgilitySplash.Image = sImage
+        Me.picAgilitySplash.Image = oImage
     End Sub
     Private Sub frmCompanyLogin_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
@@ -136,11 +136,11 @@ Public Class frmCompanyLogin
 
         Try
 
-            Dim sFolderName As String = ""
+            Dim sErrMsg As String = ""
             Dim sTargetFolder As String = ""
 
-            If f_oTrxComm.GetFenbenexAppFolder(TrxCommon.SettingsFolderType.AgilityRoot, sTargetFolder, sFolderName) <> 0 Then
-                XtraMessageBox.Show(Me.LookAndFeel, "Error getting user Agility path:" & sFolderName, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If f_oTrxComm.GetFenbenexAppFolder(TrxCommon.SettingsFolderType.AgilityRoot, sTargetFolder, sErrMsg) <> 0 Then
+                XtraMessageBox.Show(Me.LookAndFeel, "Error getting user Agility path:" & sErrMsg, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
 
@@ -202,11 +202,11 @@ Public Class frmCompanyLogin
         'first load the company list
         Try
 
-            Dim sFolderName As String = ""
+            Dim sErrMsg As String = ""
             Dim sTargetFolder As String = ""
 
-            If f_oTrxComm.GetFenbenexAppFolder(TrxCommon.SettingsFolderType.AgilityRoot, sTargetFolder, sFolderName) <> 0 Then
-                XtraMessageBox.Show(Me.LookAndFeel, "Error getting user Agility path:" & sFolderName, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If f_oTrxComm.GetFenbenexAppFolder(TrxCommon.SettingsFolderType.AgilityRoot, sTargetFolder, sErrMsg) <> 0 Then
+                XtraMessageBox.Show(Me.LookAndFeel, "Error getting user Agility path:" & sErrMsg, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
 
@@ -262,11 +262,11 @@ Public Class frmCompanyLogin
             sDatabase = frm.SelectedDatabase
             sSQLServer = frm.SelectedServer
             sCompanyName = frm.CompanyName
-            Dim sFolderName As String = ""
+            Dim sErrMsg As String = ""
             Dim sTargetFolder As String = ""
 
-            If f_oTrxComm.GetFenbenexAppFolder(TrxCommon.SettingsFolderType.AgilityRoot, sTargetFolder, sFolderName) <> 0 Then
-                XtraMessageBox.Show(Me.LookAndFeel, "Error getting user Agility path:" & sFolderName, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If f_oTrxComm.GetFenbenexAppFolder(TrxCommon.SettingsFolderType.AgilityRoot, sTargetFolder, sErrMsg) <> 0 Then
+                XtraMessageBox.Show(Me.LookAndFeel, "Error getting user Agility path:" & sErrMsg, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
 
@@ -351,11 +351,11 @@ Public Class frmCompanyLogin
             ' leaves the grid without a refresh.
             dr.Table.AcceptChanges()
 
-            Dim sFolderName As String = ""
+            Dim sErrMsg As String = ""
             Dim sTargetFolder As String = ""
 
-            If f_oTrxComm.GetFenbenexAppFolder(TrxCommon.SettingsFolderType.AgilityRoot, sTargetFolder, sFolderName) <> 0 Then
-                XtraMessageBox.Show(Me.LookAndFeel, "Error getting user Agility path:" & sFolderName, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
+            If f_oTrxComm.GetFenbenexAppFolder(TrxCommon.SettingsFolderType.AgilityRoot, sTargetFolder, sErrMsg) <> 0 Then
+                XtraMessageBox.Show(Me.LookAndFeel, "Error getting user Agility path:" & sErrMsg, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
                 Exit Sub
             End If
 

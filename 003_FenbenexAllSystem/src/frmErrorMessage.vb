@@ -14,7 +14,7 @@ Public Class frmErrorMessage
     ''' replaced.
     ''' </summary>
     Public Sub SetErrorObjectValues(ByVal bShowFenbenexLogo As Boolean, ByVal f_oErrorObject As FenbenexErrorObject, ByVal sTechnicalErrMsg As String)
-        Dim bReturn As Boolean = False
+        Dim bHasDetail As Boolean = False
         ' Start collapsed so the detail memo stays hidden until Detail is clicked. This must come
         ' before the help-panel shrink below, which subtracts from it.
         Me.Height = f_iCOLLAPSED_HEIGHT
@@ -47,70 +47,70 @@ Public Class frmErrorMessage
             ' With no friendly message the technical text is already the main message, so it alone
             ' does not justify the Detail button.
             If f_oErrorObject.UserFriendlyErrorMessage.Trim <> "" Then
-                bReturn = True
+                bHasDetail = True
             End If
             Me.txtErrorDetail.Text &= "Technical message:" & f_oErrorObject.TechnicalErrorMessage & vbNewLine
             Me.txtErrorDetail.Text &= vbNewLine
         End If
 
         If f_oErrorObject.ExtraInformation.Trim <> "" Then
-            bReturn = True
+            bHasDetail = True
             Me.txtErrorDetail.Text &= "Additional information:" & f_oErrorObject.ExtraInformation & vbNewLine
             Me.txtErrorDetail.Text &= vbNewLine
         End If
         If f_oErrorObject.ObjectName.Trim <> "" Then
-            bReturn = True
+            bHasDetail = True
             Me.txtErrorDetail.Text &= "Object:" & f_oErrorObject.ObjectName & vbNewLine
             Me.txtErrorDetail.Text &= vbNewLine
         End If
         If f_oErrorObject.Procedure.Trim <> "" Then
-            bReturn = True
+            bHasDetail = True
             Me.txtErrorDetail.Text &= "Procedure:" & f_oErrorObject.Procedure & vbNewLine
             Me.txtErrorDetail.Text &= vbNewLine
         End If
         If f_oErrorObject.ReturnErrorCode.Trim <> "" Then
-            bReturn = True
+            bHasDetail = True
             Me.txtErrorDetail.Text &= "Error Code:" & f_oErrorObject.ReturnErrorCode.ToString() & vbNewLine
             Me.txtErrorDetail.Text &= vbNewLine
         End If
         If f_oErrorObject.ReturnErrorPoint.Trim <> "" Then
-            bReturn = True
+            bHasDetail = True
             Me.txtErrorDetail.Text &= "Error Point:" & f_oErrorObject.ReturnErrorPoint.ToString() & vbNewLine
             Me.txtErrorDetail.Text &= vbNewLine
         End If
         If f_oErrorObject.ItemNumber.ToString.Trim <> "" Then
-            bReturn = True
+            bHasDetail = True
             Me.txtErrorDetail.Text &= "Item Number:" & f_oErrorObject.ItemNumber.ToString() & vbNewLine
             Me.txtErrorDetail.Text &= vbNewLine
         End If
         If f_oErrorObject.Location.ToString.Trim <> "" Then
-            bReturn = True
+            bHasDetail = True
             Me.txtErrorDetail.Text &= "Location:" & f_oErrorObject.Location.ToString() & vbNewLine
             Me.txtErrorDetail.Text &= vbNewLine
         End If
         If f_oErrorObject.BinNumber.ToString.Trim <> "" Then
-            bReturn = True
+            bHasDetail = True
             Me.txtErrorDetail.Text &= "Bin Number:" & f_oErrorObject.BinNumber.ToString() & vbNewLine
             Me.txtErrorDetail.Text &= vbNewLine
         End If
         If f_oErrorObject.SerialLot.ToString.Trim <> "" Then
-            bReturn = True
+            bHasDetail = True
             Me.txtErrorDetail.Text &= "Serial/Lot Number:" & f_oErrorObject.SerialLot.ToString() & vbNewLine
             Me.txtErrorDetail.Text &= vbNewLine
         End If
         If f_oErrorObject.OrderNo.ToString.Trim <> "" Then
-            bReturn = True
+            bHasDetail = True
             Me.txtErrorDetail.Text &= "Order Number:" & f_oErrorObject.OrderNo.ToString() & vbNewLine
             Me.txtErrorDetail.Text &= vbNewLine
         End If
 
         If f_oErrorObject.ReturnQuantity.Trim <> "" Then
-            bReturn = True
+            bHasDetail = True
             Me.txtErrorDetail.Text &= "Quantity:" & f_oErrorObject.ReturnQuantity.ToString() & vbNewLine
             Me.txtErrorDetail.Text &= vbNewLine
         End If
         ' Detail stays available only when the memo holds something not already shown above.
-        If Not bReturn Then
+        If Not bHasDetail Then
             Me.cmdDetail.Visible = False
         End If
     End Sub

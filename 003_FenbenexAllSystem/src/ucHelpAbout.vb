@@ -255,7 +255,7 @@ Public Class ucHelpAbout
 
     End Function
 
-    Private Sub frmAbout_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
+    Private Sub ucHelpAbout_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         ' The limit is read once here, so later changes to CurrentSeatLicense do not update the
         ' label.
         If c_bOverSeatContMode Then
