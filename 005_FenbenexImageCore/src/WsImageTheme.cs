@@ -224,7 +224,7 @@ namespace Fenbenex.ImageCore
                 // Get the Update SQL
                 using (SqlCommand oSqlCommand = new SqlCommand())
                 {
-                    // Only IsEnabled is changed, and @Name comes from base.Name rather than sName.
+                    // Only IsEnabled is changed; @Name comes from base.Name, which was set to sName above.
                     // A theme cannot be renamed through this method.
                     oSqlCommand.CommandText = GetUpdateSQL();
                     oParamColl = oSqlCommand.Parameters;
