@@ -43,6 +43,7 @@ Public NotInheritable Class HANAProvider
         ' Load failures come back as a plain Exception whose message names the assembly.
         Try
             oSapDataHana = System.Reflection.Assembly.LoadWithPartialName("Sap.Data.Hana.v4.5")
+            If oSapDataHana Is Nothing Then Throw New System.Exception("Sap.Data.Hana.v4.5 could not be found")
             c_oHANAConnAsmName = New System.Reflection.AssemblyName(oSapDataHana.FullName)
         Catch exArgs As System.ArgumentNullException
             Throw New System.Exception("Sap.Data.Hana.v4.5 could not be found: " & exArgs.Message)
@@ -140,7 +141,7 @@ Public NotInheritable Class HANAProvider
         Dim oSQLParameter As SqlParameter
         Dim dtParameters As New DataTable
         Dim oRow As DataRow
-        Dim iParameterIndex As Short = 0
+        Dim iParameterIndex As Integer = 0
         Dim oSQLType As SqlDbType
         Dim iStart As Integer = 0
         Dim sStorage As String = ""
@@ -149,7 +150,7 @@ Public NotInheritable Class HANAProvider
 
         dtParameters.Columns.Add("Name")
         dtParameters.Columns.Add("Value")
-        dtParameters.Columns.Add("Index", Type.GetType("System.Int16"))
+        dtParameters.Columns.Add("Index", Type.GetType("System.Int32"))
         dtParameters.Columns.Add("Type", Type.GetType("System.Int16"))
 
         'Subtitute HANA parameter placeholder "?" for the SQL parameter marker "@Name"
