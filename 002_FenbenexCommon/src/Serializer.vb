@@ -44,12 +44,12 @@ Public NotInheritable Class Serializer
 
         ' Remove all UTF preambles because they might be in the string.
         Dim sPreamble As String = System.Text.Encoding.UTF8.GetString(System.Text.Encoding.UTF8.GetPreamble())
-        If (sXMLData.StartsWith(sPreamble)) Then
+        If (sXMLData.StartsWith(sPreamble, StringComparison.Ordinal)) Then
             sXMLData = sXMLData.Remove(0, sPreamble.Length)
         End If
 
         ' Proceed with reading the string
-        Dim oSerializer As XmlSerializer = New XmlSerializer(GetType(T))
+        Dim oSerializer As XmlSerializer = New XmlSerializer(GetType(List(Of T)))
         Dim oTextReader As StringReader = Nothing
 
         Try
