@@ -197,9 +197,10 @@ Public Class AgilitySettings
 
             Dim sSettingsFileName As String = "AgilitySettings.xml"
 
-            ' A blank folder leaves the return at 0 with an empty DataSet and bRtnFound False.
+            ' A blank folder returns -1 with an empty DataSet and bRtnFound False.
             If sSettingsFolderPath.Trim = "" Then    'Invalid path? No application directory
-                Exit Function
+                sRtnErrMsg = "GetSettingsTable: settings folder not found"
+                Return -1
             End If
 
             If System.IO.File.Exists(sSettingsFolderPath & "\" & sSettingsFileName) = False Then
@@ -221,7 +222,8 @@ Public Class AgilitySettings
             End If
 
         Catch ex As Exception
-
+            sRtnErrMsg = "GetSettingsTable:" & ex.Message
+            Return -1
         Finally
             xUtils = Nothing
 
