@@ -129,13 +129,16 @@ Public Class ClientChecker
         Catch ex As Exception
             sRtnErrMsg = "GetUpdatesCount:" + ex.Message
             Return -1
+        Finally
+            If regKey IsNot Nothing Then regKey.Close()
+            If pCls_Sql IsNot Nothing Then pCls_Sql.CloseSqlConn()
         End Try
     End Function
 
     Private Function UpdateClient()
         Dim ps_Err As String = ""
 
-        pCls_Sql.UpdateClient(pCls_Update, ps_Err)
+        If pCls_Sql.UpdateClient(pCls_Update, ps_Err) <> 0 Then Throw New Exception(ps_Err)
 
     End Function
 
@@ -194,6 +197,7 @@ Class Cls_Update
                 regKey = Registry.CurrentUser.OpenSubKey("Software\Wow6432Node\Exact\Exact for Windows\4.0\Connection", False)
             End If
             vESServer = CType(regKey.GetValue(CEXACTSERVER), String)
+            regKey.Close()
 
             regKey = Registry.LocalMachine.OpenSubKey(CEXACTINFO + CEXACTPATHS, False)
             'If the registry entry was not found then try the 32bit version and Vice-versa
@@ -201,6 +205,7 @@ Class Cls_Update
                 regKey = Registry.LocalMachine.OpenSubKey("Software\Wow6432Node\Exact\Exact for Windows\4.0\Paths", False)
             End If
             vESPath = CType(regKey.GetValue(CEXACTROOT), String)
+            regKey.Close()
             vESDrive = Mid(vESPath, 1, 3)
 
             If IsNothing(vESPath) Then
@@ -239,6 +244,7 @@ Class Cls_Update
 
             regKey = Registry.LocalMachine.OpenSubKey(CPROGWFE)
             vProgPath = regKey.GetValue(CPROGPATH).ToString
+            regKey.Close()
             vProgDrive = Mid(vProgPath, 1, 3)
 
             Dim fileReader As String
@@ -270,22 +276,24 @@ Class Cls_Update
         Try
             regKey = Registry.LocalMachine.OpenSubKey("SOFTWARE\FenbeNex", True)
             If IsNothing(regKey) Then
-                regKey = Registry.LocalMachine.OpenSubKey("SOFTWARE", True)
-                regKey.CreateSubKey("FenbeNex")
+                regKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\FenbeNex")
             End If
         Catch ex As Exception
-            regKey = Registry.LocalMachine.OpenSubKey("SOFTWARE", True)
-            regKey.CreateSubKey("FenbeNex")
+            regKey = Registry.LocalMachine.CreateSubKey("SOFTWARE\FenbeNex")
         End Try
 
         Return regKey
     End Function
     Public Function CreateFile(ByVal sTargetDir As String, ByVal sAttachment() As Byte) As Long
         Dim oFileStream As FileStream
+        If sAttachment Is Nothing Then Throw New ArgumentNullException("sAttachment")
         oFileStream = New FileStream(sTargetDir, FileMode.Create, FileAccess.Write)
-        oFileStream.Write(sAttachment, 0, sAttachment.Length)
-        oFileStream.Flush()
-        oFileStream.Close()
+        Try
+            oFileStream.Write(sAttachment, 0, sAttachment.Length)
+            oFileStream.Flush()
+        Finally
+            oFileStream.Close()
+        End Try
         Return 0
     End Function
 
@@ -535,6 +543,8 @@ Class Cls_SQLControl
         Catch ex As Exception
             sRtnErrMsg = "UpdateClient:" + ex.Message
             Return -1
+        Finally
+            If regKey IsNot Nothing Then regKey.Close()
         End Try
     End Function
 
