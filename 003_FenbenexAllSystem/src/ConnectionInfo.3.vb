@@ -121,11 +121,8 @@ Partial Public Class ConnectionInfo
                     'Close the mac lock connection.
                     'Let's first do a roll cleanup on all stale mac locks.
                     intRtnValue = CleanUpMacLock(sRtnErrMsg)
-                    ' Returning here leaves g_oSQLTransaction and g_oSQLConnection as they are.
-                    ' The Finally block below still runs.
-                    If intRtnValue < 0 Then
-                        Return -1
-                    End If
+                    ' A failed cleanup is reported as -1 only after the transaction has been
+                    ' ended and g_oSQLConnection closed below.
 
                     Try
                         g_oSQLMacLockConnection.Close()
@@ -197,7 +194,7 @@ Partial Public Class ConnectionInfo
 
                     Catch ex As Exception
                         sRtnErrMsg = "CloseFenbenexConnection:" & ex.Message
-                        Return -1
+                        intRtnValue = -1
                     End Try
 
                     'close the connection.
@@ -206,6 +203,9 @@ Partial Public Class ConnectionInfo
                     Catch ex As Exception
 
                     End Try
+                    If intRtnValue < 0 Then
+                        Return -1
+                    End If
 
                 End If
 
@@ -517,9 +517,9 @@ Partial Public Class ConnectionInfo
 
         lRetcode = 0
 
-        ' Only a Company object with an empty Server gets past this check. Otherwise the call
+        ' A missing Company object or one with an empty Server fails this check, and the call
         ' returns -1 before oCompany is stored.
-        If g_oSAPCompany Is Nothing OrElse String.IsNullOrWhiteSpace(g_oSAPCompany.Server) = False Then
+        If oCompany Is Nothing OrElse String.IsNullOrWhiteSpace(oCompany.Server) Then
             sRtnErr = "HANA Company is not defined"
             Return -1
         Else
@@ -598,6 +598,20 @@ Partial Public Class ConnectionInfo
 
             ' Two separate HANA connections are created on every call. CloseFenbenexConnection
             ' closes them only when c_SAPDBType is HANADB, which this method always sets.
+            Try
+                If Not g_oHANAConnection Is Nothing Then
+                    g_oHANAConnection.Close()
+                    g_oHANAConnection.Dispose()
+                End If
+            Catch ex As Exception
+            End Try
+            Try
+                If Not g_oHANAConnection2 Is Nothing Then
+                    g_oHANAConnection2.Close()
+                    g_oHANAConnection2.Dispose()
+                End If
+            Catch ex As Exception
+            End Try
             g_oHANAConnection = HANAProvider.GetNewHANAConnection(intRtnValue, sRtnErr)
             If intRtnValue <> 0 Then
                 Return intRtnValue
