@@ -447,8 +447,8 @@ Partial Public Class ConnectionInfo
     End Function
 
     ''' <summary>
-    ''' Has no Return, so it gives 0 on every path. A failed close reports only through sRtnErrMsg,
-    ''' and an exception leaves c_sDatabaseConnectionString empty.
+    ''' Gives 0 unless an exception is thrown, which returns -1 with the reason in sRtnErrMsg and
+    ''' leaves c_sDatabaseConnectionString empty. A failed close reports only through sRtnErrMsg.
     ''' </summary>
     Private Function SetAllVarsConnectionStr(ByRef sRtnErrMsg As String) As Integer
 
@@ -518,6 +518,9 @@ Partial Public Class ConnectionInfo
             dStepVal = 3.5
 
         Catch ex As Exception
+
+            sRtnErrMsg = "SetAllVarsConnectionStr:" & ex.Message & " :" & dStepVal.ToString
+            Return -1
 
         End Try
 
