@@ -111,6 +111,7 @@ Partial Public Class ConnectionInfo : Implements IDisposable
                 sRtnErrMsg = "Must provide a password"
                 Return False
             End If
+            Return True
         Catch ex As Exception
             sRtnErrMsg = "TestMacLockConnectivity:" & ex.Message
             Return False
@@ -286,6 +287,7 @@ Partial Public Class ConnectionInfo : Implements IDisposable
 
         Catch ex As Exception
             sRtnErrMsg = ex.Message
+            Return -1
         Finally
             oSqlConn.Close()
             oSqlConn.Dispose()
@@ -472,7 +474,7 @@ Partial Public Class ConnectionInfo : Implements IDisposable
                     oCmd.Connection.Open()
                 End If
                 oResult = oCmd.ExecuteScalar() & ""
-                If oResult IsNot Nothing Then
+                If oResult.ToString.Trim <> "" Then
                     If IsNumeric(oResult) Then
                         iTempInt = CInt(oResult)
                         ' Numeric 1 or -1 (VB True) means right aligned; any other number means
@@ -497,7 +499,7 @@ Partial Public Class ConnectionInfo : Implements IDisposable
                     oCmd.Connection.Open()
                 End If
                 oResult = oCmd.ExecuteScalar() & ""
-                If oResult IsNot Nothing Then
+                If oResult.ToString.Trim <> "" Then
                     If IsNumeric(oResult) Then
                         iTempInt = CInt(oResult)
                         If iTempInt = 1 Or iTempInt = -1 Then
@@ -574,6 +576,7 @@ Partial Public Class ConnectionInfo : Implements IDisposable
                 oCmd.CommandText = "select VersionMajor,VersionMinor,Revision from bedryf"
                 iReturn = SqlProcessor.ReturnSingleRow(oCmd, SqlTransactionInUse(), oRow, bTrxInUse, sRowErrMsg)
                 If iReturn <> 0 Then
+                    sRtnErrMsg = sRowErrMsg
                     Return iReturn
                 End If
             End Using
