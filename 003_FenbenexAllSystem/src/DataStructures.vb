@@ -359,6 +359,7 @@ Public Class DataStructures
                     Case "LM"
                         Return TrxEnums.DatePeriodType.LastMonth
                     Case "LY"
+                        Return TrxEnums.DatePeriodType.LastYear
                     Case Else
                         Return TrxEnums.DatePeriodType.AllDates
                 End Select
@@ -1990,15 +1991,18 @@ Public Class DataStructures
             Dim oBin As DataStructures.ItemBinTransfer
             Dim oCreatedBin As DataStructures.ItemBinTransfer
             Dim oItemSerialLot As DataStructures.ItemSerialLot
+            Dim sKey As String
 
             For Each oBin In m_Bins
-                ' The key is the upper-cased from-bin number directly followed by the upper-cased
-                ' to-bin number. Neither number may be Nothing.
-                If CreatedBins.Contains(oBin.FromBinNumber.ToUpper & oBin.ToBinNumber.ToUpper) = False Then
-                    CreatedBins.Add(oBin, oBin.FromBinNumber.ToUpper & oBin.ToBinNumber.ToUpper)
+                ' The key is the length of the upper-cased from-bin number, a colon, the upper-cased
+                ' from-bin number and then the upper-cased to-bin number. Neither number may be
+                ' Nothing.
+                sKey = CStr(oBin.FromBinNumber.ToUpper.Length) & ":" & oBin.FromBinNumber.ToUpper & oBin.ToBinNumber.ToUpper
+                If CreatedBins.Contains(sKey) = False Then
+                    CreatedBins.Add(oBin, sKey)
                     cFrmToBins = New Microsoft.VisualBasic.Collection
                 Else
-                    oCreatedBin = CType(CreatedBins.Item(oBin.FromBinNumber.ToUpper & oBin.ToBinNumber.ToUpper), DataStructures.ItemBinTransfer)
+                    oCreatedBin = CType(CreatedBins.Item(sKey), DataStructures.ItemBinTransfer)
                     oCreatedBin.Quantity += oBin.Quantity
                     For Each oItemSerialLot In oBin.SerialLotNumbers
                         ' Lots are copied into new objects. HoldFlag, HoldReason,
