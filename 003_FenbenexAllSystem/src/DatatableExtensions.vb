@@ -84,6 +84,8 @@ Public Module DatatableExtensions
                                 cellValue = Convert.ChangeType(cellValue, System.Type.GetType("System.Boolean"))
                             ElseIf (strType = "System.Int16") Then
                                 cellValue = Convert.ChangeType(cellValue, System.Type.GetType("System.Int16"))
+                            ElseIf (strType <> "System.String" AndAlso strType <> "System.Object") Then
+                                cellValue = Convert.ChangeType(cellValue, If(System.Nullable.GetUnderlyingType(pi.PropertyType), pi.PropertyType))
                             Else
                                 cellValue = Convert.ChangeType(cellValue, System.Type.GetType("System.String"))
                             End If
