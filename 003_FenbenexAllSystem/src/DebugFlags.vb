@@ -164,6 +164,7 @@ Public Class DebugFlags
             Dim sSeqNo As Int16 = 0
             Dim sParentRecordId As String = ""
             For Each sLine In sFileContents
+                If sLine.Length < 2 Then Continue For
                 ' Steps of 10 give 10, 20, 30 and so on, leaving gaps for rows to sort
                 ' between. Because the counter is Int16, more than 3276 lines overflows and
                 ' ends in the Catch.
