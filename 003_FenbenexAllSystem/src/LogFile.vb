@@ -36,8 +36,8 @@ Public Class LogFile
     ''' caught and nothing is shown.
     ''' </summary>
     Private Function ShowLogFileInternal(ByVal sFileName As String, ByVal sScreenCaption As String) As Integer
+        Dim cTrx As New TrxCommon
         Try
-            Dim cTrx As New TrxCommon
             Dim sRtnMsg As String = ""
             Dim sFolderName As String = ""
             If cTrx.GetFenbenexAppFolder(TrxCommon.SettingsFolderType.FenbenexRoot, sFolderName, sRtnMsg) <> 0 Then
@@ -80,6 +80,9 @@ Public Class LogFile
             fLogFile.ShowDialog()
             fLogFile.Dispose()
         Catch ex As Exception
+            Return -1
+        Finally
+            cTrx.Dispose()
 
         End Try
     End Function
