@@ -209,7 +209,9 @@ Public Class MacLockFunctions
             End With
 
             bRtnRecordFound = True
-            g_oSQLMacLockProcessor.ReturnSingleRow(c_oCmdRead, False, oMacLocksRow, bRtnRecordFound, sRtnErrMsg)
+            If g_oSQLMacLockProcessor.ReturnSingleRow(c_oCmdRead, False, oMacLocksRow, bRtnRecordFound, sRtnErrMsg) <> 0 Then
+                Return -1
+            End If
 
             If bRtnRecordFound = True Then
 
@@ -310,7 +312,9 @@ Public Class MacLockFunctions
                 .Item("@RowID").Value = sRowID
             End With
 
-            g_oSQLMacLockProcessor.ProcessSQL(c_oCmdDeleteWithRowID, False, iSQLRetVal, sRtnErrMsg)
+            If g_oSQLMacLockProcessor.ProcessSQL(c_oCmdDeleteWithRowID, False, iSQLRetVal, sRtnErrMsg) <> 0 Then
+                Return -1
+            End If
 
         Catch excep As Exception
 
@@ -364,7 +368,9 @@ Public Class MacLockFunctions
                 .Item("@DBName").Value = sDatabase
                 .Item("@TableName").Value = sTableName
             End With
-            g_oSQLMacLockProcessor.ProcessSQL(c_oCmdDelete, False, iSQLRetVal, sRtnErrMsg)
+            If g_oSQLMacLockProcessor.ProcessSQL(c_oCmdDelete, False, iSQLRetVal, sRtnErrMsg) <> 0 Then
+                Return -1
+            End If
 
         Catch Excep As Exception
 
@@ -427,6 +433,7 @@ Public Class MacLockFunctions
 
             iRtnRecordsInserted = 0
             iSQLRetVal = 0
+            iRtnSessionIDUsed = c_iSpid
 
             ' Rebuilds the queries when construction failed to set them.
             If c_oCmdInsert.CommandText.Trim = "" Then
