@@ -451,6 +451,7 @@ Public Class Printers
             End Using
         Catch ex As Exception
             sRtnErrMsg = "wsDeviceSettings:Read:" & ex.Message
+            Return -1
         End Try
 
 
@@ -484,6 +485,7 @@ Public Class Printers
             End Using
         Catch ex As Exception
             sRtnErrMsg = "wsDeviceSettings:Validate:" & ex.Message
+            Return -1
         End Try
 
     End Function
