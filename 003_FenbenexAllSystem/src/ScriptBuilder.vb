@@ -1,5 +1,6 @@
 Imports System.Data.Common
 Imports System.Data.SqlClient
+Imports System.Globalization
 Imports System.IO
 Imports System.Runtime.CompilerServices
 Imports System.Text
@@ -549,8 +550,11 @@ Public Class ScriptBuilder
             Else
                Select Case oRow("type_name").ToString
                   Case "varchar", "char"
-                     oStreamWriter.Write("(" + oRow("max_length").ToString() + ") ")
-                  Case "decimal"
+                     oStreamWriter.Write("(" + If(CInt(oRow("max_length")) = -1, "max", oRow("max_length").ToString()) + ") ")
+                  Case "nvarchar", "nchar"
+                     oStreamWriter.Write("(" + If(CInt(oRow("max_length")) = -1, "max", (CInt(oRow("max_length")) \ 2).ToString()) + ") ")
+                  Case "decimal", "numeric"
+                     oStreamWriter.Write("(" + oRow("precision").ToString() + "," + oRow("scale").ToString() + ") ")
                End Select
             End If
 
@@ -645,18 +649,30 @@ Public Class ScriptBuilder
                   ' index.
                   bFirstColumn = True
                   For Each oColumnRow As DataRow In oIndexInfo.Rows
+                     If CBool(oColumnRow("is_included_column")) Then Continue For
+
                      If bFirstColumn = False Then
                         oStreamWriter.Write(",")
                      End If
 
                      'Column Name
                      oStreamWriter.Write(oColumnRow("column_name"))
+                     If CBool(oColumnRow("is_descending_key")) Then oStreamWriter.Write(" DESC")
 
                      bFirstColumn = False
                   Next
 
-                  ' Closes the column list and the sp_executesql literal.
-                  oStreamWriter.Write(")'" + Environment.NewLine)
+                  ' Closes the column list, adds any included columns, and closes the sp_executesql literal.
+                  oStreamWriter.Write(")")
+                  bFirstColumn = True
+                  For Each oColumnRow As DataRow In oIndexInfo.Rows
+                     If CBool(oColumnRow("is_included_column")) Then
+                        oStreamWriter.Write(If(bFirstColumn, " INCLUDE (", ",") & oColumnRow("column_name").ToString())
+                        bFirstColumn = False
+                     End If
+                  Next
+                  If bFirstColumn = False Then oStreamWriter.Write(")")
+                  oStreamWriter.Write("'" + Environment.NewLine)
 
                   'Close begin
                   oStreamWriter.WriteLine(c_sEmptySpace.PadRight(c_iTabSpaces * 3) & "End")
@@ -849,7 +865,7 @@ Public Class ScriptBuilder
 
                   ' Replace swaps every occurrence of the parameter text, so a name listed twice
                   ' is handled on its first pass and the second pass finds nothing.
-                  sInsertNotExistsCmd = sInsertNotExistsCmd.Replace(sParameter, sReplacementValue)
+                  sInsertNotExistsCmd = Regex.Replace(sInsertNotExistsCmd, Regex.Escape(sParameter) & "(?!\w)", Function(m As Match) sReplacementValue)
                Next
 
                oStreamWriter.WriteLine(sInsertNotExistsCmd)
@@ -921,15 +937,18 @@ Public Class ScriptBuilder
                   End If
                ElseIf oData.Columns(m_ColumnIdx).DataType Is GetType(DateTime) Then
                   If c_bHanaCompatible = True Then
-                     oStreamWriter.Write("'" & oRow(m_ColumnIdx).ToString() & "'")
+                     oStreamWriter.Write("'" & DirectCast(oRow(m_ColumnIdx), DateTime).ToString("yyyy-MM-dd HH:mm:ss.fff", CultureInfo.InvariantCulture) & "'")
                   Else
-                     oStreamWriter.Write("''" & oRow(m_ColumnIdx).ToString() & "''")
+                     oStreamWriter.Write("''" & DirectCast(oRow(m_ColumnIdx), DateTime).ToString("yyyy-MM-dd'T'HH:mm:ss.fff", CultureInfo.InvariantCulture) & "''")
                   End If
                ElseIf oData.Columns(m_ColumnIdx).DataType Is GetType(Boolean) Then
                   ' Booleans are written as 1 or 0.
                   oStreamWriter.Write(If(CBool(oRow(m_ColumnIdx)), "1", "0"))
+               ElseIf TypeOf oRow(m_ColumnIdx) Is Byte() Then
+                  Dim sHex As String = BitConverter.ToString(DirectCast(oRow(m_ColumnIdx), Byte())).Replace("-", "")
+                  oStreamWriter.Write(If(c_bHanaCompatible, "X'" & sHex & "'", "0x" & sHex))
                Else
-                  oStreamWriter.Write(oRow(m_ColumnIdx).ToString())
+                  oStreamWriter.Write(Convert.ToString(oRow(m_ColumnIdx), CultureInfo.InvariantCulture))
                End If
 
                bFirstColumn = False
@@ -996,7 +1015,7 @@ Public Class ScriptBuilder
          ' Type names are matched to SqlDbType ignoring case, e.g. uniqueidentifier to
          ' UniqueIdentifier. A name with no matching member makes Parse throw, and the whole
          ' script fails.
-         dtType = [Enum].Parse(GetType(SqlDbType), oResults.ToString, True)
+         If oResults IsNot Nothing AndAlso IsDBNull(oResults) = False Then dtType = [Enum].Parse(GetType(SqlDbType), oResults.ToString, True)
       End Using
 
       If IsDBNull(oResults) = False AndAlso oResults IsNot Nothing Then
@@ -1018,7 +1037,7 @@ Public Class ScriptBuilder
 
          Do
             sFileContents = sReader.ReadLine()
-            sb.AppendLine(sFileContents)
+            If sFileContents IsNot Nothing Then sb.AppendLine(sFileContents)
          Loop While sFileContents IsNot Nothing
 
          sReader.Close()
@@ -1040,12 +1059,14 @@ Public Class ScriptBuilder
       sSQL = "SELECT  SYS.COLUMNS.name as column_name " &
              "       ,SYS.SYSTYPES.name as type_name " &
              "       ,SYS.COLUMNS.max_length " &
+             "       ,SYS.COLUMNS.[precision] " &
+             "       ,SYS.COLUMNS.scale " &
              "       ,SYS.COLUMNS.is_nullable " &
              "       ,SYS.COLUMNS.is_rowguidcol " &
              "       ,SYS.COLUMNS.is_identity " &
              "FROM    SYS.objects  " &
              "        INNER JOIN SYS.columns ON SYS.COLUMNS.object_id = SYS.objects.object_id " &
-             "        INNER JOIN SYS.systypes ON SYS.SYSTYPES.Xtype = SYS.COLUMNS.system_type_id " &
+             "        INNER JOIN SYS.systypes ON SYS.SYSTYPES.xusertype = CASE WHEN SYS.COLUMNS.system_type_id = 240 THEN SYS.COLUMNS.user_type_id ELSE SYS.COLUMNS.system_type_id END " &
              "WHERE   SYS.objects.name = @tablename " &
              "ORDER BY  " &
              "        SYS.columns.column_id "
@@ -1058,7 +1079,7 @@ Public Class ScriptBuilder
       sSQL = "SELECT  SYS.SYSTYPES.name as type_name " &
              "FROM    SYS.objects  " &
              "        INNER JOIN SYS.columns ON SYS.COLUMNS.object_id = SYS.objects.object_id " &
-             "        INNER JOIN SYS.systypes ON SYS.SYSTYPES.Xtype = SYS.COLUMNS.system_type_id " &
+             "        INNER JOIN SYS.systypes ON SYS.SYSTYPES.xusertype = CASE WHEN SYS.COLUMNS.system_type_id = 240 THEN SYS.COLUMNS.user_type_id ELSE SYS.COLUMNS.system_type_id END " &
              "WHERE   SYS.objects.name = @tablename " &
              "AND     SYS.COLUMNS.name = @columnname "
 
@@ -1120,6 +1141,8 @@ Public Class ScriptBuilder
              "       ,sys.indexes.is_primary_key " &
              "       ,sys.indexes.type_desc " &
              "       ,sys.indexes.is_unique_constraint " &
+             "       ,sys.index_columns.is_descending_key " &
+             "       ,sys.index_columns.is_included_column " &
              "FROM    SYS.objects  " &
              "        inner join sys.columns on sys.columns.object_id = sys.objects.object_id " &
              "        inner join sys.indexes on sys.indexes.object_id = sys.objects.object_id " &
