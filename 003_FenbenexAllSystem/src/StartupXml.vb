@@ -33,10 +33,13 @@ Public Class StartupXml
             End If
             Dim dsStartupXML As New DataSet
             Dim oServerRowsCollection As New Collection
-            ' Only an existing file gets the new row. When no file exists, no row is added, and
-            ' the empty DataSet is still written out at the end.
+            ' An existing file is read first. When no file exists, the row goes into a new
+            ' CompanyServers table, which is written out at the end.
             If File.Exists(sSettingsFolder & "\Startup.XML") Then
                 dsStartupXML.ReadXml(sSettingsFolder & "\Startup.XML")
+            Else
+                dsStartupXML.Tables.Add("CompanyServers").Columns.Add("Server")
+            End If
                 'Add column if it doesn't exist
                 If dsStartupXML.Tables("CompanyServers").Columns.Contains("LastUsed") = False Then
                     ' Older files may lack LastUsed or SystemType. Both are added before the row
@@ -59,7 +62,6 @@ Public Class StartupXml
                 drNewCompanyRow("SystemType") = sServerType
                 dsStartupXML.Tables("CompanyServers").Rows.Add(drNewCompanyRow)
                 dsStartupXML.Tables("CompanyServers").AcceptChanges()
-            End If
             ' Written without a schema, so on the next read every column comes back as text.
             dsStartupXML.WriteXml(sSettingsFolder & "\Startup.XML")
         Catch ex As Exception
@@ -441,6 +443,10 @@ Public Class StartupXml
             If oStartupXMLValidateProgramData.StartupXMLFound = True Then
                 If oStartupXMLValidateProgramData.StartupXMLDataSet IsNot Nothing Then
                     'Found the StartupXML in the ProgramData folder. Need to update it from there.
+                    'A ProgramData file without the column gives blank values, so rows get the default.
+                    If oStartupXMLValidateProgramData.StartupXMLDataSet.Tables("CompanyServers").Columns.Contains(sColumnName) = False Then
+                        oStartupXMLValidateProgramData.StartupXMLDataSet.Tables("CompanyServers").Columns.Add(sColumnName)
+                    End If
                     If oStartupXMLValidateProgramData.StartupXMLDataSet.Tables("CompanyServers").Columns.Contains(sColumnName) = True Then
                         Dim oNewColumn As DataColumn = New DataColumn()
                         ' Added untyped, so it holds strings.
