@@ -161,7 +161,7 @@ Imports System.IO
       'This method will return the number of digits after the decimal place
       '*****************************************************************************************
       Dim sStringNumber As String = ""
-      sStringNumber = Convert.ToString(dNumber)
+      sStringNumber = Convert.ToString(dNumber, System.Globalization.CultureInfo.InvariantCulture)
 
       Dim index As Int16 = CShort(sStringNumber.IndexOf(".") + 1)
       If index = 0 Then
@@ -180,7 +180,7 @@ Imports System.IO
       'This function will return if we are on a 64 bit or 32 bit OS
       '**********************************************************************
       Get
-         If InStr(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles), "x86") Then
+         If IntPtr.Size = 8 OrElse InStr(Environment.GetFolderPath(Environment.SpecialFolder.ProgramFiles), "x86") > 0 Then
             Return True
          Else
             Return False
@@ -454,7 +454,7 @@ Imports System.IO
             Return 12
          Case "Portuguese"
             Return 13
-         Case "Swedish"
+         Case "Swedish", "Swedish "
             Return 14
          Case "Hungarian"
             Return 15
@@ -693,7 +693,7 @@ Imports System.IO
          Select Case eFolderType
             Case SettingsFolderType.Printers
                sPathToTest = sPath & "\Fenbenex\Printers"
-               sFolderToCreate = "Fenbenex"
+               sFolderToCreate = "Fenbenex\Printers"
             Case SettingsFolderType.FenbenexRoot
                sPathToTest = sPath & "\Fenbenex"
                sFolderToCreate = "Fenbenex"
@@ -919,6 +919,7 @@ Imports System.IO
          Case "POP-REPRINT"
             Return "Fenbenex.PopTrx.WipReturn"
          Case "POP-CLOSE"
+            Return "-1"
          Case "OE-CONFIRM-SHIP"
             Return "Fenbenex.OeTrx.ConfirmShip"
          Case "OE-CONFIRM-BILL"
@@ -1098,6 +1099,8 @@ Imports System.IO
             Return "CRYSTAL"
          Case OnePlaceEnums.ViewTypesEnum.Gantt
             Return "GANTT"
+         Case OnePlaceEnums.ViewTypesEnum.QuickSearch
+            Return "QUICK_SEARCH"
          Case Else
             Return "GRID"
       End Select
