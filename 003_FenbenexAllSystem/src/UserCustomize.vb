@@ -673,7 +673,7 @@ Public Class UserCustomize
             Dim oRtnAppearenceStream2 As New System.IO.MemoryStream
             Dim oRtnDockPanelStream As New System.IO.MemoryStream
             Dim bRtnRecordFound As Boolean = False
-            Dim dtMiscData As DataTable
+            Dim dtMiscData As New DataTable
 
             If Me.RestoreLayout(sLayoutName, sProcessID, sLangCode, oRtnLayoutStream, oRtnLayoutStream2, oRtnLayoutStream3, oRtnLayoutStream4, oRtnAppearenceStream, oRtnAppearenceStream2, oRtnDockPanelStream, dtMiscData, bRtnRecordFound, sRtnLayoutID, sRtnErrMsg) = 0 And bRtnRecordFound = True Then
                 Try
@@ -1278,6 +1278,7 @@ Public Class UserCustomize
         ' iDebug records the last step reached, and the catch appends it to the error text, e.g.
         ' "Error Point:12.1". It is a Double so that sub-steps such as 12.1 can be marked.
         Dim iDebug As Double = 0
+        Dim bOwnTransaction As Boolean = False
         ' CreateQueries reads this prefix, so it is set before that call.
         If c_oSqlProcessor.SystemType = TrxEnums.SystemType.HANA Then
             c_sWISYSDB = "FENBENEX"
@@ -1329,10 +1330,12 @@ Public Class UserCustomize
             If c_oSqlProcessor.SystemType() = TrxEnums.SystemType.DataBase Then
                 If c_oSqlProcessor.SqlTransactionInUse(sRtnErrMsg) = False Then
                     iRtnCode = c_oSqlProcessor.BeginSqlTransaction(sRtnErrMsg)
+                    bOwnTransaction = True
                 End If
             Else
                 If c_oSqlProcessor.SAPSqlTransactionInUse(sRtnErrMsg) = False Then
                     iRtnCode = c_oSqlProcessor.BeginSAPSqlTransaction(sRtnErrMsg)
+                    bOwnTransaction = True
                 End If
             End If
 
@@ -1454,7 +1457,7 @@ Public Class UserCustomize
                         If iRtnCode <> 0 Then
                             iDebug = 12.2
                             Dim sIgnore As String = ""
-                            iRtnCode = c_oSqlProcessor.RollbackSqlTransaction(sIgnore)
+                            If bOwnTransaction Then iRtnCode = c_oSqlProcessor.RollbackSqlTransaction(sIgnore)
                             sRtnErrMsg = "SaveLayout:cmdHeaderRead:" + sRtnErrMsg
                             iDebug = 12.3
                             Return -1
@@ -1480,8 +1483,14 @@ Public Class UserCustomize
                             iDebug = 12
                             Dim bRecordFound As Boolean = False
                             iRtnCode = c_oSqlProcessor.ReturnSingleRow(c_cmdHeaderStream4Read, True, dtRow, bRecordFound, sRtnErrMsg)
+                            If iRtnCode <> 0 Then
+                                sRtnErrMsg = "SaveLayout:cmdHeaderStream4Read:" + sRtnErrMsg
+                                Dim sIgnore As String = ""
+                                If bOwnTransaction Then c_oSqlProcessor.RollbackSqlTransaction(sIgnore)
+                                Return -1
+                            End If
                             If iRtnCode = 0 And bRecordFound = True Then
-                                sStream4 = dtRow.Item("Stream4")
+                                sStream4 = dtRow.Item("Stream4").ToString
                             Else
                                 sStream4 = ""
                             End If
@@ -1556,12 +1565,12 @@ Public Class UserCustomize
 
 
                     iDebug = 15
-                    ' A failed delete rolls back before returning, so the old row is not removed
-                    ' without a new one.
+                    ' A failed delete rolls back a transaction begun here before returning, so the
+                    ' old row is not removed without a new one.
                     If iRtnCode <> 0 Then
                         sRtnErrMsg = "SaveLayout:cmdHeaderDelete:" + sRtnErrMsg
                         Dim sIgnore As String = ""
-                        iRtnCode = c_oSqlProcessor.RollbackSqlTransaction(sIgnore)
+                        If bOwnTransaction Then iRtnCode = c_oSqlProcessor.RollbackSqlTransaction(sIgnore)
                         Return -1
                     End If
                     iDebug = 16
@@ -1636,15 +1645,16 @@ Public Class UserCustomize
                     Dim iCount As Integer = 0
                     iRtnCode = c_oSqlProcessor.ProcessSQL(c_cmdHeaderInsert, True, iCount, sRtnErrMsg)
 
-                    ' A failed insert is rolled back, which also undoes the delete. Commit runs
-                    ' only after the insert succeeds.
+                    ' A failed insert rolls back a transaction begun here, which also undoes the
+                    ' delete. Commit runs only after the insert succeeds, and only for a
+                    ' transaction begun here.
                     If iRtnCode <> 0 Then
                         iDebug = 23
-                        iRtnCode = c_oSqlProcessor.RollbackSqlTransaction(sRtnErrMsg)
-                        If iRtnCode = 0 Then Return 0
                         sRtnErrMsg = "SaveLayout:" + sRtnErrMsg
+                        Dim sIgnore As String = ""
+                        If bOwnTransaction Then c_oSqlProcessor.RollbackSqlTransaction(sIgnore)
                         Return -1
-                    Else
+                    ElseIf bOwnTransaction Then
                         iDebug = 24
                         iRtnCode = c_oSqlProcessor.CommitSqlTransaction(sRtnErrMsg)
                         If iRtnCode <> 0 Then
@@ -1661,7 +1671,7 @@ Public Class UserCustomize
 
         Catch ex As Exception
             sRtnErrMsg = "UserCustomize:SaveLayout:" + ex.Message + vbCrLf + "Error Point:" + iDebug.ToString
-            If c_oSqlProcessor.SqlTransactionInUse(sRtnErrMsg) = True Then
+            If bOwnTransaction AndAlso c_oSqlProcessor.SqlTransactionInUse(sRtnErrMsg) = True Then
                 Dim sIgnore As String = ""
                 c_oSqlProcessor.RollbackSqlTransaction(sIgnore)
             End If
@@ -1844,12 +1854,12 @@ Public Class UserCustomize
             With c_cmdHeaderMiscUpdate.Parameters
                 If c_oSqlProcessor.SystemType <> TrxEnums.SystemType.HANA Then
                     .Item("@Stream5").Value = sRtnStringWriter.ToString
-                    If sLayoutID.Trim = "" Then
+                    If sLayoutID.Trim = "" OrElse bIsForm = False Then
                         .Item("@Name").Value = sLayoutName
                     End If
                 Else
                     .Item("@Stream5").Value = sRtnStringWriter.ToString
-                    If sLayoutID.Trim = "" Then
+                    If sLayoutID.Trim = "" OrElse bIsForm = False Then
                         ' HANA gets the upper-case name, the form in which SaveLayout stores it.
                         ' SQL Server gets the name as given.
                         .Item("@Name").Value = sLayoutName.ToUpper
@@ -2274,6 +2284,7 @@ Public Class UserCustomize
             Return -1
         End Try
 
+        Return iRtnCode
     End Function
     Public Function SaveChanges(ByVal sLayoutName As String, ByVal sProcessID As String, ByVal sUserName As String, ByVal eLayoutType As UserCustomize.LayoutTypes, ByVal oLayoutView As DevExpress.XtraGrid.Views.Layout.LayoutView, ByVal oLinkedViewControl As Object, ByVal oDockManagerControl As Object, ByVal bIsPrivate As Boolean, ByVal bIsUserPrivate As Boolean, ByVal iSecurityLevel As Short, ByVal sLangCode As String, ByRef sRtnErrMsg As String) As Integer
         Dim iRtnCode As Integer = 0
@@ -2318,6 +2329,7 @@ Public Class UserCustomize
             Return -1
         End Try
 
+        Return iRtnCode
     End Function
 
 
@@ -2360,6 +2372,7 @@ Public Class UserCustomize
             Return -1
         End Try
 
+        Return iRtnCode
     End Function
 #End Region
 
@@ -2377,7 +2390,9 @@ Public Class UserCustomize
 
             CreateQueries()
 
-            If c_oSqlProcessor.SystemType() = TrxEnums.SystemType.DataBase Then
+            If sProcessID.Trim = "" Then
+                c_cmdReadByProIdLayoutName.Parameters("@ProcessID").Value = DBNull.Value
+            ElseIf c_oSqlProcessor.SystemType() = TrxEnums.SystemType.DataBase Then
                 Dim oProcessID = New Guid(sProcessID)
                 c_cmdReadByProIdLayoutName.Parameters("@ProcessID").Value = oProcessID
             Else
