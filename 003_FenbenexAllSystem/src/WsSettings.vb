@@ -106,7 +106,7 @@ Public Class WsSettings
             sRtnErr = "UpdateString:" & ex.Message
             lRtn = -1
         Finally
-            sscmd.Connection.Close()
+            If sscmd.Connection IsNot Nothing Then sscmd.Connection.Close()
             sscmd.Dispose()
         End Try
 
@@ -144,7 +144,7 @@ Public Class WsSettings
             sRtnErr = "UpdateCombo:" & ex.Message
             lRtn = -1
         Finally
-            sscmd.Connection.Close()
+            If sscmd.Connection IsNot Nothing Then sscmd.Connection.Close()
             sscmd.Dispose()
         End Try
 
@@ -182,7 +182,7 @@ Public Class WsSettings
             sRtnErr = "UpdateFlag:" & ex.Message
             lRtn = -1
         Finally
-            sscmd.Connection.Close()
+            If sscmd.Connection IsNot Nothing Then sscmd.Connection.Close()
             sscmd.Dispose()
         End Try
 
@@ -234,7 +234,7 @@ Public Class WsSettings
             sRtnErr = "UpdateInteger:" & ex.Message
             lRtn = -1
         Finally
-            sscmd.Connection.Close()
+            If sscmd.Connection IsNot Nothing Then sscmd.Connection.Close()
             sscmd.Dispose()
         End Try
 
@@ -272,7 +272,7 @@ Public Class WsSettings
             sRtnErr = "UpdateDouble:" & ex.Message
             lRtn = -1
         Finally
-            sscmd.Connection.Close()
+            If sscmd.Connection IsNot Nothing Then sscmd.Connection.Close()
             sscmd.Dispose()
         End Try
 
@@ -643,6 +643,9 @@ Public Class WsSettings
         Catch ex As Exception
             sRtnErrMsg = "ReadForPopSettings:" & ex.Message
             ReadForPopSettings = -1
+        Finally
+            If oSSCmd.Connection IsNot Nothing Then oSSCmd.Connection.Close()
+            oSSCmd.Dispose()
         End Try
 
     End Function
