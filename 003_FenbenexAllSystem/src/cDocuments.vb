@@ -606,6 +606,7 @@ Public Class cDocuments
         Dim bRecFound As Boolean = False
         Dim sErrMsg As String = ""
         Try
+            GetNiceLabelVerToUse = "5"
             Using cmdNicelabelVer As New System.Data.SqlClient.SqlCommand(sCmdText)
 
                 If c_oSqlProcessor.ReturnSingleRow(cmdNicelabelVer, False, drSettingsRow, bRecFound, sErrMsg) = 0 Then
@@ -672,7 +673,9 @@ Public Class cDocuments
                         ReprintShippingLabel = -1
                         Exit Function
                     End If
-                    sLabelArchiveFolder = drSettingsRow("stringvalue").ToString.Trim
+                    If bRecFound Then
+                        sLabelArchiveFolder = drSettingsRow("stringvalue").ToString.Trim
+                    End If
                 End If
             End If
         End Using
@@ -1459,7 +1462,7 @@ Public Class cDocuments
             Next
         Catch ex As Exception
             sRtnErrMsg = "SaveReportsToLocal B:" & ex.Message
-            SaveDocumentsToLocal = 0
+            SaveDocumentsToLocal = -1
         End Try
     End Function
     ''' <summary>
@@ -1469,9 +1472,9 @@ Public Class cDocuments
     ''' </summary>
     Public Sub CreateFile(ByVal sTargetDir As String, _
                            ByVal sAttachment() As Byte)
-        Dim fsNewFile As FileStream = New FileStream(sTargetDir, FileMode.Create, FileAccess.Write)
-        fsNewFile.Write(sAttachment, 0, sAttachment.Length)
-        fsNewFile.Close()
+        Using fsNewFile As FileStream = New FileStream(sTargetDir, FileMode.Create, FileAccess.Write)
+            fsNewFile.Write(sAttachment, 0, sAttachment.Length)
+        End Using
     End Sub
 
     ''' <summary>
@@ -2183,6 +2186,7 @@ Public Class cDocuments
             Dim NewReport = New Fenbenex.AllPrint.Report
             sStep = "PrintDocumentsInternal 12.3"
             NewReport.NiceLabelVerToUse = sNicelabelToUseVersion    'V4.2
+            NewReport.Dispose()
             sStep = "PrintDocumentsInternal 12.4"
             Dim iShipment As Integer = 0
             Dim iPkgNo As Integer = 0
@@ -2311,6 +2315,8 @@ Public Class cDocuments
                     ' "Carton.LBL" from sApplicationPath.
                     If sLocalPath.Length > 3 Then
                         sLabelExt = sLocalPath.Substring(sLocalPath.Length - 3, 3)
+                    Else
+                        sLabelExt = ""
                     End If
                     If sLabelExt.Trim = "" Then
                         sRtnErrMsg = "ReturnDocuments:No file extension found for :" & sLabelName.Trim
