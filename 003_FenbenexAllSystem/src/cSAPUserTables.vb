@@ -48,7 +48,7 @@ Public Class cSAPUserTables
 
     Public Function AddRecord(ByRef sDocEntry As String, ByRef sRtnErr As String) As Integer
         Try
-            MsgBox(c_oGeneralData.ToXMLString)
+            System.Diagnostics.Debug.WriteLine(c_oGeneralData.ToXMLString)
             c_oGeneralParams = c_oGeneralService.Add(c_oGeneralData)
             ' The DocEntry that SAP assigned to the new record is handed back through sDocEntry.
             sDocEntry = c_oGeneralParams.GetProperty("DocEntry")
