@@ -18,7 +18,7 @@ Partial Public Class cSqlProcessor
 
             oHANACommand = HANAProvider.GetNewHANACommand(lRtnCode, sRtnErr)
             If lRtnCode = 0 Then
-                g_oHANAConnection2.ConnectionString = c_sCurrentConnString
+                If g_oHANAConnection2.State <> ConnectionState.Open Then g_oHANAConnection2.ConnectionString = c_sCurrentConnString
                 oHANACommand.Connection = g_oHANAConnection2
                 If oHANACommand.Connection.State <> ConnectionState.Open Then oHANACommand.Connection.Open()
                 oHANACommand.CommandText = "select @@ROWCOUNT"
