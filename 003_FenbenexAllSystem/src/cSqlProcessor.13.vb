@@ -119,7 +119,7 @@ Partial Public Class cSqlProcessor
                     oCmdObject.Connection.Open()
 
                     'if we need to read uncommitted transactions
-                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen Then
+                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen And oCmdObject.Connection Is g_oSQLConnection2 Then
                         ' Both flags must be set. READ UNCOMMITTED is a session setting, so it
                         ' holds until the connection is closed or the level is changed.
                         Dim sSQL As String = "set transaction isolation level READ UNCOMMITTED"
@@ -222,7 +222,8 @@ Partial Public Class cSqlProcessor
                         HANAProvider.ConvertHANACommandObject(oCmdObject, oCmd)
 
                         'get a scalar value
-                        sRntValue = oCmd.ExecuteScalar()
+                        oResult = oCmd.ExecuteScalar()
+                        sRntValue = If(oResult Is Nothing, "", oResult.ToString)
 
                     Else
 
@@ -521,7 +522,7 @@ Partial Public Class cSqlProcessor
                     oCmd.Connection.Open()
 
                     'if we need to read uncommitted transactions
-                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen Then
+                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen And oCmd.Connection Is g_oSQLConnection2 Then
                         Dim sSQL As String = "set transaction isolation level READ UNCOMMITTED"
                         Dim oCmd2 As New SqlClient.SqlCommand(sSQL)
                         oCmd2.Connection = g_oSQLConnection2             'always go to the cursror object, we do not want to readuncommitted on any other connection
