@@ -53,7 +53,7 @@ Partial Public Class cSqlProcessor
         sSQL = CMD.CommandText
 
         Dim iDataType As SqlDbType
-        For Each oPar As SqlParameter In CMD.Parameters
+        For Each oPar As SqlParameter In CMD.Parameters.Cast(Of SqlParameter)().OrderByDescending(Function(p) p.ParameterName.Length)
             sName = oPar.ParameterName
             sValue = oPar.Value.ToString.Replace("'", "''")
             iDataType = oPar.SqlDbType
@@ -88,19 +88,22 @@ Partial Public Class cSqlProcessor
 
     ''' <summary>
     ''' Reports whether a value can be written unquoted into SQL. Nothing and DBNull count as
-    ''' numeric and pass through unchanged. A numeric string comes back in invariant form, so "1e3"
+    ''' numeric and come back as NULL. A numeric string comes back in invariant form, so "1e3"
     ''' becomes "1000".
     ''' </summary>
     Private Shared Function TryGetNumericValue(ByVal oValue As Object, ByRef oNumeric As Object) As Boolean
         If oValue Is Nothing OrElse TypeOf oValue Is DBNull Then
-            oNumeric = oValue
+            oNumeric = "NULL"
             Return True
         End If
 
         Select Case Type.GetTypeCode(oValue.GetType())
-            Case TypeCode.Boolean, TypeCode.Byte, TypeCode.SByte, TypeCode.Int16, TypeCode.UInt16, TypeCode.Int32,
+            Case TypeCode.Boolean
+                oNumeric = If(CBool(oValue), "1", "0")
+                Return True
+            Case TypeCode.Byte, TypeCode.SByte, TypeCode.Int16, TypeCode.UInt16, TypeCode.Int32,
                      TypeCode.UInt32, TypeCode.Int64, TypeCode.UInt64, TypeCode.Single, TypeCode.Double, TypeCode.Decimal
-                oNumeric = oValue
+                oNumeric = Convert.ToString(oValue, System.Globalization.CultureInfo.InvariantCulture)
                 Return True
             Case TypeCode.String
                 Dim dValue As Decimal
@@ -390,7 +393,7 @@ Partial Public Class cSqlProcessor
                 oParameters = New System.Collections.Generic.List(Of Object)
 
                 ' Process each parameter
-                For Each oPar As SqlParameter In oSQLCommand.Parameters
+                For Each oPar As SqlParameter In oSQLCommand.Parameters.Cast(Of SqlParameter)().OrderByDescending(Function(p) p.ParameterName.Length)
                     ' The index must follow the order of oParameters exactly, because {n} refers
                     ' to the n-th value added.
                     iParIdx += 1
@@ -457,8 +460,8 @@ Partial Public Class cSqlProcessor
     Protected Overridable Sub Dispose(disposing As Boolean)
         If Not Me.disposedValue Then
 
-            ' Each HANA object is released in its own Try, so a failure closing one does not stop
-            ' the others from being released. The errors are discarded.
+            ' Each HANA and SQL Server object is released in its own Try, so a failure closing one
+            ' does not stop the others from being released. The errors are discarded.
             Try
                 If g_oHANATransaction IsNot Nothing Then
                     g_oHANATransaction.Dispose()
@@ -482,6 +485,24 @@ Partial Public Class cSqlProcessor
                 If g_oHANAConnection2 IsNot Nothing Then
                     g_oHANAConnection2.Close()
                     g_oHANAConnection2.Dispose()
+                End If
+
+            Catch ex As Exception
+
+            End Try
+
+            Try
+                If g_oSQLConnection2 IsNot Nothing Then
+                    g_oSQLConnection2.Dispose()
+                End If
+
+            Catch ex As Exception
+
+            End Try
+
+            Try
+                If g_oSQLMacLockConnection IsNot Nothing Then
+                    g_oSQLMacLockConnection.Dispose()
                 End If
 
             Catch ex As Exception
