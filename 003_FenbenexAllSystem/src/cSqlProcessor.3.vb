@@ -78,8 +78,8 @@ Partial Public Class cSqlProcessor
                             g_oSQLConnection2.ConnectionString = c_sCurrentConnString
                         End If
                         ' The command runs on the MacLock connection, but only connection2 gets a
-                        ' connection string here. The Finally block closes only connection2, so
-                        ' the MacLock connection stays open after the call.
+                        ' connection string here. The Finally block closes the MacLock connection
+                        ' when non-trx connections are not left open.
                         oCmdObject.Connection = g_oSQLMacLockConnection
 
                     Case TrxEnums.DatabaseType.Fenbenex
@@ -163,11 +163,14 @@ Partial Public Class cSqlProcessor
             Finally
                 '-- Always check if trx connection
                 If bInTransaction = False Then
-                    ' Only connection2 is closed. The transaction connection stays open for the
-                    ' rest of the transaction.
+                    ' Connection2 is closed here, and the MacLock connection below. The
+                    ' transaction connection stays open for the rest of the transaction.
                     If c_bLeaveNonTrxConnectionOpen = False Then
                         g_oSQLConnection2.Close()
                     End If
+                End If
+                If c_eDatabaseType = TrxEnums.DatabaseType.Maclock AndAlso c_bLeaveNonTrxConnectionOpen = False Then
+                    g_oSQLMacLockConnection.Close()
                 End If
             End Try
 
@@ -313,7 +316,7 @@ Partial Public Class cSqlProcessor
                             '-- New target database
                             '-- Note: Must be typed-out, DO NOT USE def const variable
                             If c_sNewDatabase.Trim <> "" Then
-                                oCmdObject.Connection.ChangeDatabase(c_sNewDatabase)
+                                oCmd.Connection.ChangeDatabase(c_sNewDatabase)
                             End If
                             c_sNewDatabase = ""
                         End If
