@@ -151,6 +151,9 @@ Partial Public Class cSqlProcessor
                 If bInTransaction = False And c_bLeaveNonTrxConnectionOpen = False Then
                     g_oSQLConnection2.Close()
                 End If
+                If c_eDatabaseType = TrxEnums.DatabaseType.Maclock AndAlso c_bLeaveNonTrxConnectionOpen = False AndAlso g_oSQLMacLockConnection IsNot Nothing Then
+                    g_oSQLMacLockConnection.Close()
+                End If
             End Try
 
         End If
