@@ -509,6 +509,8 @@ Partial Public Class cSqlProcessor
             End If
 
             'TLM092 - Start Change - Display updated uncommitted data
+            If oCmdObject.Connection.State <> ConnectionState.Open Then oCmdObject.Connection.Open()
+            oSqlTranCmd.Connection = oCmdObject.Connection
             oSqlTranCmd.CommandText = "SET TRANSACTION ISOLATION LEVEL READ UNCOMMITTED"
             ' The isolation level is a session setting, so it is sent on every call rather than
             ' only when the connection is first opened. If the connection is kept open, later
@@ -605,6 +607,8 @@ Partial Public Class cSqlProcessor
             End If
 
             'TLM092 - Start Change - Display updated uncommitted data
+            If oCmdObject.Connection.State <> ConnectionState.Open Then oCmdObject.Connection.Open()
+            oSqlTranCmd.Connection = oCmdObject.Connection
             oSqlTranCmd.CommandText = "SET TRANSACTION ISOLATION LEVEL READ UNCOMMITTED"
             oSqlTranCmd.ExecuteNonQuery()
             'TLM092 - End Change
@@ -651,7 +655,7 @@ Partial Public Class cSqlProcessor
         bRtnRecordsFound = False		'MAP404
 
         Try
-            If c_eDatabaseType = DatabaseType.CompanyData Then
+            If c_eDatabaseType = DatabaseType.CompanyData Or c_eDatabaseType = DatabaseType.Fenbenex Then
                 If bInTransaction Then
                     'MAP226 - Change - Started
                     If SqlTransactionInUse(sRtnErrMsg) = False Then
@@ -706,6 +710,10 @@ Partial Public Class cSqlProcessor
         Catch ex As Exception
             sRtnErrMsg = "ReturnValues :" & ex.Message
             ReturnValues = -1
+        Finally
+            If bInTransaction = False AndAlso c_bLeaveNonTrxConnectionOpen = False Then
+                g_oSQLConnection2.Close()
+            End If
         End Try
 
     End Function
