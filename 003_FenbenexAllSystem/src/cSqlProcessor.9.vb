@@ -85,7 +85,7 @@ Partial Public Class cSqlProcessor
                 oAdapter = New SqlClient.SqlDataAdapter
 
                 Select Case c_eDatabaseType
-                    Case TrxEnums.DatabaseType.CompanyData
+                    Case TrxEnums.DatabaseType.CompanyData, TrxEnums.DatabaseType.Fenbenex
                         If bInTransaction Then
                             If SqlTransactionInUse(sRtnErrMsg) = False Then
                                 ReturnSchema = -1
@@ -117,7 +117,7 @@ Partial Public Class cSqlProcessor
                     ' READ UNCOMMITTED is sent to the non-transactional connection, and only when
                     ' that connection stays open between calls, so the level carries over to later
                     ' reads on it.
-                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen Then
+                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen AndAlso oCmdObject.Connection Is g_oSQLConnection2 Then
                         Dim oSqlCmd As New SqlClient.SqlCommand("set transaction isolation level READ UNCOMMITTED")
                         oSqlCmd.Connection = g_oSQLConnection2
                         oSqlCmd.ExecuteNonQuery()
@@ -161,7 +161,11 @@ Partial Public Class cSqlProcessor
             If bInTransaction = False Then
                 'Close all open connections
                 If c_bLeaveNonTrxConnectionOpen = False Then
-                    g_oSQLConnection2.Close()
+                    If SystemType = TrxEnums.SystemType.HANA Then
+                        g_oHANAConnection2.Close()
+                    Else
+                        g_oSQLConnection2.Close()
+                    End If
                 End If
             End If
 
@@ -350,8 +354,11 @@ Partial Public Class cSqlProcessor
                         If Validate <> 0 Then Exit Function
 
                         ' This path ignores bInTransaction and always runs on the
-                        ' non-transactional connection with the HANA connection string.
-                        g_oHANAConnection2.ConnectionString = HANAConnectionString
+                        ' non-transactional connection, setting the HANA connection string
+                        ' while that connection is closed.
+                        If g_oHANAConnection2.State = ConnectionState.Closed Then
+                            g_oHANAConnection2.ConnectionString = HANAConnectionString
+                        End If
                         oHANACmd.Connection = g_oHANAConnection2
 
                     Else
@@ -488,7 +495,11 @@ Partial Public Class cSqlProcessor
                             ' Text, date and identifier values are wrapped in single quotes, with
                             ' embedded quotes doubled so the literal stays closed. Example: O'Neil
                             ' becomes 'O''Neil'.
-                            sSQL = Mid(sSQL, 1, iPos) & "'" & oParam.Value.ToString.Replace("'", "''") & "'" & Mid(sSQL, iPos + Len(oParam.ParameterName) + 1, Len(sSQL))
+                            If oParam.Value Is Nothing OrElse TypeOf oParam.Value Is DBNull Then
+                                sSQL = Mid(sSQL, 1, iPos) & "NULL" & Mid(sSQL, iPos + Len(oParam.ParameterName) + 1, Len(sSQL))
+                            Else
+                                sSQL = Mid(sSQL, 1, iPos) & "'" & oParam.Value.ToString.Replace("'", "''") & "'" & Mid(sSQL, iPos + Len(oParam.ParameterName) + 1, Len(sSQL))
+                            End If
                         Case Else
                             sSQL = Mid(sSQL, 1, iPos) & FormatParameterLiteral(oParam.Value) & Mid(sSQL, iPos + Len(oParam.ParameterName) + 1, Len(sSQL))
                     End Select
@@ -505,9 +516,14 @@ Partial Public Class cSqlProcessor
     End Function
 
     Private Shared Function FormatParameterLiteral(ByVal oValue As Object) As String
-        'PURPOSE: Numeric values are written as they are; any other value is written as a quoted string literal
-        If oValue Is Nothing OrElse TypeOf oValue Is DBNull OrElse TypeOf oValue Is Byte() _
-            OrElse TypeOf oValue Is Byte OrElse TypeOf oValue Is SByte _
+        'PURPOSE: Null values are written as NULL, byte arrays as hex literals, numeric values as they are; any other value is written as a quoted string literal
+        If oValue Is Nothing OrElse TypeOf oValue Is DBNull Then
+            Return "NULL"
+        End If
+        If TypeOf oValue Is Byte() Then
+            Return "0x" & BitConverter.ToString(DirectCast(oValue, Byte())).Replace("-", "")
+        End If
+        If TypeOf oValue Is Byte OrElse TypeOf oValue Is SByte _
             OrElse TypeOf oValue Is Short OrElse TypeOf oValue Is UShort _
             OrElse TypeOf oValue Is Integer OrElse TypeOf oValue Is UInteger _
             OrElse TypeOf oValue Is Long OrElse TypeOf oValue Is ULong _
