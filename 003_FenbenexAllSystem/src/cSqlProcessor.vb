@@ -520,6 +520,10 @@ Partial Public Class cSqlProcessor
 			Dim sErrorMsg As String = ""
             ' The secondary HANA connection is created by the provider and copies the main
             ' connection's string. The value must not be Nothing.
+            If g_oHANAConnection2 IsNot Nothing Then
+                g_oHANAConnection2.Close()
+                g_oHANAConnection2.Dispose()
+            End If
             g_oHANAConnection2 = Fenbenex.Common.HANAProvider.GetNewHANAConnection(iReturnCode, sErrorMsg)
             g_oHANAConnection2.ConnectionString = g_oHANAConnection.ConnectionString
         End Set
