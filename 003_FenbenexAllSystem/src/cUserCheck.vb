@@ -204,7 +204,7 @@ Class cUserCheck
             sEsUser = oCommand.ExecuteScalar & ""
 
 
-            If System.Environment.UserName.Trim.ToUpper = System.Environment.UserName.ToUpper Then
+            If sEsUser.Trim.ToUpper = sUserName.Trim.ToUpper Then
                 bRtnUserValid = True
             Else
                 bRtnUserValid = False
@@ -332,6 +332,7 @@ Class cUserCheck
             Try
                 i = InStr(1, UCase(sMacSqlCfg), "Language=".ToUpper)
                 j = InStr(i, UCase(sMacSqlCfg), vbCr)
+                If j = 0 Then j = Len(sMacSqlCfg) + 1
                 sLanguage = Mid(sMacSqlCfg, i + 9, j - i - 9)
             Catch ex As Exception
             End Try
@@ -602,6 +603,8 @@ Class cUserCheck
                 End Try
 
             Catch ex As Exception
+                sRtnErrMsg = "Error reading vtools.ini :" & ex.Message
+                Return -1
             End Try
 
         End If
