@@ -11,7 +11,7 @@ Public Class clsNetAPI32
     Private Const ERROR_NO_BROWSER_SERVERS_FOUND As Integer = 6118
     Private Structure SERVER_INFO_100
         Dim sv100_platform_id As Integer
-        Dim sv100_name As Integer
+        Dim sv100_name As IntPtr
     End Structure 'SERVER_INFO_100
 
     Private Declare Unicode Function NetServerEnum Lib "netapi32" Alias "NetServerEnum" (ByVal servername As IntPtr, ByVal level As Integer, ByRef bufptr As IntPtr, ByVal prefmaxlen As Integer, ByRef entriesread As Integer, ByRef totalentries As Integer, ByVal servertype As Integer, ByVal domain As IntPtr, ByVal resume_handle As Integer) As Integer
@@ -62,6 +62,7 @@ Public Class clsNetAPI32
                     objSQLServer2.LoginSecure = True
                     objSQLServer2.Connect(strCurrentServer)
                     strCurrentServer = objSQLServer2.HostName
+                    objSQLServer2.DisConnect()
                     objSQLServer2 = Nothing
 
                 End If
@@ -101,9 +102,9 @@ Cont_Process:
         ' collection.
         If lRtnCode = ERR_SUCCESS Then
             For icount = 0 To lEntriesRead - 1
-                lServerInfo100 = Marshal.PtrToStructure(New IntPtr(lBufPtr.ToInt32() + (lCurrentEntry * Marshal.SizeOf(lServerInfo100))), _
+                lServerInfo100 = Marshal.PtrToStructure(New IntPtr(lBufPtr.ToInt64() + (lCurrentEntry * Marshal.SizeOf(lServerInfo100))), _
                                                         GetType(SERVER_INFO_100))
-                colServersList.Add(Marshal.PtrToStringUni(New IntPtr(lServerInfo100.sv100_name)))
+                colServersList.Add(Marshal.PtrToStringUni(lServerInfo100.sv100_name))
                 lCurrentEntry = lCurrentEntry + 1
             Next
         End If
