@@ -144,7 +144,7 @@ Public Class frmChoosePrinter
     End Sub
 
     Private Sub PrinterSelected()
-        If lvPrinters.Items.Count = 0 Then
+        If lvPrinters.Items.Count = 0 AndAlso CType(icbOutput.SelectedItem, DevExpress.XtraEditors.Controls.ImageComboBoxItem).Value <> "PRINT TO SCREEN" Then
             f_sSelectedPrinter = ""
         Else
             Dim lvSelected As ListView.SelectedListViewItemCollection
