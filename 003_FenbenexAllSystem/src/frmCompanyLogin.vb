@@ -155,10 +155,11 @@ Public Class frmCompanyLogin
             Dim drSavedRow As DataRow
             Dim nCtr As Integer = 0
 
-            ' Rows are copied in grid display order, so a sort the user applied on Name becomes
-            ' the saved order.
-            For nCtr = 0 To gvCompanyList.RowCount - 1
-                drSavedRow = gvCompanyList.GetDataRow(nCtr)
+            ' Rows are copied from the grid's underlying table in table order, so rows hidden by a
+            ' grid filter are kept.
+            Dim dtShown As DataTable = CType(gcCompanyList.DataSource, DataView).Table
+            For nCtr = 0 To dtShown.Rows.Count - 1
+                drSavedRow = dtShown.Rows(nCtr)
                 drRow = f_dtNewCompanyList.NewRow
                 ' DataRow lookup by column name ignores case when there is no exact match, so
                 ' "server" finds the Server column.
@@ -171,9 +172,9 @@ Public Class frmCompanyLogin
                     drRow.Item("LastUsed") = #1/1/1753#
                 End If
 
-                ' The caller passes the database upper-cased and trimmed. Matching is on database
-                ' name only, so every row with that name is stamped, whatever its server.
-                If sDataBase = drSavedRow.Item("Database").ToString.ToUpper.Trim Then
+                ' The caller passes the database upper-cased and trimmed. Matching is on both the
+                ' database name and the selected server, so only the row actually used is stamped.
+                If sDataBase = drSavedRow.Item("Database").ToString.ToUpper.Trim AndAlso f_sSelectedServer.Trim.ToUpper = drSavedRow.Item("server").ToString.ToUpper.Trim Then
                     drRow.Item("LastUsed") = Date.Now
                 End If
 
@@ -216,8 +217,8 @@ Public Class frmCompanyLogin
 
             If File.Exists(sTargetFolder & "\CompanyList.XML") Then
                 f_dsCompanyList.ReadXml(sTargetFolder & "\CompanyList.XML")
-                ' If the file has no CompanyList table, this line throws and the empty catch
-                ' leaves the grid as it was.
+                ' If the file has no CompanyList table, this line throws and the catch reports
+                ' the error, leaving the grid as it was.
                 Me.gcCompanyList.DataSource = f_dsCompanyList.Tables("CompanyList").DefaultView
                 'Find the last used company and select it for the user
                 If f_dsCompanyList.Tables("CompanyList").Columns.Contains("LastUsed") = True Then
@@ -245,7 +246,7 @@ Public Class frmCompanyLogin
             End If
 
         Catch ex As Exception
-
+            XtraMessageBox.Show(Me.LookAndFeel, "Error loading company list:" & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
