@@ -336,6 +336,7 @@ Public Class frmConnect
             End If
 
         Catch error_Renamed As Exception
+            MessageBox.Show("Error getting list of servers:" & error_Renamed.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Function
@@ -390,6 +391,7 @@ Public Class frmConnect
         Finally
             ' This runs on failure too, so the OK button always reflects what the drop-downs hold
             ' afterwards.
+            dbsConnCheck.Close()
             CheckIfOkCanBeTurnedOn()
             Windows.Forms.Cursor.Current = Windows.Forms.Cursors.Default
         End Try
