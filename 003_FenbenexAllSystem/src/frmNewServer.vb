@@ -28,7 +28,7 @@ Public Class frmNewServer
 
     ''' <summary>
     ''' Returns True only when the name is not already listed, the server connects, and the user
-    ''' exists with at least one company; any exception returns False and leaves no error text.
+    ''' exists with at least one company; any exception returns False and shows its message.
     ''' </summary>
     Private Function TestServerConnection() As Boolean
         Try
@@ -81,6 +81,8 @@ Public Class frmNewServer
 
             Return True
         Catch ex As Exception
+            txtServerName.ErrorText = ex.Message
+            Return False
         End Try
     End Function
 
