@@ -78,11 +78,11 @@ Public Class frmPassword
                 ' on, the Closing handler disposes this new object instead.
                 c_oDataConnection = New ConnectionInfo()
                 If bHanaDatabase = True Then
-                    ' The login is tried with the untrimmed text, while NewPassword and the match
-                    ' check in cmdOK_Click use trimmed text.
-                    c_oDataConnection.SAPHanaParameters(c_sServer, c_sDatabase, c_sUserName, txtPassword.Text, "Fenbenex", sError)
+                    ' The login is tried with the trimmed text, as NewPassword and the match
+                    ' check in cmdOK_Click also use trimmed text.
+                    c_oDataConnection.SAPHanaParameters(c_sServer, c_sDatabase, c_sUserName, txtPassword.Text.Trim, "Fenbenex", sError)
                 Else
-                    c_oDataConnection.SAPParameters(c_sServer, c_sDatabase, c_sUserName, txtPassword.Text, "Fenbenex", sError)
+                    c_oDataConnection.SAPParameters(c_sServer, c_sDatabase, c_sUserName, txtPassword.Text.Trim, "Fenbenex", sError)
 
                 End If
                 Dim iReturn As Integer = c_oDataConnection.OpenFenbenexConnection(False, sError)
@@ -173,10 +173,11 @@ Public Class frmPassword
     End Sub
 
     ''' <summary>
-    ''' This runs on every close attempt, including one that FormClosing then cancels. The
-    ''' connection is therefore disposed even when the form stays open.
+    ''' This runs on every close attempt, before FormClosing. An attempt that FormClosing will
+    ''' cancel leaves the connection in place, so it is disposed only when the form closes.
     ''' </summary>
     Private Sub frmPassword_Closing(sender As Object, e As System.ComponentModel.CancelEventArgs) Handles Me.Closing
+        If c_bCancelSave = True OrElse e.Cancel = True Then Exit Sub
         c_oDataConnection.Dispose()
         c_oDataConnection = Nothing
     End Sub
