@@ -82,6 +82,8 @@ Public Class frmSAPAddToScreenMenu
 
         ' Both deletes run on this connection; either failing rolls back, and only both succeeding
         ' commits.
+        If GridView1.GetRowCellValue(GridView1.FocusedRowHandle, GridView1.Columns("CATEGORYID")) Is Nothing Then Exit Sub
+
         Call Conn.OpenFenbenexConnection(True, sRtnErr)
 
         sSQL = "delete from wscategory where categoryid = " & _
@@ -89,6 +91,7 @@ Public Class frmSAPAddToScreenMenu
 
         If Conn.SqlProcessor.ProcessSQL(sSQL, True, sRtnErr) <> 0 Then
             Call Conn.CloseFenbenexConnection(TrxEnums.TransactionAction.Rollback, sRtnErr)
+            MsgBox(sRtnErr)
             Exit Sub
         End If
 
@@ -98,6 +101,7 @@ Public Class frmSAPAddToScreenMenu
 
         If Conn.SqlProcessor.ProcessSQL(sSQL, True, sRtnErr) <> 0 Then
             Call Conn.CloseFenbenexConnection(TrxEnums.TransactionAction.Rollback, sRtnErr)
+            MsgBox(sRtnErr)
             Exit Sub
         End If
 
@@ -108,6 +112,8 @@ Public Class frmSAPAddToScreenMenu
     Private Sub btProperties_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btProperties.Click
         Dim sRtnErr As String = ""
         Dim frmNew As New frmSAPAddB1RightClickMapping
+
+        If GridView1.GetRowCellValue(GridView1.FocusedRowHandle, GridView1.Columns("CATEGORYID")) Is Nothing Then Exit Sub
 
         If frmNew.LoadEdit(Conn, c_sProcessID, GridView1.GetRowCellValue(GridView1.FocusedRowHandle, GridView1.Columns("CATEGORYID")).ToString, sRtnErr) <> 0 Then
             MsgBox(sRtnErr)
