@@ -24,10 +24,10 @@ Public Class frmServerRemove
     End Sub
 
     ''' <summary>
-    ''' OK starts disabled and is enabled only while the list has a selected item.
+    ''' OK starts disabled and is enabled only while the list has a checked item.
     ''' </summary>
-    Private Sub clbServersToRemove_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles clbServersToRemove.SelectedIndexChanged
-        If clbServersToRemove.SelectedItems.Count > 0 Then
+    Private Sub clbServersToRemove_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles clbServersToRemove.SelectedIndexChanged, clbServersToRemove.ItemCheck
+        If clbServersToRemove.CheckedItems.Count > 0 Then
             cmdOK.Enabled = True
         Else
             cmdOK.Enabled = False
