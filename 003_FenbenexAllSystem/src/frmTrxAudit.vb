@@ -102,7 +102,7 @@ Public Class frmTrxAudit
             sText = sText & Me.ImageListBoxControl1.Items(iLoop).ToString & Chr(13) & Chr(10)
         Next
 
-        Clipboard.SetText(sText)
+        If sText.Length > 0 Then Clipboard.SetText(sText)
     End Sub
 
     Private Sub LabelControl1_Click(sender As Object, e As EventArgs) Handles lblListName.Click
@@ -198,7 +198,7 @@ Public Class frmTrxAudit
     Private Sub SimpleButton1_Click(sender As Object, e As EventArgs) Handles SimpleButton1.Click
         Clipboard.Clear()
         Clipboard.Clear()
-        Clipboard.SetText(Me.txtSqlText.Text)
+        If Me.txtSqlText.Text.Length > 0 Then Clipboard.SetText(Me.txtSqlText.Text)
     End Sub
 
 
