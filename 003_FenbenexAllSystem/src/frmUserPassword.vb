@@ -135,7 +135,8 @@ Public Class frmUserPassword
         cmdOK.Enabled = bOkTurnedOn
     End Sub
 
-    Private Sub txtServer_EditValueChanged(sender As Object, e As EventArgs) Handles txtServer.EditValueChanged
+    Private Sub txtServer_EditValueChanged(sender As Object, e As EventArgs) Handles txtServer.EditValueChanged, txtUser.EditValueChanged
+        CheckIfOkCanBeTurnedOn()
     End Sub
 
     Private Sub txtServer_EditValueChanging(sender As Object, e As DevExpress.XtraEditors.Controls.ChangingEventArgs) Handles txtServer.EditValueChanging
