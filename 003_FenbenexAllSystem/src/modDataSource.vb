@@ -104,10 +104,10 @@ Module modDataSource
         End Try
     End Function
     Private Function CreateDSN(ByVal sDriver As String, ByVal sAttributes As String) As Long
-        Return (SQLConfigDataSource(0, ODBC_ADD_DSN, sDriver, sAttributes))
+        Return (SQLConfigDataSource(0, ODBC_ADD_DSN, sDriver, sAttributes) And &HFFFFFFFFL)
     End Function
     Private Function DeleteDSN(ByVal sDriver As String, ByVal sAttributes As String) As Long
-        Return (SQLConfigDataSource(0, ODBC_REMOVE_DSN, sDriver, sAttributes))
+        Return (SQLConfigDataSource(0, ODBC_REMOVE_DSN, sDriver, sAttributes) And &HFFFFFFFFL)
     End Function
 
 End Module
