@@ -158,8 +158,9 @@ Public Class ADConversion
             If (ds.Tables("Header").Columns.Contains("AttachmentPath")) Then sAttachmentPathVal = ds.Tables("Header").Rows(0)("AttachmentPath").ToString.Trim
 
             ' Both sides are upper-cased, so the match ignores case. InStr returns 0 when the text
-            ' is absent. Names without a PublicKeyToken part are skipped.
-            If InStr(sNameVal.ToUpper, "PublicKeyToken".ToUpper) = 0 Then
+            ' is absent. Names without a PublicKeyToken part are skipped, unless the name is blank
+            ' and the AttachmentPath can build it.
+            If InStr(sNameVal.ToUpper, "PublicKeyToken".ToUpper) = 0 AndAlso (sNameVal <> "" OrElse sAttachmentPathVal = "") Then
                 With oConversionResult
                     .IsSkipped = True
                     .IsSuccessful = False
@@ -174,7 +175,12 @@ Public Class ADConversion
                 ProcessObjectName(sNameVal, sAttachmentPathVal)
 
                 ds.Tables("Header").Rows(0)("ObjectFullName") = sNameVal
-                ds.Tables("Header").Rows(0)("AttachmentPath") = sAttachmentPathVal
+                If ds.Tables("Header").Columns.Contains("AttachmentPath") Then ds.Tables("Header").Rows(0)("AttachmentPath") = sAttachmentPathVal
+
+                For Each drAction As DataRow In ds.Tables("Actions").Rows
+                    ConvertAPIVersion4ToVersion5(drAction)
+                Next
+
                 iRtnCode = SaveProcessRecord(oConversionResult.ProcessId, ds, sRtnErrMsg)
 
             End If
@@ -199,7 +205,7 @@ Public Class ADConversion
             oConversionResult.IsSuccessful = False
             oConversionResult.ResultMessage = sRtnErrMsg
         Finally
-            oConversionResult.IsSuccessful = iRtnCode = 0
+            oConversionResult.IsSuccessful = iRtnCode = 0 AndAlso Not oConversionResult.IsSkipped
             oConversionResult.ResultMessage = sRtnErrMsg
             RaiseEvent ProcessRecordProcessedEvent(oConversionResult, Me)
         End Try
