@@ -42,7 +42,7 @@ Module Encryption
                 sAns = sAns & Chr(l)
             Next i
         Catch ex As Exception
-
+            sAns = ""
         End Try
 
         Decrypt = sAns
