@@ -212,8 +212,8 @@ Public Class FSConversion
             End If
 
             ' The timestamp runs to milliseconds (17 digits), so repeated backups of the same form
-            ' get distinct files. The form name goes into the file name as is.
-            Dim sBackupFileName = oFSFormImportObject.FormName.ToString().Trim & "_" & DateTime.Now.ToString("yyyyMMddHHmmssfff") & ".xml"
+            ' get distinct files. Characters in the form name not allowed in file names become "_".
+            Dim sBackupFileName = String.Join("_", oFSFormImportObject.FormName.ToString().Trim.Split(Path.GetInvalidFileNameChars())) & "_" & DateTime.Now.ToString("yyyyMMddHHmmssfff") & ".xml"
             Dim sBackupFolder = ""
 
             ' With no BackupFormPath set, files go under the machine-wide CommonApplicationData
