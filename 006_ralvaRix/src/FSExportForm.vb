@@ -66,7 +66,7 @@ Public Class FSExportForm
                 oWsProcessForm.FormDefinitionDataset.WriteXml(ms)
                 ' The definition XML is kept as text in one column, so it is written escaped
                 ' inside the export file.
-                row.Item("Xml") = System.Text.ASCIIEncoding.ASCII.GetString(ms.ToArray())
+                row.Item("Xml") = System.Text.Encoding.UTF8.GetString(ms.ToArray())
 
                 'Get the image associated with the wsprocessform and store it in the 'image' column of the datatable.
                 row.Item("Image") = GetImageForExport(oWsProcessForm.FormId)
@@ -168,14 +168,16 @@ Public Class FSExportForm
             connection = New SqlClient.SqlConnection(ssConnection)
             command = New SqlClient.SqlCommand(sSQL, connection)
             connection.Open()
-            ' Returns Nothing when there is no row or any exception is raised.
+            ' Returns Nothing when there is no row; exceptions are passed on to the caller.
             oValue = command.ExecuteScalar()
             connection.Close()
 
         Catch sqlex As SqlClient.SqlException
             If connection.State Then connection.Close()
+            Throw
 
         Catch ex As Exception
+            Throw
 
         End Try
 
