@@ -52,7 +52,7 @@ Public Class FSExportFormHANA
                 dr("categoryname") = oWsProcessForm.CategoryName
                 Dim ms As MemoryStream = New System.IO.MemoryStream()
                 oWsProcessForm.FormDefinitionDataset.WriteXml(ms)
-                dr("Xml") = Encoding.ASCII.GetString(ms.ToArray())
+                dr("Xml") = Encoding.UTF8.GetString(ms.ToArray())
                 dr("Image") = GetImageForExport(oWsProcessForm.FormId)
                 dr("enabled") = 1
                 If oWsProcessForm.Visible Then
