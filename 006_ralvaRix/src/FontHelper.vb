@@ -26,7 +26,11 @@ Module FontHelper
         Try
             InstallFont = 0
 
-            AddFontResource(sFontPath)
+            If AddFontResource(sFontPath) = 0 Then
+                InstallFont = -1
+                sRtnErr = "The font could not be added: " & sFontPath
+                Exit Function
+            End If
 
             ' Register the font into the Windows API.
             ' This will make it accessible to Crystal Reports 
@@ -35,6 +39,8 @@ Module FontHelper
             ' file to your fonts\ folder make sure to include this call.
             WriteProfileString("fonts", sFontName & " (TrueType)", _
                FileInfo.Name)
+
+            SendMessage(HWND_BROADCAST, CUInt(WM_FONTCHANGE), 0, 0)
 
         Catch ex As Exception
             InstallFont = -1
