@@ -207,7 +207,8 @@ Public Class FrmAbout
 
             End If
 
-            Dim contractCount As Integer = datasetContract.Tables(0).Rows.Count
+            Dim contractCount As Integer = 0
+            If datasetContract.Tables.Count > 0 Then contractCount = datasetContract.Tables(0).Rows.Count
 
             Dim dr As DataRow
             ' The list is cleared on every Info click, so repeated lookups replace rows instead of
