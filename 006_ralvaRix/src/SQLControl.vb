@@ -79,14 +79,17 @@ Module SQLControl
         Finally
             ' The DataSet is always returned; it stays empty on failure. Only SqlException shows a
             ' message; other errors are silent.
+            If sconn IsNot Nothing AndAlso sconn.State = ConnectionState.Open Then
+                sconn.Close()
+            End If
             GetDataSetwDB = ds
         End Try
     End Function
 
     Public Function GetDataSetwDBODBC(ByVal sSQL As String, ByVal sCatalog As String) As DataSet
         Dim ds As New DataSet("MyTable")
+        Dim odbcconn As OdbcConnection = Nothing
         Try
-            Dim odbcconn As OdbcConnection
             Dim odbccmd As OdbcCommand
             Dim odbcda As OdbcDataAdapter
             Dim sRtn As String
@@ -114,6 +117,9 @@ Module SQLControl
             MsgBox("Error in db [" & sCatalog & "] at GetDataSetwDB() for SQL:" & vbCr & sSQL & vbCr & se.Message)
         Catch ex As Exception
         Finally
+            If odbcconn IsNot Nothing AndAlso odbcconn.State = ConnectionState.Open Then
+                odbcconn.Close()
+            End If
             GetDataSetwDBODBC = ds
         End Try
     End Function
@@ -129,10 +135,10 @@ Module SQLControl
         Dim dotry As Boolean = True
         Dim icheck As Int32 = 0
         Dim attachment() As Byte
+        Dim scon As Object = Nothing
         Try
             UpdateAttachment = 0
             attachment = bAttachment
-            Dim scon As Object
             scon = HANAProvider.GetNewHANAConnection(icheck, sRtnErr)
             scon.ConnectionString = "Server=" & sHANAServer & ";UserID=" & sHANAUser & ";Password=" & sHANAPass
             scon.Open()
@@ -160,7 +166,7 @@ Module SQLControl
             scmd.Parameters.Add(oHANAParam)
 
             ' Retries the same command and parameter until it succeeds or the user picks Cancel.
-            ' The connection is closed only once the loop is about to end.
+            ' The connection is closed once the loop is about to end.
             Do While dotry
                 Try
                     Dim iRes As Integer = scmd.ExecuteNonQuery()
@@ -188,6 +194,10 @@ Module SQLControl
         Catch ex As SqlException
             sRtnErr = ex.Message & vbCrLf & vbCrLf & ex.StackTrace
             UpdateAttachment = -1
+        Finally
+            If scon IsNot Nothing Then
+                scon.Close()
+            End If
         End Try
 
     End Function
@@ -225,7 +235,12 @@ Module SQLControl
             ssql = "delete from wsproductupdater where itemcode = '" & Replace(sItem, "'", "''") & "' and filetype = '" & Replace(sFileTypeN, "'", "''") & "' "
 
             ssql &= " and release = 'SAP'"
-            ExecuteSQLwDBODBC(ssql, "FENBENEX")
+            Dim sExecErr As String = ExecuteSQLwDBODBC(ssql, "FENBENEX")
+            If sExecErr <> "" Then
+                sRtnErr = sExecErr
+                CreateIteminwsProductUpdater = -1
+                Exit Function
+            End If
 
             ' The attachment is inserted empty and filled later by UpdateAttachment. That UPDATE
             ' matches on filetype, so it must be given the mapped code stored here, not the raw
@@ -240,7 +255,11 @@ Module SQLControl
             ssql &= "'" & Replace(sContract, "'", "''") & "')"
 
             'Exec the Insert string
-            ExecuteSQLwDBODBC(ssql, "FENBENEX")
+            sExecErr = ExecuteSQLwDBODBC(ssql, "FENBENEX")
+            If sExecErr <> "" Then
+                sRtnErr = sExecErr
+                CreateIteminwsProductUpdater = -1
+            End If
 
         Catch exx As Exception
             CreateIteminwsProductUpdater = -1
@@ -371,7 +390,7 @@ Module SQLControl
             If aParams IsNot Nothing Then odbccmd.Parameters.AddRange(aParams)
             odbccmd.ExecuteNonQuery()
 
-        Catch se As SqlException
+        Catch se As OdbcException
             sReturn = se.Message
 
             If pBol_ShowErr Then
@@ -468,6 +487,9 @@ Module SQLControl
             End If
 
         Catch ex As Exception
+            If sconn IsNot Nothing AndAlso Not sconn.State = ConnectionState.Closed Then
+                sconn.Close()
+            End If
         End Try
     End Function
 
@@ -586,7 +608,7 @@ Module SQLControl
         Return sRtn
     End Function
 
-    Public Sub InitializeSAPFieldsDatatable(ByVal dtFields As DataTable)
+    Public Sub InitializeSAPFieldsDatatable(ByRef dtFields As DataTable)
         'DataTable now to store all important column properties we need in order to create the HIST table in SAP
         If Not IsNothing(dtFields) Then dtFields.Dispose()
         dtFields = New DataTable
@@ -621,6 +643,8 @@ Module SQLControl
                         icheck = 0
                     Else
                         DLLRegister.g_oCompany.GetLastError(icheck, sRtnErr)
+                        Fenbenex.Common.ComHelper.ReleaseObject(oUserTbls)
+                        oUserTbls = Nothing
                         GoTo LC
                     End If
                 End If
@@ -679,6 +703,8 @@ Module SQLControl
                         icheck = 0
                     Else
                         DLLRegister.g_oCompany.GetLastError(icheck, sRtnErr)
+                        Fenbenex.Common.ComHelper.ReleaseObject(oUserFields)
+                        oUserFields = Nothing
                         GoTo LC
                     End If
                 End If
@@ -1111,6 +1137,10 @@ LC:     CreateSAPTable = icheck
         Catch ex As Exception
             sRtnErr = ex.Message
             AddFenbeNexUserToEDI = -1
+        Finally
+            If cn IsNot Nothing AndAlso cn.State <> ConnectionState.Closed Then
+                cn.Close()
+            End If
         End Try
     End Function
 
