@@ -62,7 +62,6 @@ Module Start
       Dim principal = New WindowsPrincipal(identity)
 
       DLLRegister.g_isElevated = principal.IsInRole(WindowsBuiltInRole.Administrator)
-      DLLRegister.g_isElevated = True
       If (Not DLLRegister.g_isElevated) Then
         DevExpress.XtraEditors.XtraMessageBox.Show("Product Updater requires administrative privileges to run." & vbCrLf & vbCrLf & "Please right-click the Product Updater icon then choose Run As Administrator.", "FenbeNex Product Updater", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         Exit Sub
@@ -128,9 +127,9 @@ Module Start
   Private Function Is64Bit() As Boolean
 
     Try
-      ' Left(..., 3) takes the drive root of the start folder, e.g. "C:\", so this checks
+      ' GetWinDrive gives the drive root of the Windows system folder, e.g. "C:\", so this checks
       ' "C:\Program Files (x86)"; that folder exists only on 64-bit Windows.
-      If System.IO.Directory.Exists(Left(Application.StartupPath, 3) & "Program Files (x86)") Then
+      If System.IO.Directory.Exists(DLLRegister.GetWinDrive() & "Program Files (x86)") Then
         Return True
       Else
         Return False
@@ -156,6 +155,7 @@ Module Start
     ' OpenSubKey returns Nothing when the key is absent; finding the Exact key or the Macola
     ' Progression key is enough to return True.
     If Not IsNothing(oKey) Then
+      oKey.Close()
       Return True
     Else
       If Not DLLRegister.g_b64BitDetected Then
@@ -164,6 +164,7 @@ Module Start
         oKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("Software\Wow6432Node\Macola\Versions\Progression")
       End If
       If Not IsNothing(oKey) Then
+        oKey.Close()
         Return True
       Else
         Return False
