@@ -49,7 +49,7 @@ Public Class cUpdaterCommons
             dsFilesXml.ReadXml(sFilePath, XmlReadMode.Auto)
             'if the file.xml is missing some required entries then create it
             If dsFilesXml.Tables.Count = 0 Then
-                CreateFilesXml(sFilePath, sNodeName, sValue)
+                Return CreateFilesXml(sFilePath, sNodeName, sValue)
             End If
             If dsFilesXml.Tables(0).Rows.Count = 0 Then
                 CreateFilesXml(sFilePath, sNodeName, sValue)
@@ -118,9 +118,11 @@ Public Class cUpdaterCommons
 
         Dim sr As New System.IO.FileStream(sTargetDir, FileMode.Create, FileAccess.Write)                'Create a stream
 
-        sr.Write(sAttachment, 0, sAttachment.Length)                                'Write the contents into the new file
-
-        sr.Close()                                                                  'Close the stream
+        Try
+            sr.Write(sAttachment, 0, sAttachment.Length)                            'Write the contents into the new file
+        Finally
+            sr.Close()                                                              'Close the stream
+        End Try
 
     End Sub
 
