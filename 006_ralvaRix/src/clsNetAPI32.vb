@@ -1,7 +1,7 @@
 Public Class clsNetAPI32
     Private Structure SERVER_INFO_100
         Dim sv100_platform_id As Integer
-        Dim sv100_name As Integer
+        Dim sv100_name As IntPtr
     End Structure
 
     Private Const SV_TYPE_SQLSERVER As Short = &H4 'SQL server
@@ -44,10 +44,10 @@ Public Class clsNetAPI32
             'Loop through the unmanaged memory
             For iCnt = 0 To iEntriesRead - 1
                 'Get the information from the buffer and store it as a managed structure.    
-                si100 = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(New IntPtr(pBuf.ToInt32 + iSize * iCnt), GetType(SERVER_INFO_100)), SERVER_INFO_100)
+                si100 = CType(System.Runtime.InteropServices.Marshal.PtrToStructure(New IntPtr(pBuf.ToInt64 + iSize * iCnt), GetType(SERVER_INFO_100)), SERVER_INFO_100)
 
                 'Add the server name to the collection
-                oRSS.Add(System.Runtime.InteropServices.Marshal.PtrToStringUni(New IntPtr(si100.sv100_name)))
+                oRSS.Add(System.Runtime.InteropServices.Marshal.PtrToStringUni(si100.sv100_name))
             Next
         End If
 
