@@ -114,6 +114,7 @@ Class Cls_NetCom
 
                     ' This release check only sets vResult. The return value still depends only on
                     ' whether REGASM.exe was found.
+                    pReg_FileKey.Close()
                     pReg_FileKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey(CNET4RELKEY, False)
                     If pReg_FileKey Is Nothing OrElse pReg_FileKey.GetValue("Release") Is Nothing Then
                         vResult = ".Net v4.7.2 Framework not registered"
@@ -130,6 +131,7 @@ Class Cls_NetCom
             Else
                 vResult = ".Net Framework not registered"
             End If
+            If pReg_FileKey IsNot Nothing Then pReg_FileKey.Close()
         End If
 
         Return (pInt_Found = 1)
@@ -306,8 +308,13 @@ Class Cls_NetCom
                         .StartInfo.RedirectStandardError = True
                     End If
                     .StartInfo.WindowStyle = ProcessWindowStyle.Hidden
+                    Dim l_ErrTask As System.Threading.Tasks.Task(Of String) = Nothing
                     .Start()
-                    .WaitForExit(-1)
+                    If vOut.Length > 0 Then
+                        l_ErrTask = .StandardError.ReadToEndAsync()
+                    Else
+                        .WaitForExit(-1)
+                    End If
 
 
                     l_Ret = True   'Default to TRUE for validation
@@ -356,10 +363,12 @@ Class Cls_NetCom
                                 End If
                             End If
 
-                            ' Standard error is read only after standard output has been read to
-                            ' the end. Any non-blank error text makes the run fail and is appended
-                            ' to both vResult and the log.
-                            l_Str = .StandardError.ReadToEnd
+                            ' Standard error is collected while standard output is read, and is
+                            ' used once standard output has been read to the end. Any non-blank
+                            ' error text makes the run fail and is appended to both vResult and
+                            ' the log.
+                            l_Str = l_ErrTask.Result
+                            .WaitForExit(-1)
                             If l_Str IsNot Nothing AndAlso l_Str.Trim().Length > 0 Then
                                 l_Ret = False
                                 vResult &= Chr(13) & l_Str
