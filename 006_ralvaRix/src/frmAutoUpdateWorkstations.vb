@@ -32,6 +32,7 @@ Public Class frmAutoUpdateWorkstations
             Else
                 chkKillSwitch.Checked = False
             End If
+            btnSave.Visible = False
         Catch ex As Exception
             DevExpress.XtraEditors.XtraMessageBox.Show(Me, System.Reflection.MethodBase.GetCurrentMethod.Name + " - " + ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
