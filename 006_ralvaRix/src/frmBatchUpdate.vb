@@ -24,9 +24,9 @@ Public Class frmBatchUpdate
         Dim dCurrent As Double
         ' A build that fails to parse counts as 0, so an unparseable new build never asks for
         ' confirmation.
-        Double.TryParse(sCurrentBatch, dCurrent)
+        Double.TryParse(sCurrentBatch, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, dCurrent)
         Dim dNew As Double
-        Double.TryParse(sNewBatch, dNew)
+        Double.TryParse(sNewBatch, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, dNew)
         ' Only the whole-number part is compared: 5.44 to 6.01 asks for confirmation, 5.44 to 5.90
         ' does not.
         If Math.Floor(dCurrent) < Math.Floor(dNew) Then
