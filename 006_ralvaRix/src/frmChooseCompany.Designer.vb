@@ -19,6 +19,7 @@ Partial Class frmChooseCompany
     'Do not modify it using the code editor.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
+        Me.components = New System.ComponentModel.Container()
         Dim resources As System.ComponentModel.ComponentResourceManager = New System.ComponentModel.ComponentResourceManager(GetType(frmChooseCompany))
         Me.pnGrid = New System.Windows.Forms.Panel()
         Me.gcCompanies = New DevExpress.XtraGrid.GridControl()
@@ -35,7 +36,7 @@ Partial Class frmChooseCompany
         Me.StatusImage = New DevExpress.XtraEditors.Repository.RepositoryItemPictureEdit()
         Me.GridColumn8 = New DevExpress.XtraGrid.Columns.GridColumn()
         Me.ConnectedImage = New DevExpress.XtraEditors.Repository.RepositoryItemImageEdit()
-        Me.ToolTipController1 = New DevExpress.Utils.ToolTipController()
+        Me.ToolTipController1 = New DevExpress.Utils.ToolTipController(Me.components)
         Me.Panel2 = New System.Windows.Forms.Panel()
         Me.btRefresh = New DevExpress.XtraEditors.SimpleButton()
         Me.Panel1 = New System.Windows.Forms.Panel()
@@ -46,7 +47,7 @@ Partial Class frmChooseCompany
         Me.Panel4 = New System.Windows.Forms.Panel()
         Me.lblHeader1 = New DevExpress.XtraEditors.LabelControl()
         Me.lblHeader2 = New DevExpress.XtraEditors.LabelControl()
-        Me.ImageList1 = New System.Windows.Forms.ImageList()
+        Me.ImageList1 = New System.Windows.Forms.ImageList(Me.components)
         Me.bwConnect = New System.ComponentModel.BackgroundWorker()
         Me.pnGrid.SuspendLayout()
         CType(Me.gcCompanies, System.ComponentModel.ISupportInitialize).BeginInit()

@@ -193,6 +193,7 @@ namespace DevExpress.Utils
         readonly ToolTip tip = new ToolTip();
         readonly Dictionary<Control, object> shown = new Dictionary<Control, object>();
         public ToolTipController() { }
+        public ToolTipController(IContainer container) { container.Add(this); }
         public DefaultBoolean CloseOnClick { get; set; }
         public event ToolTipControllerGetActiveObjectInfoEventHandler GetActiveObjectInfo;
 
