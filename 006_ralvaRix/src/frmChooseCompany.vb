@@ -37,8 +37,8 @@ Public Class frmChooseCompany
             End If
             ' A failure while listing companies is only shown here. The dialog still opens with
             ' whatever rows were loaded.
+            Dim MyConnection As Odbc.OdbcConnection = Nothing
             Try
-                Dim MyConnection As Odbc.OdbcConnection
                 MyConnection = New Odbc.OdbcConnection(SQLControl.sHANAODBCConnectionString)
                 MyConnection.Open()
 
@@ -81,6 +81,8 @@ Public Class frmChooseCompany
                 DevExpress.XtraEditors.XtraMessageBox.Show(Me, ex.Message)
             Catch ex As Exception
                 DevExpress.XtraEditors.XtraMessageBox.Show(Me, "Error in LoadCompanies:" & ex.Message)
+            Finally
+                If MyConnection IsNot Nothing Then MyConnection.Dispose()
             End Try
 
             If vVisible = True Then
@@ -319,8 +321,14 @@ Public Class frmChooseCompany
         ' ReportProgress throws unless WorkerReportsProgress is set before the worker starts.
         bwConnect.WorkerReportsProgress = True
         bwConnect.WorkerSupportsCancellation = True
-        bwConnect.RunWorkerAsync()
+        Dim aRows(gvCompanies.RowCount - 1)() As String
+        For i As Integer = 0 To gvCompanies.RowCount - 1
+            aRows(i) = New String() {gvCompanies.GetRowCellValue(i, "name").ToString, gvCompanies.GetRowCellValue(i, "userid").ToString, gvCompanies.GetRowCellValue(i, "password").ToString}
+        Next
+        bwConnect.RunWorkerAsync(aRows)
+    End Sub
 
+    Private Sub bwConnect_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles bwConnect.RunWorkerCompleted
         btRefresh.Enabled = True
         btOK.Enabled = True
         GettingFiles.Close()
@@ -333,9 +341,10 @@ Public Class frmChooseCompany
     Private Sub bwConnect_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles bwConnect.DoWork
         Dim i As Integer
         Dim sResult As String
-        For i = 0 To gvCompanies.RowCount - 1
-            If gvCompanies.GetRowCellValue(i, "userid").ToString <> "" And gvCompanies.GetRowCellValue(i, "password").ToString <> "" Then
-                SQLControl.SAPConnect(gvCompanies.GetRowCellValue(i, "name").ToString, gvCompanies.GetRowCellValue(i, "userid").ToString, gvCompanies.GetRowCellValue(i, "password").ToString, True, sResult)
+        Dim aRows()() As String = CType(e.Argument, String()())
+        For i = 0 To aRows.Length - 1
+            If aRows(i)(1) <> "" And aRows(i)(2) <> "" Then
+                SQLControl.SAPConnect(aRows(i)(0), aRows(i)(1), aRows(i)(2), True, sResult)
                 bwConnect.ReportProgress(i, sResult)
             Else
                 bwConnect.ReportProgress(i, "User ID and Password are Required")
