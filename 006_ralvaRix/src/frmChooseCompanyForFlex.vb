@@ -88,7 +88,7 @@ Public Class frmChooseCompanyForFlex
             ConSrc.ConnectionString = "Provider=SQLOLEDB;Persist Security Info=True;User ID=" & SQLControl.sUser & ";Password=" & SQLControl.sPass & ";Initial Catalog=" & Company & ";Data Source=" & SQLControl.sDB
             ConSrc.Open()
             modsearch.Open(TargetDir & "\sdscrfil.xml")
-            sqlCM = "select distinct res_id from usermods_sql where "
+            sqlCM = "select distinct res_id from usermods_sql where 1 = 0 or "
 
             While Not modsearch.EOF
                 If modsearch.Fields(3).Value = 1 Then
@@ -139,7 +139,11 @@ Public Class frmChooseCompanyForFlex
             XtraMessageBox.Show(System.Reflection.MethodInfo.GetCurrentMethod().Name & " - " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Dim sCaption As String = ""
             Call DLLRegister.ReportError(DLLRegister.g_sCompany, DLLRegister.g_sContract, DLLRegister.g_sRelease, "Class: " + Me.GetType().Name + " Method: " & System.Reflection.MethodInfo.GetCurrentMethod().ToString() & vbCrLf & "Error: " & ex.Message & vbCrLf & "Stack Trace: " & ex.StackTrace.ToString, sCaption, Me.ProductVersion)
+            Throw
 
+        Finally
+            If modsearch.State <> ADODB.ObjectStateEnum.adStateClosed Then modsearch.Close()
+            If ConSrc.State <> ADODB.ObjectStateEnum.adStateClosed Then ConSrc.Close()
         End Try
 
 

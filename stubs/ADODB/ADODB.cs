@@ -13,12 +13,15 @@ namespace ADODB
     public enum CursorTypeEnum { adOpenUnspecified = -1, adOpenDynamic = 2, adOpenStatic = 3 }
     public enum LockTypeEnum { adLockUnspecified = -1, adLockOptimistic = 3 }
     public enum CommandTypeEnum { adCmdUnspecified = -1, adCmdText = 1 }
+    public enum ObjectStateEnum { adStateClosed = 0, adStateOpen = 1 }
 
     public class Connection
     {
         private SqlConnection _cn;
 
         public string ConnectionString { get; set; }
+
+        public int State { get { return _cn != null && _cn.State == ConnectionState.Open ? (int)ObjectStateEnum.adStateOpen : (int)ObjectStateEnum.adStateClosed; } }
 
         public void Open(string ConnectionString = null)
         {
@@ -97,6 +100,8 @@ namespace ADODB
             _adapter.Fill(_table);
             _pos = 0;
         }
+
+        public int State { get { return _table != null ? (int)ObjectStateEnum.adStateOpen : (int)ObjectStateEnum.adStateClosed; } }
 
         public bool EOF { get { return _table == null || _pos >= _table.Rows.Count; } }
 
