@@ -171,6 +171,10 @@ Public Class frmFlexProgress
 
             Exit Sub
 
+        Finally
+            If (rsFlexData.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then rsFlexData.Close()
+            If (ConRel.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then ConRel.Close()
+
         End Try
 
         Me.Refresh()
@@ -526,6 +530,13 @@ Public Class frmFlexProgress
             ReportError(g_sCompany, g_sContract, g_sRelease, "Class: " & Me.GetType.Name & " Method: " & Reflection.MethodBase.GetCurrentMethod.ToString & vbCrLf & _
                         "Error: " & ex.Message & vbCrLf & _
                         "Stack Trace: " & ex.StackTrace.ToString, sErr, Me.ProductVersion)
+
+        Finally
+            If (rsFlexUsers.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then rsFlexUsers.Close()
+            If (rsSQLData.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then rsSQLData.Close()
+            If (rsFlexData.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then rsFlexData.Close()
+            If (rsSCRFIL.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then rsSCRFIL.Close()
+            If (cn.State And ADODB.ObjectStateEnum.adStateOpen) <> 0 Then cn.Close()
 
         End Try
     End Sub
