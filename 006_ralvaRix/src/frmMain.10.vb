@@ -171,6 +171,13 @@ Partial Public Class frmMain
         Catch ex As Exception
             sRtnErr = ex.Message
             Return -1
+        Finally
+            If oCmd IsNot Nothing Then
+                oCmd.Dispose()
+            End If
+            If oCon IsNot Nothing Then
+                oCon.Dispose()
+            End If
         End Try
 
     End Function
