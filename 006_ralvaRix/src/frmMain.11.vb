@@ -42,6 +42,7 @@ Partial Public Class frmMain
 
             dt.ReadXml(sImportFileName)
 
+            cmd.Transaction = cn.BeginTransaction()
             sSQL = "Delete from wsviewfields"
 
             cmd.CommandText = sSQL
@@ -104,9 +105,13 @@ Partial Public Class frmMain
                     Exit Function
                 End Try
             Next
+            cmd.Transaction.Commit()
         Catch ex As Exception
             iErr = -1
             sRtnErr = ex.Message
+        Finally
+            If cmd IsNot Nothing Then cmd.Dispose()
+            If cn IsNot Nothing Then cn.Dispose()
         End Try
 
         ImportViewFieldsXML = iErr
@@ -198,7 +203,7 @@ Partial Public Class frmMain
         Try
             x = sFile.LastIndexOf("\")
             sItemCode = Mid(sFile, x + 2)
-            sSQL = "DELETE FROM wsProductUpdater WHERE ItemCode LIKE '" & Replace(sItemCode, "'", "''") & "'"
+            sSQL = "DELETE FROM wsProductUpdater WHERE ItemCode = '" & Replace(sItemCode, "'", "''") & "'"
             sRtnErr = ExecuteSQLwDBODBC(sSQL, "FENBENEX", "Fenbenex Product Updater")
         Catch ex As Exception
             iReturnValue = -1
@@ -215,10 +220,11 @@ Partial Public Class frmMain
         Try
             iFileType = GetFileType("15", sFile, "w", sMacVersion, "C:", sUser, pStr_WinDrive, sFile, False, False, sRtnErr)
             If iFileType <> 0 Then
+                iReturnValue = -1
                 Call XtraMessageBox.Show(Me, GetCurrentMethod.Name & " - " & sRtnErr, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 ReportError(txtCompany.Text, txtContract.Text, txtRelease.Text, "Class: " & Me.GetType.Name & " Method: " & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCrLf & _
                            "Error: " & sRtnErr, sRtnErr, Me.ProductVersion())
-                Exit Function
+                Return iReturnValue
             End If
 
             If File.Exists(sFile) Then
@@ -241,10 +247,11 @@ Partial Public Class frmMain
 
             iFileType = GetFileType("15", sFolder, "w", sMacVersion, "C:", sUser, pStr_WinDrive, sFolder, False, False, sRtnErr)
             If iFileType <> 0 Then
+                iReturnValue = -1
                 Call XtraMessageBox.Show(Me, GetCurrentMethod.Name & " - " & sRtnErr, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                 ReportError(txtCompany.Text, txtContract.Text, txtRelease.Text, "Class: " & Me.GetType.Name & " Method: " & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCrLf & _
                            "Error: " & sRtnErr, sRtnErr, Me.ProductVersion())
-                Exit Function
+                Return iReturnValue
             End If
 
             If Directory.Exists(sFolder) Then
@@ -276,21 +283,21 @@ Partial Public Class frmMain
 
             If String.IsNullOrEmpty(sName) Then
                 sRtnErr = "UnGAC: Missing parameter Name."
-                Return 0
+                Return -1
             Else
                 sInput = sName
             End If
 
             If String.IsNullOrEmpty(sVersion) Then
                 sRtnErr = "UnGAC: Missing parameter Version."
-                Return 0
+                Return -1
             Else
                 sInput += ", Version=" & sVersion
             End If
 
             If String.IsNullOrEmpty(sPublicKeyToken) Then
                 sRtnErr = "UnGAC: Missing parameter PublicKeyToken."
-                Return 0
+                Return -1
             Else
                 sInput += ", PublicKeyToken=" & sPublicKeyToken
             End If
@@ -313,7 +320,7 @@ Partial Public Class frmMain
                 sDebugErrorPoint = "4.0"
                 If Not .IsGacAvailable(3, sRtnErr) Then
                     Call XtraMessageBox.Show(Me, "<.Net Gacutil Not found >: " & sRtnErr, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-                    Return 0
+                    Return -1
                 End If
 
                 sDebugErrorPoint = "5.0"
@@ -333,6 +340,8 @@ Partial Public Class frmMain
     End Function
 
     Public Sub GetCleanupFileFromServerBAK(ByVal row As System.Data.DataRow, ByVal iLoop As Integer, ByVal sFileLocation As String, ByVal localpointer As Byte(), ByVal AttachmentSize As Long, ByVal cn As SqlClient.SqlConnection, ByVal fs As System.IO.FileStream)
+        Dim response As HttpWebResponse = Nothing
+        Dim receiveStream As Stream = Nothing
         Try
             If g_b64BitDetected Then
                 EnsurePathInFolder(pStr_WinDrive & "\Program Files (x86)\FenbeNex\Updater\Temp", row.Item("item").ToString.Trim)
@@ -342,9 +351,9 @@ Partial Public Class frmMain
             EnsurePathInFolder(sTargetDir, row.Item("item").ToString.Trim)
 
             Dim request As HttpWebRequest = CType(HttpWebRequest.Create("https://updater.example/Download/{" & sUpdaterGUID & "}/" & row.Item("item").ToString.Trim & ".zip"), HttpWebRequest)
-            Dim response As HttpWebResponse = CType(request.GetResponse(), HttpWebResponse)
+            response = CType(request.GetResponse(), HttpWebResponse)
 
-            Dim receiveStream As Stream = response.GetResponseStream()
+            receiveStream = response.GetResponseStream()
 
             iCurrentDownloadSize = response.ContentLength
             Dim bufferSize As Integer = CInt(response.ContentLength)
@@ -387,6 +396,10 @@ Partial Public Class frmMain
                 ReportError(txtCompany.Text, txtContract.Text, txtRelease.Text, "Class: " & Me.GetType.Name & " Method: " & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCrLf & "Error: " & ex.Message & vbCrLf & "Stack Trace: " & ex.StackTrace.ToString, "", Me.ProductVersion())
                 Exit Sub
             End If
+        Finally
+            If receiveStream IsNot Nothing Then receiveStream.Close()
+            If response IsNot Nothing Then response.Close()
+            If fs IsNot Nothing Then fs.Close()
         End Try
     End Sub
 
