@@ -94,23 +94,23 @@ Partial Public Class frmMain
 
                     bwUpdate.ReportProgress(iLoop)
 
-                    Dim buffer(resp.ContentLength) As Byte
                     Dim iSaveBlockSize As Integer = 65500 'close to 64k
+                    Dim buffer(iSaveBlockSize - 1) As Byte
                     Dim readSoFar As Integer = 0
                     Dim i As Integer = -1
 
                     While i <> 0
-                        If resp.ContentLength - readSoFar < iSaveBlockSize Then
-                            i = sr.Read(buffer, readSoFar, resp.ContentLength - readSoFar)
+                        If resp.ContentLength >= 0 AndAlso resp.ContentLength - readSoFar < iSaveBlockSize Then
+                            i = sr.Read(buffer, 0, resp.ContentLength - readSoFar)
                         Else
-                            i = sr.Read(buffer, readSoFar, iSaveBlockSize)
+                            i = sr.Read(buffer, 0, iSaveBlockSize)
                         End If
                         If i = 0 Then
                             Exit While
                         End If
 
                         'write i bytes to disk
-                        fs.Write(buffer, readSoFar, i)
+                        fs.Write(buffer, 0, i)
                         readSoFar = readSoFar + i
                         iComplete = readSoFar
                         iTotalComplete = iTotalComplete + i
@@ -124,6 +124,8 @@ Partial Public Class frmMain
                     Exit While
 
                 Catch ex As Exception
+                    If sr IsNot Nothing Then sr.Close()
+                    If fs IsNot Nothing Then fs.Close()
                     Select Case XtraMessageBox.Show("Failed to download and write file [" & row.Item("item").ToString.Trim & "]" & vbNewLine & vbNewLine & ex.Message, Me.Text, MessageBoxButtons.AbortRetryIgnore, MessageBoxIcon.Question)
                         Case vbIgnore
                             iReturnCode = -2
@@ -195,25 +197,25 @@ Partial Public Class frmMain
     End Function
 
     Public Function GetFileFromServerBAK(ByVal row As DataRow, ByVal iLoop As Integer, ByVal sFileLocation As String, ByVal localpointer() As Byte, ByVal AttachmentSize As Long, ByVal cn As SqlClient.SqlConnection, ByVal fs As FileStream, ByRef sRtnErr As String) As Int16
+        Dim sr As IO.Stream = Nothing
         Try
             Dim iReturnCode As Int16 = 0
             Dim req As Net.HttpWebRequest = Net.WebRequest.Create("https://updates.example/Download/{" & DLLRegister.sUpdaterGUID & "}/" & row.Item("item").ToString.Trim & ".zip")
             Dim resp As Net.HttpWebResponse = req.GetResponse
-            Dim sr As IO.Stream = resp.GetResponseStream()
+            sr = resp.GetResponseStream()
             iCurrentDownloadSize = resp.ContentLength
             bwUpdate.ReportProgress(-1)
-            Dim buffer(resp.ContentLength) As Byte
+            Dim buffer(65499) As Byte
             Dim toRead As Integer = buffer.Length
             Dim read As Integer = 0
             Dim i As Integer
             While toRead > 0
-                i = sr.Read(buffer, read, toRead)
+                i = sr.Read(buffer, 0, toRead)
                 If i = 0 Then
                     Exit While
                 End If
-                fs.Write(buffer, read, i)
+                fs.Write(buffer, 0, i)
                 read = read + i
-                toRead = toRead - i
                 iComplete = read
                 iTotalComplete = iTotalComplete + i
                 bwUpdate.ReportProgress(iLoop)
@@ -236,6 +238,8 @@ Partial Public Class frmMain
                 IO.File.Delete(LocalItemPath(DLLRegister.pStr_WinDrive & "\Program Files\FenbeNex\Updater\Temp", row.Item("item").ToString.Trim))
             End If
         Catch ex As Exception
+            If sr IsNot Nothing Then sr.Close()
+            If fs IsNot Nothing Then fs.Close()
             If ex.Message.Trim = "The requested operation cannot be performed on a file with a user-mapped section open." Then
                 If DLLRegister.g_b64BitDetected Then
                     IO.File.Delete(LocalItemPath(DLLRegister.pStr_WinDrive & "\Program Files (x86)\FenbeNex\Updater\Temp", row.Item("item").ToString.Trim))
