@@ -310,6 +310,7 @@ Partial Public Class frmMain
             Dim bytesToRead As Integer = data.Length
             Dim bytesRead As Integer = 0
 
+            Try
             Do While bytesToRead > 0
                 Dim n As Integer = ioWebStream.Read(data, bytesRead, bytesToRead)
 
@@ -327,8 +328,10 @@ Partial Public Class frmMain
                 iTotalComplete = iTotalComplete + n
             Loop
 
-            ioWebStream.Close()
-            fs.Close()
+            Finally
+                ioWebStream.Close()
+                fs.Close()
+            End Try
 
             If g_b64BitDetected Then
                 File.Copy(pStr_WinDrive & "\Program Files (x86)\FenbeNex\Updater\Temp\" & row("item").ToString.Trim, sTargetDir & "\" & row("item").ToString.Trim, True)
