@@ -190,7 +190,7 @@ Partial Public Class frmMain
     ''' </summary>
     Public Sub UpdateEDIDB()
         Dim dsComp As DataSet
-        Dim cnSAPSQL As SqlConnection
+        Dim cnSAPSQL As SqlConnection = Nothing
         Dim daSAPSQL As SqlDataAdapter
         Dim sError As String = ""
         Dim sSQL As String = String.Empty
@@ -241,6 +241,10 @@ Partial Public Class frmMain
         Catch ex As Exception
             XtraMessageBox.Show(Me, System.Reflection.MethodBase.GetCurrentMethod.Name & " - " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             DLLRegister.ReportError(txtCompany.Text, txtContract.Text, txtRelease.Text, "Class: " & Me.GetType.Name & " Method: " & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbNewLine & "Error: " & ex.Message & vbNewLine & "Stack Trace: " & ex.StackTrace.ToString, sError, ProductVersion)
+        Finally
+            If cnSAPSQL IsNot Nothing Then
+                cnSAPSQL.Dispose()
+            End If
         End Try
     End Sub
     ''' <summary>
