@@ -82,7 +82,7 @@ Partial Public Class frmMain
 
             XtraMessageBox.Show(Me, "Successfully Updated Client Updater", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Information)
         Catch ex As Exception
-            XtraMessageBox.Show(Me, sErr, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+            XtraMessageBox.Show(Me, ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         End Try
     End Function
 
@@ -195,8 +195,8 @@ Partial Public Class frmMain
         frmBackupList.sContract = txtContract.Text.Trim()
         frmBackupList.ShowDialog()
         ' An unchanged dBackupDate is the DateTime default, meaning no backup was picked. The test
-        ' compares its text as formatted by the current culture.
-        If (Not frmBackupList.dBackupDate.ToString = "1/1/0001 12:00:00 AM") Then
+        ' compares it with DateTime.MinValue, independent of the current culture.
+        If (Not frmBackupList.dBackupDate = DateTime.MinValue) Then
             ' Every answer except No goes ahead.
             If XtraMessageBox.Show(Me, "You are about to update all FenbeNex files to a previous version." + vbCrLf + vbCrLf + "Do you want to continue?", Me.Text, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> Windows.Forms.DialogResult.No Then
                 ' The chosen date is handed over through DLLRegister before the worker starts.
@@ -225,6 +225,7 @@ Partial Public Class frmMain
                 bwCheckFiles.RunWorkerAsync()
             End If
         End If
+        frmBackupList.Dispose()
     End Sub
 
     Private Sub mnuUpdateClient_ItemClick(ByVal sender As System.Object, ByVal e As DevExpress.XtraBars.ItemClickEventArgs) Handles mnuUpdateClient.ItemClick, mnuUpdateClientButton.ItemClick
