@@ -53,9 +53,13 @@ Partial Public Class frmMain
             UpdateFiles(bForce, iCDType)
 
         Catch ex As Exception
-            XtraMessageBox.Show(Me, System.Reflection.MethodBase.GetCurrentMethod().Name & " - " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-            Dim sXMLResponse As String = String.Empty
-            Call DLLRegister.ReportError(txtCompany.Text, txtContract.Text, txtRelease.Text, "Class: " & Me.GetType.Name & " Method: " & System.Reflection.MethodBase.GetCurrentMethod().ToString & vbNewLine & "Error: " & ex.Message & vbNewLine & "Stack Trace: " & ex.StackTrace.ToString, sXMLResponse, Me.ProductVersion)
+            Dim sMethodName As String = System.Reflection.MethodBase.GetCurrentMethod().Name
+            Dim sMethodFull As String = System.Reflection.MethodBase.GetCurrentMethod().ToString
+            Me.Invoke(New MethodInvoker(Sub()
+                                            XtraMessageBox.Show(Me, sMethodName & " - " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                                            Dim sXMLResponse As String = String.Empty
+                                            Call DLLRegister.ReportError(txtCompany.Text, txtContract.Text, txtRelease.Text, "Class: " & Me.GetType.Name & " Method: " & sMethodFull & vbNewLine & "Error: " & ex.Message & vbNewLine & "Stack Trace: " & ex.StackTrace.ToString, sXMLResponse, Me.ProductVersion)
+                                        End Sub))
         End Try
     End Sub
 
