@@ -215,10 +215,10 @@ Partial Public Class frmMain
                     pbUpdate.Visible = True
                     pbUpdate.Properties.Minimum = 0
 
-                    ' Maximum is an Integer, so a byte total above 2,147,483,647 overflows on
-                    ' assignment and lands in the Catch. The step of 262144 is 256 x 1024 bytes.
+                    ' Maximum is an Integer, so a byte total above 2,147,483,647 is capped at
+                    ' Integer.MaxValue. The step of 262144 is 256 x 1024 bytes.
                     Dim lMaxBytes As Long = GetTotalBytes()
-                    pbUpdate.Properties.Maximum = lMaxBytes
+                    pbUpdate.Properties.Maximum = CInt(Math.Min(lMaxBytes, CLng(Integer.MaxValue)))
                     pbUpdate.Properties.Step = 262144
                     bwUpdate.WorkerReportsProgress = True
                     bwUpdate.WorkerSupportsCancellation = True
@@ -231,6 +231,7 @@ Partial Public Class frmMain
                 End If
             End If
         Catch ex As Exception
+            Call EnableDisableEverything(True)
             XtraMessageBox.Show(Me, System.Reflection.MethodBase.GetCurrentMethod.Name & " - " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Dim sErr As String = ""
             ReportError(txtCompany.Text, txtContract.Text, txtRelease.Text, "Class: " & Me.GetType.Name & " Method: " & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCrLf & "Error: " & ex.Message & vbCrLf & "Stack Trace: " & ex.StackTrace.ToString, sErr, ProductVersion)
