@@ -267,7 +267,7 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Returns True only when an exception is caught. On success the unassigned result stays False.
+    ''' Returns True when an exception is caught or the batch table returns error text. On success the unassigned result stays False.
     ''' </summary>
     Private Function UpdateCurrBatch(ByVal vAssortment As String, ByVal vVer As String, ByVal vBatch As String, ByVal vDate As String, ByVal vInstall As String, _
                                      ByRef sRtnErr As String) As Boolean
@@ -279,7 +279,11 @@ Partial Public Class frmMain
         sDate = vDate.Trim
         sInstall = vInstall.Trim
         Try
-            UpdateBatchTable(sAssortment, sVer, sBatch, sDate, sInstall, "FENBENEX")
+            Dim sBatchErr As String = UpdateBatchTable(sAssortment, sVer, sBatch, sDate, sInstall, "FENBENEX")
+            If sBatchErr <> "" Then
+                UpdateCurrBatch = True
+                sRtnErr = sBatchErr
+            End If
         Catch ex As Exception
             UpdateCurrBatch = True
             sRtnErr = ex.Message & vbCrLf & vbCrLf & ex.StackTrace
