@@ -203,7 +203,7 @@ Partial Public Class frmMain
         Try
             Dim bReturn As Boolean = False
 
-            Dim oShortCut As New frmDesktopShortcut()
+            Using oShortCut As New frmDesktopShortcut()
             ' Drops the last four characters, for example "Report.lnk" becomes "Report".
             oShortCut.lblItem.Text = Mid(vItem, 1, Len(vItem) - 4)
             oShortCut.lblItemDesc.Text = vItemDesc
@@ -218,6 +218,7 @@ Partial Public Class frmMain
                     SetDeskTopNoPrompt(True)
                     bReturn = True
             End Select
+            End Using
 
             Return bReturn
 
@@ -321,9 +322,9 @@ Partial Public Class frmMain
             SetDriveToAttachment = 0
             For x = 0 To vAttachment.GetUpperBound(0)
                 If vAttachment(x) = Asc(":") Then
-                    If vAttachment(x - 1) = Asc("C") Then
+                    If x >= 1 AndAlso vAttachment(x - 1) = Asc("C") Then
                         vAttachment(x - 1) = Asc(GetChar(vTestDrive, 1))
-                    ElseIf vAttachment(x - 2) = Asc("C") Then
+                    ElseIf x >= 2 AndAlso vAttachment(x - 2) = Asc("C") Then
                         vAttachment(x - 2) = Asc(GetChar(vTestDrive, 1))
                     End If
                 End If
