@@ -70,7 +70,7 @@ Partial Public Class frmMain
                     End If
 
                     If lUpdate Then
-                        If UpdateSQL(aCompany, sFile, sRtnErr) Then
+                        If Not UpdateSQL(aCompany, sFile, sRtnErr) Then
                             ReportError(Me.txtCompany.Text, Me.txtContract.Text, Me.txtRelease.Text, "Class: " & Me.GetType.Name & " Method: " &
                                         System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCrLf & "Error: " & sRtnErr, sRtnErr, Me.ProductVersion)
                             Exit Function
@@ -141,7 +141,7 @@ Partial Public Class frmMain
             UpdateSQL = lSuccess
 
         Catch ex As Exception
-            UpdateSQL = True
+            UpdateSQL = False
             sRtnErr = ex.Message & vbNewLine & vbNewLine & ex.StackTrace
         End Try
     End Function
@@ -162,7 +162,12 @@ Partial Public Class frmMain
             memStream.Position = 0
 
             Dim byteOut(buffercount - 1) As Byte
-            gzipStream.Read(byteOut, 0, buffercount)
+            Dim iRead As Integer = 0
+            Dim iTotal As Integer = 0
+            Do
+                iRead = gzipStream.Read(byteOut, iTotal, buffercount - iTotal)
+                iTotal += iRead
+            Loop While iRead > 0 AndAlso iTotal < buffercount
 
             gzipStream.Dispose()
             memStream.Dispose()
@@ -184,10 +189,11 @@ Partial Public Class frmMain
                 byteAttach = sAttachment
             End If
             'This routine will create a file
-            Dim fs As New FileStream(sTargetDir, FileMode.Create, FileAccess.Write)
-            fs.Write(byteAttach, 0, byteAttach.Length)
-            fs.Flush()
-            fs.Close()
+            Using fs As New FileStream(sTargetDir, FileMode.Create, FileAccess.Write)
+                fs.Write(byteAttach, 0, byteAttach.Length)
+                fs.Flush()
+                fs.Close()
+            End Using
 
         Catch ex As Exception
             If Err.Number = 57 Then
@@ -336,7 +342,7 @@ Partial Public Class frmMain
 
                     Dim oProxyForm As New frmProxyServer
                     oProxyForm.LoadProxy()
-                    CheckUpdaterRenew()
+                    Return CheckUpdaterRenew()
                 Else
                     Application.Exit()
                     Exit Function
@@ -453,7 +459,7 @@ Partial Public Class frmMain
 
                     Dim oProxyForm As New frmProxyServer
                     oProxyForm.LoadProxy()
-                    CheckUpdater()
+                    Return CheckUpdater()
                 Else
                     Application.Exit()
                 End If
