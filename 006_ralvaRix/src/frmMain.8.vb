@@ -68,6 +68,8 @@ Partial Public Class frmMain
             XtraMessageBox.Show(Me, System.Reflection.MethodBase.GetCurrentMethod().Name & " - " & ex.Message, Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Dim sProcName As String = ""
             ReportError(Me.txtCompany.Text, Me.txtContract.Text, Me.txtRelease.Text, "Class: " & Me.GetType().Name & " Method: " & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCrLf & "Error: " & ex.Message & vbCrLf & "Stack Trace: " & ex.StackTrace.ToString, sProcName, Me.ProductVersion)
+        Finally
+            OConnect.Dispose()
         End Try
         Return lRetErr
     End Function
