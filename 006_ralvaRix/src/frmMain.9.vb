@@ -180,7 +180,7 @@ Partial Public Class frmMain
                                     End If
                                 End If
                                 ePntr = "3.20"
-                                Dim fStream As FileStream = fInfo.OpenRead
+                                Using fStream As FileStream = fInfo.OpenRead
                                 Dim lLen As Long = fStream.Length
                                 ePntr = "3.21"
                                 If lLen > 0 Then
@@ -214,6 +214,7 @@ Partial Public Class frmMain
                                         End If
                                     End If
                                 End If
+                                End Using
                                 ePntr = "3.31"
                                 iComplete = -1
                                 ePntr = "3.32"
@@ -825,7 +826,7 @@ Partial Public Class frmMain
                 Dim fInfo As FileInfo = New FileInfo(sTargetDir & "\" & oShortcut.Item("item").ToString.Trim)
 
                 ePntr = "10.7"
-                Dim fStream As FileStream = fInfo.OpenRead
+                Using fStream As FileStream = fInfo.OpenRead
                 Dim lLen As Long = fStream.Length
                 If lLen > 0 Then
                     ReDim bAttachment(lLen - 1)
@@ -851,6 +852,7 @@ Partial Public Class frmMain
                         End If
                     End If
                 End If
+                End Using
                 ePntr = "10.11"
                 lCnt = lCnt + 1
             Next
@@ -921,7 +923,7 @@ Partial Public Class frmMain
                 'put in file
                 Dim fInfo As FileInfo = New FileInfo(sTargetDir & "\" & oCleanup.Item("item").ToString.Trim)
                 ePntr = "11.12"
-                Dim fStream As FileStream = fInfo.OpenRead
+                Using fStream As FileStream = fInfo.OpenRead
                 Dim lLen As Long = fStream.Length
                 If lLen > 0 Then
                     ReDim bAttachment(lLen - 1)
@@ -947,6 +949,7 @@ Partial Public Class frmMain
                         End If
                     End If
                 End If
+                End Using
                 ePntr = "11.16"
                 ePntr = "11.17"
                 Dim dsScript As DataSet = New DataSet
@@ -1059,6 +1062,8 @@ Partial Public Class frmMain
                 End If
             Catch ex As Exception
                 ePntr = "17.2"
+                XtraMessageBox.Show("Update Files - " & ex.Message & vbCrLf & vbCrLf & "Method: UpdateCurrBatch")
+                bwUpdate.ReportProgress(-1, "Class: " & Me.GetType().Name & " Method: UpdateCurrBatch()" & vbCrLf & "Error: " & ex.Message)
             End Try
         Catch ex1 As Exception
             MessageBox.Show("Error Point: " & ePntr)
