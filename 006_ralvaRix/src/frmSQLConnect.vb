@@ -64,8 +64,9 @@ Public Class frmSQLConnect
             End If
             SQLControl.sHANAADOConnectionString = "Server=" & SQLControl.sHANAServer & ";UserID=" & txtHANAUser.Text & ";Password=" & txtHANAPassword.Text & ";"
 
-            Dim newConnection As New Odbc.OdbcConnection(SQLControl.sHANAODBCConnectionString)
-            newConnection.Open()
+            Using newConnection As New Odbc.OdbcConnection(SQLControl.sHANAODBCConnectionString)
+                newConnection.Open()
+            End Using
 
             SQLControl.sDB = ""
             SQLControl.sHANAUser = txtHANAUser.Text
@@ -121,6 +122,9 @@ Public Class frmSQLConnect
                     AddDirectorySecurity(sPath)
                     Exit Sub
                 End If
+            Next
+            For Each sCol As String In {"Server", "Port", "SLDPort", "TenantName", "TenantPort", "LoginSSO", "LastUsed", "SystemType"}
+                If Not dsComp.Tables("CompanyServers").Columns.Contains(sCol) Then dsComp.Tables("CompanyServers").Columns.Add(sCol)
             Next
             dRow = dsComp.Tables("CompanyServers").NewRow
             dRow("Server") = sServer
