@@ -159,6 +159,8 @@ Public Class frmRenew
                     ProductUpdaterReturnedCounting = ProductUpdaterReturnedCounting + 1
                 Catch exUpdaterRenew As Exception
                     MsgBox("Error in UpdaterRenew " & exUpdaterRenew.Message)
+                    Me.Close()
+                    Exit Function
                 End Try
             Next
 
