@@ -130,6 +130,8 @@ Public Class AllSystemTests
         Assert.Equal({dSunday.AddDays(-7), dSunday.AddDays(-1)}, {dStart, dEnd})
         oDates.GetDateRange(3, 2, dStart, dEnd)
         Assert.Equal({dToday.AddDays(-3), dToday.AddDays(2)}, {dStart, dEnd})
+        ' A saved filter's type code gives its period: "LY" is last year.
+        Assert.Equal(DatePeriodType.LastYear, New DataStructures.DateFilterType("LY", "Last year").DateRangeType)
     End Sub
 
     <Fact>
@@ -172,6 +174,14 @@ Public Class AllSystemTests
         Using oSql As New cSqlProcessor(DatabaseType.CompanyData)
             Assert.Equal(0, oSql.BuildDOQueryFromSQLCommand(oCmd, sDoQuery, sErr))
             Assert.Equal("SELECT * FROM OITM WHERE ItemCode = 'A''1' AND OnHand > 2.5 AND U_Bin = 'B-1' AND U_Note = ''", sDoQuery)
+            ' @P1 is a prefix of @P10 and @P11; a number with no value is NULL.
+            oCmd = New SqlCommand("UPDATE T SET a = @P1, b = @P10, c = @P2 WHERE d = @P11")
+            oCmd.Parameters.Add("@P1", SqlDbType.Int).Value = 5
+            oCmd.Parameters.Add("@P10", SqlDbType.NVarChar, 5).Value = "x"
+            oCmd.Parameters.Add("@P2", SqlDbType.Decimal).Value = DBNull.Value
+            oCmd.Parameters.Add("@P11", SqlDbType.Int).Value = 7
+            Assert.Equal(0, oSql.BuildDOQueryFromSQLCommand(oCmd, sDoQuery, sErr))
+            Assert.Equal("UPDATE T SET a = 5, b = 'x', c = NULL WHERE d = 7", sDoQuery)
         End Using
     End Sub
 

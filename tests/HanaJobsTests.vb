@@ -67,9 +67,21 @@ Public Class HanaJobsTests
 
     <Fact>
     Public Sub ConnectWithTheStandInsLoginEnablesTheMenusAndSavesIt()
+        ' The server list of an older version has only Server and Port; the connect adds this server to it.
+        Dim sStartup As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "Fenbenex", "Agility", "Startup.xml")
+        Dim dtOld As New DataTable("CompanyServers"), dsOld As New DataSet
+        dtOld.Columns.Add("Server")
+        dtOld.Columns.Add("Port")
+        dtOld.Rows.Add("otherhost", "30015")
+        dsOld.Tables.Add(dtOld)
+        Directory.CreateDirectory(Path.GetDirectoryName(sStartup))
+        dsOld.WriteXml(sStartup, XmlWriteMode.WriteSchema)
         Using oDialogs As New Dialogs(AddressOf Answer)
             Dim oForm As frmMain = ConnectedMain(oDialogs)
             Try
+                Dim dsStartup As New DataSet
+                dsStartup.ReadXml(sStartup)
+                Assert.Equal({"otherhost|", "localhost|HANA"}, dsStartup.Tables("CompanyServers").Rows.Cast(Of DataRow).Select(Function(r) r("Server") & "|" & r("SystemType")).ToArray())
                 Assert.True(oForm.menuUpdate.Enabled AndAlso oForm.menuView.Enabled AndAlso oForm.btGetFiles.Enabled)
                 Assert.False(oForm.mnuConnect.Enabled)
                 Assert.Equal("Server: localhost:30015", oForm.txtSQLServer.Caption)
