@@ -211,6 +211,7 @@ Public Class cDebugFlagsClone
             ' SeqNo steps by 10 (10, 20, 30...) so SaveSettings can write lines back in file
             ' order. Beyond 3276 lines Int16 overflows and the method returns -1.
             For Each sLine In sLines
+                If sLine.Length < 2 Then Continue For
                 iSeqNo += 10
                 drNewRow = dtRtnDataTable.NewRow
                 ' Each heading gets a new GUID that becomes the Parent of the value lines after
@@ -226,7 +227,6 @@ Public Class cDebugFlagsClone
                 Else
                     ' Expects "Key=d": the last two characters are dropped for the name, and a
                     ' last character of "1" means on. "Printing=1" gives Name "Printing" and True.
-                    ' A line shorter than two characters throws, so the method returns -1.
                     drNewRow("Name") = sLine.Substring(0, sLine.Length - 2)
                     drNewRow("Type") = "VALUE"
                     If sLine.Substring(sLine.Length - 1, 1) = "1" Then
