@@ -41,7 +41,7 @@ Public Class cUpdaterCommons
             ' used below rather than looking it up by the name "Files".
             ds.ReadXml(sFilePath, XmlReadMode.Auto)
             If ds.Tables.Count = 0 Then
-                Call CreateFilesXml(sFilePath, sFileName, sValue)
+                Return CreateFilesXml(sFilePath, sFileName, sValue)
             End If
             If ds.Tables(0).Rows.Count = 0 Then
                 Call CreateFilesXml(sFilePath, sFileName, sValue)
@@ -102,8 +102,11 @@ Public Class cUpdaterCommons
         ' replaces the old copy.
         Dim oFileStream As New FileStream(sTargetFile, FileMode.Create, FileAccess.Write)
 
-        oFileStream.Write(arbytAttachment, iFilePosition, arbytAttachment.Length)
-        oFileStream.Close()
+        Try
+            oFileStream.Write(arbytAttachment, iFilePosition, arbytAttachment.Length)
+        Finally
+            oFileStream.Close()
+        End Try
 
     End Sub 'CreateFile
 
