@@ -85,9 +85,10 @@ Class Cls_Shell
                     .StartInfo.RedirectStandardError = True
                 End If
                 .StartInfo.WindowStyle = ProcessWindowStyle.Hidden
+                Dim errTask As System.Threading.Tasks.Task(Of String) = Nothing
                 .Start()
                 If vOut.Length > 0 Then
-                    .WaitForExit(-1)
+                    errTask = .StandardError.ReadToEndAsync()
                 Else
                     .WaitForExit(0)
                 End If
@@ -116,7 +117,8 @@ Class Cls_Shell
                         If Not vSuccess Then
                             If vtype = 8 Then vResult = "MSScripting error encountered, see file for details :" & vbCr & vOut
                         End If
-                        myValue = .StandardError.ReadToEnd
+                        myValue = errTask.Result
+                        .WaitForExit(-1)
                         If myValue Is Nothing = False Then
                             If myValue.Trim.Length > 0 Then
                                 ' Any non-blank error stream text marks failure, even after output
