@@ -38,6 +38,6 @@ Public Class frmDocPrintDebug
     '----Button handlers
     Private Sub cmdClipBoardDetail_Click(sender As Object, e As EventArgs) Handles cmdClipBoardDetail.Click
         Clipboard.Clear()
-        Clipboard.SetText(txtMainSql.Text)
+        If txtMainSql.Text.Length > 0 Then Clipboard.SetText(txtMainSql.Text)
     End Sub
 End Class
