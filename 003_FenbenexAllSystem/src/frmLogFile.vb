@@ -4,6 +4,6 @@ Public Class frmLogFile
     ''' </summary>
     Private Sub cmdClipboard_Click(sender As System.Object, e As System.EventArgs) Handles cmdClipboard.Click
         Clipboard.Clear()
-        Clipboard.SetText(txtMainSql.Text)
+        If txtMainSql.Text.Length > 0 Then Clipboard.SetText(txtMainSql.Text)
     End Sub
 End Class
