@@ -261,7 +261,7 @@ Partial Public Class frmMain
             Dim myWebClient As New Net.WebClient()
 
             Dim dFrom As DateTime
-            If DLLRegister.dBackupDate.ToString = "1/1/0001 12:00:00 AM" Then
+            If DLLRegister.dBackupDate = DateTime.MinValue Then
                 dFrom = DateTime.Today
             Else
                 dFrom = DLLRegister.dBackupDate
@@ -326,7 +326,7 @@ Partial Public Class frmMain
                     myWebClient = New Net.WebClient()
                     myWebClient.Headers.Add(Net.HttpRequestHeader.Accept, "*/*")
 
-                    If DLLRegister.dBackupDate.ToString = "1/1/0001 12:00:00 AM" Then
+                    If DLLRegister.dBackupDate = DateTime.MinValue Then
                         dFrom = DateTime.Today
                     Else
                         dFrom = DLLRegister.dBackupDate
@@ -454,7 +454,7 @@ Partial Public Class frmMain
         Try
             Dim myWebClient As New Net.WebClient()
 
-            If DLLRegister.dBackupDate.ToString = "1/1/0001 12:00:00 AM" Then
+            If DLLRegister.dBackupDate = DateTime.MinValue Then
                 dFrom = DateTime.Today
             Else
                 dFrom = DLLRegister.dBackupDate
