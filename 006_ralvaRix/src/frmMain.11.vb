@@ -356,19 +356,18 @@ Partial Public Class frmMain
             receiveStream = response.GetResponseStream()
 
             iCurrentDownloadSize = response.ContentLength
-            Dim bufferSize As Integer = CInt(response.ContentLength)
-            Dim buffer As Byte() = New Byte(bufferSize) {}
+            Dim bufferSize As Integer = 65500
+            Dim buffer As Byte() = New Byte(bufferSize - 1) {}
 
             Dim byteSize As Integer = buffer.Length
             Dim trackBytes As Integer = 0
             While byteSize > 0
-                Dim readBytes As Integer = receiveStream.Read(buffer, trackBytes, byteSize)
+                Dim readBytes As Integer = receiveStream.Read(buffer, 0, byteSize)
                 If readBytes = 0 Then
                     Exit While
                 End If
-                fs.Write(buffer, trackBytes, readBytes)
+                fs.Write(buffer, 0, readBytes)
                 trackBytes += readBytes
-                byteSize -= readBytes
                 iComplete = trackBytes
                 iTotalComplete = iTotalComplete + readBytes
             End While
@@ -410,7 +409,7 @@ Partial Public Class frmMain
         Try
             Dim wclient As New WebClient
 
-            If dBackupDate.ToString = "1/1/0001 12:00:00 AM" Then
+            If dBackupDate = DateTime.MinValue Then
                 dtDate = Date.Today
             Else
                 dtDate = dBackupDate
