@@ -908,7 +908,7 @@ Partial Public Class frmMain
                 ePntr = "11.10"
                 ' read and put in file
                 OffSet = 0
-                Double.TryParse(sUpdateBatch, dUpdateBatch)
+                Double.TryParse(sUpdateBatch, System.Globalization.NumberStyles.Float, System.Globalization.CultureInfo.InvariantCulture, dUpdateBatch)
                 'converted all project to budgeting when update batch 569
                 If dUpdateBatch >= 569 Then
                     ConvertProjectsToVer5(m_aCompany, sRetMsg)
