@@ -361,6 +361,7 @@ Class cUserCheck
                 i = InStr(1, UCase(sMacSqlCfg), "[" & sLanguage.ToUpper & "]".ToUpper)
                 i = InStr(i, UCase(sMacSqlCfg), "DATABASE=".ToUpper)
                 j = InStr(i, UCase(sMacSqlCfg), vbCr)
+                If j = 0 Then j = Len(sMacSqlCfg) + 1
                 sRtnScreensDb = Mid(sMacSqlCfg, i + 9, j - i - 9)
             Catch ex As Exception
             End Try
@@ -585,6 +586,7 @@ Class cUserCheck
                         Return -1
                     End If
                     j = InStr(i, UCase(sVtools), vbCr)
+                    If j = 0 Then j = Len(sVtools) + 1
                     sMacSqlCfg = Mid(sVtools, i + 10, j - i - 10)
 
                     j = InStr(4, sMacSqlCfg, "\", vbBinaryCompare)
@@ -771,6 +773,7 @@ Class cUserCheck
                         Return -1
                     End If
                     j = InStr(i, UCase(sVtools), vbCr)
+                    If j = 0 Then j = Len(sVtools) + 1
                     sMacSqlCfg = Mid(sVtools, i + 10, j - i - 10)
 
                     j = InStr(4, sMacSqlCfg.ToUpper, "MacSql".ToUpper, vbBinaryCompare)
@@ -804,6 +807,7 @@ Class cUserCheck
                     Return -1
                 End If
                 j = InStr(i, UCase(sVtools), vbCr)
+                If j = 0 Then j = Len(sVtools) + 1
                 sRtnServer = Mid(sVtools, i + 27, j - i - 27)
 
                 i = InStr(1, UCase(sVtools), "A_MSSQL_DATABASE ", vbBinaryCompare)
@@ -812,6 +816,7 @@ Class cUserCheck
                     Return -1
                 End If
                 j = InStr(i, UCase(sVtools), vbCr)
+                If j = 0 Then j = Len(sVtools) + 1
                 sRtnDatabase = Mid(sVtools, i + 17, j - i - 17)
 
                 i = InStr(1, UCase(sVtools), "A-MSSQL-LOGIN ", vbBinaryCompare)
@@ -820,6 +825,7 @@ Class cUserCheck
                     Return -1
                 End If
                 j = InStr(i, UCase(sVtools), vbCr)
+                If j = 0 Then j = Len(sVtools) + 1
                 sRtnProgUser = Mid(sVtools, i + 14, j - i - 14)
                 If (c_bDebugMode = True) Then
                     MsgBox("Getting value from A-MSSQL-LOGIN")
