@@ -856,11 +856,11 @@ Public Class ScriptBuilder
                      sReplacementValue = sReplacementValue.Replace("'", "''")
                      sReplacementValue = "'" & sReplacementValue & "'"
                   ElseIf dtColumnValue Is GetType(DateTime) Then
-                     sReplacementValue = "'" & oRow(sColumnName).ToString & "'"
+                     sReplacementValue = "'" & String.Format(CultureInfo.InvariantCulture, If(c_bHanaCompatible, "{0:yyyy-MM-dd HH:mm:ss.fff}", "{0:yyyy-MM-dd'T'HH:mm:ss.fff}"), oRow(sColumnName)) & "'"
                   ElseIf dtColumnValue Is GetType(Boolean) Then
                      sReplacementValue = If(CBool(oRow(sColumnName)), "1", "0")
                   Else
-                     sReplacementValue = oRow(sColumnName).ToString()
+                     sReplacementValue = Convert.ToString(oRow(sColumnName), CultureInfo.InvariantCulture)
                   End If
 
                   ' Replace swaps every occurrence of the parameter text, so a name listed twice
