@@ -516,7 +516,7 @@ Partial Public Class cSqlProcessor
     End Function
 
     Private Shared Function FormatParameterLiteral(ByVal oValue As Object) As String
-        'PURPOSE: Null values are written as NULL, byte arrays as hex literals, numeric values as they are; any other value is written as a quoted string literal
+        'PURPOSE: Null values are written as NULL, byte arrays as hex literals, numeric values unquoted in invariant form, booleans as 1 or 0; any other value is written as a quoted string literal
         If oValue Is Nothing OrElse TypeOf oValue Is DBNull Then
             Return "NULL"
         End If
@@ -528,8 +528,11 @@ Partial Public Class cSqlProcessor
             OrElse TypeOf oValue Is Integer OrElse TypeOf oValue Is UInteger _
             OrElse TypeOf oValue Is Long OrElse TypeOf oValue Is ULong _
             OrElse TypeOf oValue Is Decimal OrElse TypeOf oValue Is Double _
-            OrElse TypeOf oValue Is Single OrElse TypeOf oValue Is Boolean Then
-            Return oValue.ToString
+            OrElse TypeOf oValue Is Single Then
+            Return Convert.ToString(oValue, System.Globalization.CultureInfo.InvariantCulture)
+        End If
+        If TypeOf oValue Is Boolean Then
+            Return If(CBool(oValue), "1", "0")
         End If
         ' Example: the string A'B is written as 'A''B'.
         Return "'" & oValue.ToString.Replace("'", "''") & "'"
