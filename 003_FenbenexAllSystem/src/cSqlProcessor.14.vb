@@ -156,6 +156,7 @@ Partial Public Class cSqlProcessor
         Dim iRtnCode As Integer
         Dim sSQL As String = ""
         Dim sTempData As String = ""
+        Dim oResult As Object
         Dim oSqlCmd As New SqlCommand
         Dim sQuery As String = ""
 
@@ -187,7 +188,8 @@ Partial Public Class cSqlProcessor
                 oCommand.CommandTimeout = c_iDefaultTimeout
 
 
-                sTempData = oCommand.ExecuteScalar
+                oResult = oCommand.ExecuteScalar
+                sTempData = If(IsDBNull(oResult), "", oResult)
 
                 oRtnAttachment = System.Convert.FromBase64String(sTempData)
             Else
@@ -225,7 +227,8 @@ Partial Public Class cSqlProcessor
                 oSqlCmd.CommandTimeout = c_iDefaultTimeout
 
                 If SystemType = SystemType.SAP Then
-                    sTempData = oSqlCmd.ExecuteScalar
+                    oResult = oSqlCmd.ExecuteScalar
+                    sTempData = If(IsDBNull(oResult), "", oResult)
                     oRtnAttachment = System.Convert.FromBase64String(sTempData)
                 Else
                     oRtnAttachment = oSqlCmd.ExecuteScalar
