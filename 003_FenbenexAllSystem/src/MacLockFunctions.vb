@@ -338,7 +338,9 @@ Public Class MacLockFunctions
                 If c_iSpid <> 0 Then
 
                     .Item("@SessionID").Value = c_iSpid
-                    g_oSQLMacLockProcessor.ProcessSQL(c_oCmdDeleteIdOnly, False, iDeleted, sRtnErrMsg)
+                    If g_oSQLMacLockProcessor.ProcessSQL(c_oCmdDeleteIdOnly, False, iDeleted, sRtnErrMsg) <> 0 Then
+                        Return -1
+                    End If
 
                 End If
             End With
