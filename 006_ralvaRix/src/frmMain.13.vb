@@ -306,24 +306,23 @@ Partial Public Class frmMain
 
             iCurrentDownloadSize = response.ContentLength
 
-            Dim data(0 To response.ContentLength) As Byte
+            Dim data(65499) As Byte
             Dim bytesToRead As Integer = data.Length
             Dim bytesRead As Integer = 0
 
             Try
             Do While bytesToRead > 0
-                Dim n As Integer = ioWebStream.Read(data, bytesRead, bytesToRead)
+                Dim n As Integer = ioWebStream.Read(data, 0, bytesToRead)
 
                 If n = 0 Then
                     Exit Do
                 End If
 
-                fs.Write(data, bytesRead, n)
+                fs.Write(data, 0, n)
 
                 'write to file
 
                 bytesRead = bytesRead + n
-                bytesToRead = bytesToRead - n
                 iComplete = bytesRead
                 iTotalComplete = iTotalComplete + n
             Loop
