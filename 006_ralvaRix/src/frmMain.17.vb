@@ -252,9 +252,9 @@ Partial Public Class frmMain
             With sizeprb
                 .ShowTitle = True
                 .BorderStyle = DevExpress.XtraEditors.Controls.BorderStyles.NoBorder
-                ' CInt throws when bytesize is DBNull or above Int32.MaxValue. That lands in the
-                ' Catch, which shows a message box for the cell being drawn.
-                .Maximum = CInt(gvFiles.GetRowCellValue(e.RowHandle, "bytesize"))
+                ' CLng throws when bytesize is DBNull. That lands in the Catch, which shows a
+                ' message box for the cell being drawn. A value above Int32.MaxValue is capped.
+                .Maximum = CInt(Math.Min(CLng(gvFiles.GetRowCellValue(e.RowHandle, "bytesize")), CLng(Integer.MaxValue)))
                 .Minimum = 0
                 .Step = 262144          '256k step
             End With
