@@ -79,7 +79,7 @@ Public Class frmLaunchRuntimes
 				e.RepositoryItem = stdProgress
 				stdProgress.ShowTitle = True
 				stdProgress.BorderStyle = BorderStyles.NoBorder
-				stdProgress.Maximum = CType(gvFiles.GetRowCellValue(e.RowHandle, "bytesize"), Integer)
+				stdProgress.Maximum = CInt(Math.Min(CLng(gvFiles.GetRowCellValue(e.RowHandle, "bytesize")), CLng(Integer.MaxValue)))
 				stdProgress.Minimum = 0
 				stdProgress.Step = 262144
 			End If
@@ -262,7 +262,7 @@ Public Class frmLaunchRuntimes
 				If iRtn = 0 Then
 					Dim fInfo As New IO.FileInfo(sTargetDir & "\" & sOutput)
 					Dim numBytes As Long
-					Dim fStream As System.IO.FileStream = fInfo.OpenRead()
+					Using fStream As System.IO.FileStream = fInfo.OpenRead()
 					numBytes = fStream.Length
 
 					If numBytes > 0 Then
@@ -271,6 +271,7 @@ Public Class frmLaunchRuntimes
 						fStream.Flush()
 						fStream.Close()
 					End If
+					End Using
 
 					cn.Close()
 					iComplete = -1
