@@ -294,9 +294,13 @@ Partial Public Class frmMain
             bwCheckFiles.ReportProgress(100)
 
         Catch ex As Exception
-            XtraMessageBox.Show(System.Reflection.MethodBase.GetCurrentMethod().Name & " - " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
-            Dim sXMLResponse As String = ""
-            Call DLLRegister.ReportError(txtCompany.Text, txtContract.Text, txtRelease.Text, "Class: " & Me.GetType.Name & " Method: " & System.Reflection.MethodBase.GetCurrentMethod().ToString & vbNewLine & "Error: " & ex.Message & vbNewLine & "Stack Trace: " & ex.StackTrace.ToString, sXMLResponse, Me.ProductVersion)
+            Dim sMethodName As String = System.Reflection.MethodBase.GetCurrentMethod().Name
+            Dim sMethodFull As String = System.Reflection.MethodBase.GetCurrentMethod().ToString
+            Me.Invoke(New MethodInvoker(Sub()
+                                            XtraMessageBox.Show(sMethodName & " - " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
+                                            Dim sXMLResponse As String = ""
+                                            Call DLLRegister.ReportError(txtCompany.Text, txtContract.Text, txtRelease.Text, "Class: " & Me.GetType.Name & " Method: " & sMethodFull & vbNewLine & "Error: " & ex.Message & vbNewLine & "Stack Trace: " & ex.StackTrace.ToString, sXMLResponse, Me.ProductVersion)
+                                        End Sub))
         End Try
     End Sub
 
