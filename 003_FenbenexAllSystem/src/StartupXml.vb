@@ -40,28 +40,28 @@ Public Class StartupXml
             Else
                 dsStartupXML.Tables.Add("CompanyServers").Columns.Add("Server")
             End If
-                'Add column if it doesn't exist
-                If dsStartupXML.Tables("CompanyServers").Columns.Contains("LastUsed") = False Then
-                    ' Older files may lack LastUsed or SystemType. Both are added before the row
-                    ' is filled, since assigning to a missing column throws.
-                    Dim tempColumn As DataColumn = dsStartupXML.Tables("CompanyServers").Columns.Add("LastUsed", Type.GetType("System.String"))
-                End If
-                If dsStartupXML.Tables("CompanyServers").Columns.Contains("LastUsed") = False Then
-                    dsStartupXML.Tables("CompanyServers").Columns.Add("LastUsed")
-                End If
-                If dsStartupXML.Tables("CompanyServers").Columns.Contains("SystemType") = False Then
-                    dsStartupXML.Tables("CompanyServers").Columns.Add("SystemType")
-                End If
-                Dim drNewCompanyRow As DataRow = Nothing
-                drNewCompanyRow = dsStartupXML.Tables("CompanyServers").NewRow
-                ' Server is stored trimmed. Lookups elsewhere also trim and upper-case, so " srv01
-                ' " and "SRV01" count as the same server.
-                drNewCompanyRow("Server") = sNewServer.Trim()
-                ' A new server starts at 1 Jan 1753 instead of now.
-                drNewCompanyRow("LastUsed") = New Date(1753, 1, 1)
-                drNewCompanyRow("SystemType") = sServerType
-                dsStartupXML.Tables("CompanyServers").Rows.Add(drNewCompanyRow)
-                dsStartupXML.Tables("CompanyServers").AcceptChanges()
+            'Add column if it doesn't exist
+            If dsStartupXML.Tables("CompanyServers").Columns.Contains("LastUsed") = False Then
+                ' Older files may lack LastUsed or SystemType. Both are added before the row
+                ' is filled, since assigning to a missing column throws.
+                Dim tempColumn As DataColumn = dsStartupXML.Tables("CompanyServers").Columns.Add("LastUsed", Type.GetType("System.String"))
+            End If
+            If dsStartupXML.Tables("CompanyServers").Columns.Contains("LastUsed") = False Then
+                dsStartupXML.Tables("CompanyServers").Columns.Add("LastUsed")
+            End If
+            If dsStartupXML.Tables("CompanyServers").Columns.Contains("SystemType") = False Then
+                dsStartupXML.Tables("CompanyServers").Columns.Add("SystemType")
+            End If
+            Dim drNewCompanyRow As DataRow = Nothing
+            drNewCompanyRow = dsStartupXML.Tables("CompanyServers").NewRow
+            ' Server is stored trimmed. Lookups elsewhere also trim and upper-case, so " srv01
+            ' " and "SRV01" count as the same server.
+            drNewCompanyRow("Server") = sNewServer.Trim()
+            ' A new server starts at 1 Jan 1753 instead of now.
+            drNewCompanyRow("LastUsed") = New Date(1753, 1, 1)
+            drNewCompanyRow("SystemType") = sServerType
+            dsStartupXML.Tables("CompanyServers").Rows.Add(drNewCompanyRow)
+            dsStartupXML.Tables("CompanyServers").AcceptChanges()
             ' Written without a schema, so on the next read every column comes back as text.
             dsStartupXML.WriteXml(sSettingsFolder & "\Startup.XML")
         Catch ex As Exception
