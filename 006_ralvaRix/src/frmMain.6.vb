@@ -204,20 +204,20 @@ Partial Public Class frmMain
             Dim bReturn As Boolean = False
 
             Using oShortCut As New frmDesktopShortcut()
-            ' Drops the last four characters, for example "Report.lnk" becomes "Report".
-            oShortCut.lblItem.Text = Mid(vItem, 1, Len(vItem) - 4)
-            oShortCut.lblItemDesc.Text = vItemDesc
+                ' Drops the last four characters, for example "Report.lnk" becomes "Report".
+                oShortCut.lblItem.Text = Mid(vItem, 1, Len(vItem) - 4)
+                oShortCut.lblItemDesc.Text = vItemDesc
 
-            Select Case oShortCut.ShowDialog()
-                Case DialogResult.Abort ' No to All
-                    SetDeskTopNoPrompt(True)
-                    bReturn = False
-                Case DialogResult.OK ' Yes
-                    bReturn = True
-                Case DialogResult.Yes ' Yes to All
-                    SetDeskTopNoPrompt(True)
-                    bReturn = True
-            End Select
+                Select Case oShortCut.ShowDialog()
+                    Case DialogResult.Abort ' No to All
+                        SetDeskTopNoPrompt(True)
+                        bReturn = False
+                    Case DialogResult.OK ' Yes
+                        bReturn = True
+                    Case DialogResult.Yes ' Yes to All
+                        SetDeskTopNoPrompt(True)
+                        bReturn = True
+                End Select
             End Using
 
             Return bReturn
