@@ -263,14 +263,14 @@ Public Class frmLaunchRuntimes
 					Dim fInfo As New IO.FileInfo(sTargetDir & "\" & sOutput)
 					Dim numBytes As Long
 					Using fStream As System.IO.FileStream = fInfo.OpenRead()
-					numBytes = fStream.Length
+						numBytes = fStream.Length
 
-					If numBytes > 0 Then
-						ReDim bytFile(numBytes - 1)
-						fStream.Read(bytFile, 0, numBytes)
-						fStream.Flush()
-						fStream.Close()
-					End If
+						If numBytes > 0 Then
+							ReDim bytFile(numBytes - 1)
+							fStream.Read(bytFile, 0, numBytes)
+							fStream.Flush()
+							fStream.Close()
+						End If
 					End Using
 
 					cn.Close()

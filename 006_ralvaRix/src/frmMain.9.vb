@@ -181,39 +181,39 @@ Partial Public Class frmMain
                                 End If
                                 ePntr = "3.20"
                                 Using fStream As FileStream = fInfo.OpenRead
-                                Dim lLen As Long = fStream.Length
-                                ePntr = "3.21"
-                                If lLen > 0 Then
-                                    ReDim bAttachment(lLen - 1)
-                                    ePntr = "3.22"
-                                    fStream.Read(bAttachment, 0, lLen)
-                                    fStream.Close()
-                                    Dim sFileType As String = ""
+                                    Dim lLen As Long = fStream.Length
+                                    ePntr = "3.21"
+                                    If lLen > 0 Then
+                                        ReDim bAttachment(lLen - 1)
+                                        ePntr = "3.22"
+                                        fStream.Read(bAttachment, 0, lLen)
+                                        fStream.Close()
+                                        Dim sFileType As String = ""
 
-                                    ePntr = "3.23"
-                                    If (pStr_TestLoc = "w" Or pStr_TestLoc = "d" Or pStr_TestLoc = "5" Or pStr_TestLoc = "p") And Not bNoTableUpdate Then
-                                        ePntr = "3.24"
-                                        If oDR.Item("filetype").ToString.Trim = "6" Or oDR.Item("filetype").ToString.Trim = "7" Or oDR.Item("filetype").ToString.Trim = "9" Or oDR.Item("filetype").ToString.Trim = "S" Or oDR.Item("filetype").ToString.Trim = "M" Then
-                                            ePntr = "3.25"
-                                            sFileType = oDR.Item("filetype")
-                                        ElseIf oDR.Item("filetype").ToString.Trim = "13" Then
-                                            ePntr = "3.26"
-                                            sFileType = "f"
-                                        Else
-                                            ePntr = "3.27"
-                                            sFileType = oDR.Item("filelocation")
-                                        End If
-                                        ePntr = "3.28"
+                                        ePntr = "3.23"
+                                        If (pStr_TestLoc = "w" Or pStr_TestLoc = "d" Or pStr_TestLoc = "5" Or pStr_TestLoc = "p") And Not bNoTableUpdate Then
+                                            ePntr = "3.24"
+                                            If oDR.Item("filetype").ToString.Trim = "6" Or oDR.Item("filetype").ToString.Trim = "7" Or oDR.Item("filetype").ToString.Trim = "9" Or oDR.Item("filetype").ToString.Trim = "S" Or oDR.Item("filetype").ToString.Trim = "M" Then
+                                                ePntr = "3.25"
+                                                sFileType = oDR.Item("filetype")
+                                            ElseIf oDR.Item("filetype").ToString.Trim = "13" Then
+                                                ePntr = "3.26"
+                                                sFileType = "f"
+                                            Else
+                                                ePntr = "3.27"
+                                                sFileType = oDR.Item("filelocation")
+                                            End If
+                                            ePntr = "3.28"
 
-                                        'Update inwsProduct Attacments tables in files
-                                        ePntr = "3.29"
-                                        If UpdateAttachment(oDR.Item("item").ToString.Trim, sFileType, oDR.Item("contract"), sMacVersion, bAttachment, False, sRetMsg) Then
-                                            XtraMessageBox.Show(Me, "Update Files - " & sRetMsg & vbCrLf & vbCrLf & "Method: UpdateAttachment", Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                                            bwUpdate.ReportProgress(-1, "Class: " & Me.GetType().Name & " Method: UpdateAttachment()" & vbCrLf & "Error: " & sRetMsg)
-                                            Exit Sub
+                                            'Update inwsProduct Attacments tables in files
+                                            ePntr = "3.29"
+                                            If UpdateAttachment(oDR.Item("item").ToString.Trim, sFileType, oDR.Item("contract"), sMacVersion, bAttachment, False, sRetMsg) Then
+                                                XtraMessageBox.Show(Me, "Update Files - " & sRetMsg & vbCrLf & vbCrLf & "Method: UpdateAttachment", Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                                bwUpdate.ReportProgress(-1, "Class: " & Me.GetType().Name & " Method: UpdateAttachment()" & vbCrLf & "Error: " & sRetMsg)
+                                                Exit Sub
+                                            End If
                                         End If
                                     End If
-                                End If
                                 End Using
                                 ePntr = "3.31"
                                 iComplete = -1
@@ -827,31 +827,31 @@ Partial Public Class frmMain
 
                 ePntr = "10.7"
                 Using fStream As FileStream = fInfo.OpenRead
-                Dim lLen As Long = fStream.Length
-                If lLen > 0 Then
-                    ReDim bAttachment(lLen - 1)
-                    ePntr = "10.8"
-                    fStream.Read(bAttachment, 0, lLen)
-                    fStream.Close()
-                    Dim sFileType As String = ""
-                    sFileType = oShortcut.Item("filetype")
-                    If sMacVersion = "ES" Then
-                        ePntr = "10.9"
-                        If UpdateAttachment(oShortcut.Item("item").ToString.Trim, sFileType, oShortcut.Item("contract"), "ES", bAttachment, False, sRetMsg) Then
-                            XtraMessageBox.Show(Me, "Update Files - " & sRetMsg & vbCrLf & vbCrLf & "Method: UpdateAttachment", Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                            bwUpdate.ReportProgress(-1, "Class: " & Me.GetType().Name & " Method: UpdateAttachment()" & vbCrLf & "Error: " & sRetMsg)
-                            Exit Sub
-                        End If
-                    Else
-                        'Update inwsProduct Attacments tables in files
-                        ePntr = "10.10"
-                        If UpdateAttachment(oShortcut.Item("item").ToString.Trim, sFileType, oShortcut.Item("contract"), "Prog", bAttachment, False, sRetMsg) Then
-                            XtraMessageBox.Show(Me, "Update Files - " & sRetMsg & vbCrLf & vbCrLf & "Method: UpdateAttachment", Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                            bwUpdate.ReportProgress(-1, "Class: " & Me.GetType().Name & " Method: UpdateAttachment()" & vbCrLf & "Error: " & sRetMsg)
-                            Exit Sub
+                    Dim lLen As Long = fStream.Length
+                    If lLen > 0 Then
+                        ReDim bAttachment(lLen - 1)
+                        ePntr = "10.8"
+                        fStream.Read(bAttachment, 0, lLen)
+                        fStream.Close()
+                        Dim sFileType As String = ""
+                        sFileType = oShortcut.Item("filetype")
+                        If sMacVersion = "ES" Then
+                            ePntr = "10.9"
+                            If UpdateAttachment(oShortcut.Item("item").ToString.Trim, sFileType, oShortcut.Item("contract"), "ES", bAttachment, False, sRetMsg) Then
+                                XtraMessageBox.Show(Me, "Update Files - " & sRetMsg & vbCrLf & vbCrLf & "Method: UpdateAttachment", Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                bwUpdate.ReportProgress(-1, "Class: " & Me.GetType().Name & " Method: UpdateAttachment()" & vbCrLf & "Error: " & sRetMsg)
+                                Exit Sub
+                            End If
+                        Else
+                            'Update inwsProduct Attacments tables in files
+                            ePntr = "10.10"
+                            If UpdateAttachment(oShortcut.Item("item").ToString.Trim, sFileType, oShortcut.Item("contract"), "Prog", bAttachment, False, sRetMsg) Then
+                                XtraMessageBox.Show(Me, "Update Files - " & sRetMsg & vbCrLf & vbCrLf & "Method: UpdateAttachment", Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                bwUpdate.ReportProgress(-1, "Class: " & Me.GetType().Name & " Method: UpdateAttachment()" & vbCrLf & "Error: " & sRetMsg)
+                                Exit Sub
+                            End If
                         End If
                     End If
-                End If
                 End Using
                 ePntr = "10.11"
                 lCnt = lCnt + 1
@@ -924,31 +924,31 @@ Partial Public Class frmMain
                 Dim fInfo As FileInfo = New FileInfo(sTargetDir & "\" & oCleanup.Item("item").ToString.Trim)
                 ePntr = "11.12"
                 Using fStream As FileStream = fInfo.OpenRead
-                Dim lLen As Long = fStream.Length
-                If lLen > 0 Then
-                    ReDim bAttachment(lLen - 1)
-                    ePntr = "11.13"
-                    fStream.Read(bAttachment, 0, lLen)
-                    fStream.Close()
-                    'Update inwsProduct Attachments tables in files
-                    Dim sFileType As String = ""
-                    sFileType = oCleanup.Item("filetype")
-                    If sMacVersion = "ES" Then
-                        ePntr = "11.14"
-                        If UpdateAttachment(oCleanup.Item("item").ToString.Trim, "C", oCleanup.Item("contract"), "ES", bAttachment, False, sRetMsg) Then
-                            XtraMessageBox.Show("Update Files - " & sRetMsg & vbCrLf & vbCrLf & "Method: UpdateAttachment", Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                            bwUpdate.ReportProgress(-1, "Class: " & Me.GetType().Name & " Method: UpdateAttachment()" & vbCrLf & "Error: " & sRetMsg)
-                            Exit Sub
-                        End If
-                    Else
-                        ePntr = "11.15"
-                        If UpdateAttachment(oCleanup.Item("item").ToString.Trim, "C", oCleanup.Item("contract"), "Prog", bAttachment, False, sRetMsg) Then
-                            XtraMessageBox.Show("Update Files - " & sRetMsg & vbCrLf & vbCrLf & "Method: UpdateAttachment", Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
-                            bwUpdate.ReportProgress(-1, "Class: " & Me.GetType().Name & " Method: UpdateAttachment()" & vbCrLf & "Error: " & sRetMsg)
-                            Exit Sub
+                    Dim lLen As Long = fStream.Length
+                    If lLen > 0 Then
+                        ReDim bAttachment(lLen - 1)
+                        ePntr = "11.13"
+                        fStream.Read(bAttachment, 0, lLen)
+                        fStream.Close()
+                        'Update inwsProduct Attachments tables in files
+                        Dim sFileType As String = ""
+                        sFileType = oCleanup.Item("filetype")
+                        If sMacVersion = "ES" Then
+                            ePntr = "11.14"
+                            If UpdateAttachment(oCleanup.Item("item").ToString.Trim, "C", oCleanup.Item("contract"), "ES", bAttachment, False, sRetMsg) Then
+                                XtraMessageBox.Show("Update Files - " & sRetMsg & vbCrLf & vbCrLf & "Method: UpdateAttachment", Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                bwUpdate.ReportProgress(-1, "Class: " & Me.GetType().Name & " Method: UpdateAttachment()" & vbCrLf & "Error: " & sRetMsg)
+                                Exit Sub
+                            End If
+                        Else
+                            ePntr = "11.15"
+                            If UpdateAttachment(oCleanup.Item("item").ToString.Trim, "C", oCleanup.Item("contract"), "Prog", bAttachment, False, sRetMsg) Then
+                                XtraMessageBox.Show("Update Files - " & sRetMsg & vbCrLf & vbCrLf & "Method: UpdateAttachment", Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+                                bwUpdate.ReportProgress(-1, "Class: " & Me.GetType().Name & " Method: UpdateAttachment()" & vbCrLf & "Error: " & sRetMsg)
+                                Exit Sub
+                            End If
                         End If
                     End If
-                End If
                 End Using
                 ePntr = "11.16"
                 ePntr = "11.17"
