@@ -311,21 +311,21 @@ Partial Public Class frmMain
             Dim bytesRead As Integer = 0
 
             Try
-            Do While bytesToRead > 0
-                Dim n As Integer = ioWebStream.Read(data, 0, bytesToRead)
+                Do While bytesToRead > 0
+                    Dim n As Integer = ioWebStream.Read(data, 0, bytesToRead)
 
-                If n = 0 Then
-                    Exit Do
-                End If
+                    If n = 0 Then
+                        Exit Do
+                    End If
 
-                fs.Write(data, 0, n)
+                    fs.Write(data, 0, n)
 
-                'write to file
+                    'write to file
 
-                bytesRead = bytesRead + n
-                iComplete = bytesRead
-                iTotalComplete = iTotalComplete + n
-            Loop
+                    bytesRead = bytesRead + n
+                    iComplete = bytesRead
+                    iTotalComplete = iTotalComplete + n
+                Loop
 
             Finally
                 ioWebStream.Close()
