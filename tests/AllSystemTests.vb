@@ -317,6 +317,12 @@ Public Class AllSystemTests
             fAudit.ImageListBoxControl1.SelectedIndex = 0
             Assert.Equal({"Order audit", "  Read order", "SELECT * FROM ORDR"}, {fAudit.lblListName.Text, fAudit.ImageListBoxControl1.Items(0).ToString, fAudit.txtSqlText.Text})
             oTrace.ShutDownAuditWindow()
+            Dim dtOrder As New DataTable, sStatus As String = ""
+            dtOrder.Columns.Add("DocNum") : dtOrder.Columns.Add("CardCode")
+            oTrace.BuildStatusMessage("Order [DocNum] for [CardCode] saved", dtOrder.Rows.Add("12", "C1"), sStatus)
+            Assert.Equal("Order 12 for C1 saved", sStatus)
+            oTrace.BuildStatusMessage("Order saved", dtOrder.Rows(0), sStatus)
+            Assert.Equal("Order saved", sStatus)
 
             Dim oInfo As New ConnectionInfo
             oInfo.ErrorObject.UserFriendlyErrorMessage = "The company could not be opened"

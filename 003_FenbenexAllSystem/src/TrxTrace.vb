@@ -100,7 +100,7 @@ Public Class TrxTrace
         Dim sOrigColName As String = ""
         Dim sCurrentValue As String = ""
 
-        sRtnNewStatusMsg = ""
+        sRtnNewStatusMsg = sRawMessage
 
         Try
             '--  find brackets, strip field name out, swap out field name with value for the current record
@@ -132,6 +132,7 @@ Public Class TrxTrace
                                     ' 4) = "Qty " and the text after "]" is Substring(9, 4) = "
                                     ' due". The trimmed value goes between them.
                                     sRtnNewStatusMsg = sRawMessage.Substring(0, (iStartPtr - 1)) + sCurrentValue.Trim + sRawMessage.Substring(iEndPtr, (sRawMessage.Length - iEndPtr))
+                                    sRawMessage = sRtnNewStatusMsg
                                 Catch ex As Exception
 
                                 End Try
