@@ -83,6 +83,13 @@ Public Class AllSystemTests
         dvServers.Table.DataSet.WriteXml(sRoaming)
         Assert.Equal(0, oStartup.GetHANAServerPortFromStartupXML("HANA01", sPort, sErr))
         Assert.Equal("30013", sPort)
+        ' The most recently used server comes first, also when its date reads lower as text.
+        For Each drServer As DataRow In dvServers.Table.Rows
+            drServer("LastUsed") = If(drServer("Server") = "SRV01", New Date(2026, 1, 15), New Date(2025, 12, 1))
+        Next
+        dvServers.Table.DataSet.WriteXml(sRoaming)
+        Assert.Equal(0, oStartup.ReadStartupXMLForServers(dvServers, sErr))
+        Assert.Equal("SRV01", dvServers(0)("Server"))
     End Sub
 
     <Fact>

@@ -373,8 +373,10 @@ Public Class StartupXml
                         If dtCompaniesTable.Columns.Contains("LastUsed") Then
                             dvRtnServers = dtCompaniesTable.DefaultView
                             ' Most recently used servers come first. An empty table, or one
-                            ' without LastUsed, gets the unsorted default view.
-                            dvRtnServers = New DataView(dtCompaniesTable, "", "LastUsed DESC", DataViewRowState.CurrentRows)
+                            ' without LastUsed, gets the unsorted default view. LastUsed is read
+                            ' back as text, so the sort is on its value as a date.
+                            If Not dtCompaniesTable.Columns.Contains("LastUsedDate") Then dtCompaniesTable.Columns.Add("LastUsedDate", GetType(Date), "Convert(LastUsed, 'System.DateTime')")
+                            dvRtnServers = New DataView(dtCompaniesTable, "", "LastUsedDate DESC", DataViewRowState.CurrentRows)
                         Else
                             dvRtnServers = dtCompaniesTable.DefaultView
                         End If
