@@ -1036,8 +1036,9 @@ Public Class WsSettings
     End Function
 
     ''' <summary>
-    ''' Searches the last loaded rows by both group and name. It returns the first non-null column
-    ''' of the match in table order, or Nothing when nothing matches or no data is loaded.
+    ''' Searches the last loaded rows by both group and name. It returns the first non-null value
+    ''' column of the match in table order (group, name and value type are skipped), or Nothing
+    ''' when nothing matches or no data is loaded.
     ''' </summary>
     Public Function ReturnValue(ByVal sSettingGroup As String, ByVal sSettingName As String) As Object
         Try
@@ -1045,7 +1046,7 @@ Public Class WsSettings
                 If dr("settingGroup").ToString.Trim.ToUpper = sSettingGroup.Trim.ToUpper Then
                     If dr("settingName").ToString.Trim.ToUpper = sSettingName.Trim.ToUpper Then
                         For Each col As DataColumn In c_oDataSet.Tables(0).Columns
-                            If IsDBNull(dr.Item(col)) = False Then
+                            If IsDBNull(dr.Item(col)) = False And col.ColumnName.ToUpper.Trim <> "SETTINGGROUP" And col.ColumnName.ToUpper.Trim <> "SETTINGNAME" And col.ColumnName.ToUpper.Trim <> "VALUETYPE" Then
                                 Return dr.Item(col)
                             End If
                         Next
