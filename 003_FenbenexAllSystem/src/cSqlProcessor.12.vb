@@ -3,7 +3,7 @@ Imports Fenbenex.Common
 
 Partial Public Class cSqlProcessor
 
-    Private Function SAPGetRecordsAffected(ByVal iRecordsAffected As Integer, ByRef sRtnErr As String) As Integer
+    Private Function SAPGetRecordsAffected(ByRef iRecordsAffected As Integer, ByRef sRtnErr As String) As Integer
 
         '---------------------------------------------------------------------
         'called after a SAP command has been issued of a particular connection
