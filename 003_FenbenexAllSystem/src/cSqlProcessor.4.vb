@@ -81,7 +81,7 @@ Partial Public Class cSqlProcessor
                     oSqlCmd.Connection.Open()
                     ' SET TRANSACTION ISOLATION LEVEL lasts for the whole session. That session
                     ' outlives this call only when the non-transaction connection is left open.
-                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen Then
+                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen And oSqlCmd.Connection Is g_oSQLConnection2 Then
                         Dim oCommand As SqlCommand = New SqlCommand("set transaction isolation level READ UNCOMMITTED", g_oSQLConnection2)
                         oCommand.ExecuteNonQuery()
                     End If
@@ -361,7 +361,7 @@ Partial Public Class cSqlProcessor
             End Select
             If oSqlCmd.Connection.State <> ConnectionState.Open Then
                 oSqlCmd.Connection.Open()
-                If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen Then
+                If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen And oSqlCmd.Connection Is g_oSQLConnection2 Then
                     Dim oCommand As SqlCommand = New SqlCommand("set transaction isolation level READ UNCOMMITTED", g_oSQLConnection2)
                     oCommand.ExecuteNonQuery()
                 End If
