@@ -143,6 +143,7 @@ Module DLLRegister
     Private Declare Function WaitForSingleObject Lib "KERNEL32" (ByVal hHandle As Long, ByVal dwMilliseconds As Long) As Long
     Private Declare Function GetExitCodeThread Lib "KERNEL32" (ByVal hThread As Long, ByVal lpExitCode As Long) As Long
     Private Declare Sub ExitThread Lib "KERNEL32" (ByVal dwExitCode As Long)
+    Private Declare Function TerminateThread Lib "KERNEL32" (ByVal hThread As Long, ByVal dwExitCode As Long) As Long
 
     Private Declare Function GetShortPathName Lib "kernel32" Alias "GetShortPathNameA" (ByVal longPath As String, ByVal shortPath As String, ByVal shortBufferSize As Integer) As Integer
 
@@ -490,7 +491,7 @@ Module DLLRegister
                     ' Thread did not finish in time, get the exit code
                     Call GetExitCodeThread(lngThread, ExitCode)
                     ' Now lets exit that thread
-                    Call ExitThread(ExitCode)
+                    Call TerminateThread(lngThread, ExitCode)
                     bLoadResult = False ' ECTST_REGISTER_FAIL
                     Exit Function
                 Else
