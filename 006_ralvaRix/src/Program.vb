@@ -489,6 +489,7 @@ Partial Public Class frmMain
                                         If GetFileType(drFile.Item("FileType").ToString, drFile.Item("targetdir").ToString, drFile.Item("filelocation").ToString, sMacVersion, sExactRoot, cUserName, cWinDrv, cPath, bScan, bSupInst, sMsg) Then
                                             XtraMessageBox.Show(Me, "Check For Files - " & sMsg & vbNewLine & vbNewLine & "Method: GetFileType", Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
                                             bwCheckFiles.ReportProgress(-1, "Class: " & Me.GetType.Name & " Method: " & "GetFileType" & vbCrLf & "Error: " & sMsg)
+                                            bGetList = False
                                             Return bGetList
                                         End If
 
