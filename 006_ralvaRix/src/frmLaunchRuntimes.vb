@@ -27,6 +27,7 @@ Public Class frmLaunchRuntimes
 
 	Private Sub bwUpdate_DoWork(sender As Object, e As System.ComponentModel.DoWorkEventArgs) Handles bwUpdate.DoWork
 		UpdateFiles()
+		bRunning = False
 	End Sub
 
 	Private Sub bwUpdate_ProgressChanged(sender As Object, e As System.ComponentModel.ProgressChangedEventArgs) Handles bwUpdate.ProgressChanged
