@@ -356,7 +356,7 @@ Partial Public Class frmMain
                                                    "menu_command_line_9 = @MnuCommand, " &
                                                    "menu_pkg_id_9 = @MnuPkgId, " &
                                                    "menu_pgm_name_9 = @MnuPrgName " &
-                                                   "where pass_user = @Usr and pass_menu_name = @Pkg and pass_menu_level= @Level and pass_Menu_parent = @Parent " &
+                                                   "where pass_user = @Usr and pass_menu_name = @Pkg and pass_menu_level= @Level and pass_Menu_parent = @Parent and pass_grandparent = @GrandParent " &
                                                    "end " &
                                                    "else " &
                                                    "begin " &
@@ -370,7 +370,7 @@ Partial Public Class frmMain
                                                    "menu_command_line_10 = @MnuCommand, " &
                                                    "menu_pkg_id_10 = @MnuPkgId, " &
                                                    "menu_pgm_name_10 = @MnuPrgName " &
-                                                   "where pass_user = @Usr and pass_menu_name = @Pkg and pass_menu_level= @Level and pass_Menu_parent = @Parent " &
+                                                   "where pass_user = @Usr and pass_menu_name = @Pkg and pass_menu_level= @Level and pass_Menu_parent = @Parent and pass_grandparent = @GrandParent " &
                                                    "end " &
                                                    "else " &
                                                    "begin " &
@@ -516,6 +516,7 @@ Partial Public Class frmMain
             Next
 
         Catch ex As Exception
+            UpdateProgressionMenu = False
             XtraMessageBox.Show(Me, System.Reflection.MethodBase.GetCurrentMethod.Name & " - " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Dim sErr As String = ""
             ReportError(txtCompany.Text, txtContract.Text, txtRelease.Text, "Class: " & Me.GetType().Name & " Method: " & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCrLf & "Error: " & ex.Message & vbCrLf & "Stack Trace: " & ex.StackTrace.ToString, sErr, Me.ProductVersion)
@@ -554,6 +555,7 @@ Partial Public Class frmMain
             Next
 
         Catch ex As Exception
+            UpdateEsMenu = False
             XtraMessageBox.Show(Me, System.Reflection.MethodBase.GetCurrentMethod.Name & " - " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             Dim sErr As String = ""
             ReportError(txtCompany.Text, txtContract.Text, txtRelease.Text, "Class: " & Me.GetType().Name & " Method: " & System.Reflection.MethodBase.GetCurrentMethod.ToString & vbCrLf & "Error: " & ex.Message & vbCrLf & "Stack Trace: " & ex.StackTrace.ToString, sErr, Me.ProductVersion)
