@@ -71,11 +71,12 @@ Partial Public Class frmMain
     End Sub
 
     Sub ShowDownloadingForm()
-        Dim f As New frmStatusWait
-        f.Text = "FenbeNex Product Updater"
-        f.lblStatus.Text = "Downloading. Please wait..."
-        f.StartPosition = FormStartPosition.CenterScreen
-        f.ShowDialog()
+        Using f As New frmStatusWait
+            f.Text = "FenbeNex Product Updater"
+            f.lblStatus.Text = "Downloading. Please wait..."
+            f.StartPosition = FormStartPosition.CenterScreen
+            f.ShowDialog()
+        End Using
     End Sub
 
     Private Function SelfHealForMissingPURequiredFiles(p_sRtnErr As String) As Integer
