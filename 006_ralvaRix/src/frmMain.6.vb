@@ -253,7 +253,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub SetNoValidateGAC(vChecked As Boolean)
-        DLLRegister.SetMainSetting("DeskTopNoPrompt", pBol_DeskTopNoPrompt)
+        DLLRegister.SetMainSetting("UpdValidateGac", pBol_ValidateGac)
     End Sub
 
     ''' <summary>
