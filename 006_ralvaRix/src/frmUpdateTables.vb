@@ -502,7 +502,7 @@ Public Class frmUpdateTables
                 ' iRow is sent before the row runs, so the handler marks this row Updating and
                 ' settles the row before it. Indexes of 1000 or more collide with the end markers,
                 ' so this scheme holds only while fewer than 1000 files are listed.
-                bwUpdateTables.ReportProgress(iRow)
+                Me.Invoke(New MethodInvoker(Sub() bwUpdateTables_ProgressChanged(bwUpdateTables, New System.ComponentModel.ProgressChangedEventArgs(iRow, Nothing))))
 
                 bSuccess = UpdateSQL(drFile.Item("fullpath").ToString.Trim, drFile.Item("FileType").ToString.Trim)
 
@@ -543,7 +543,7 @@ Public Class frmUpdateTables
 
             For Each drFile As DataRow In dtFiles.Rows
 
-                bwUpdateTables.ReportProgress(iRow)
+                Me.Invoke(New MethodInvoker(Sub() bwUpdateTables_ProgressChanged(bwUpdateTables, New System.ComponentModel.ProgressChangedEventArgs(iRow, Nothing))))
 
                 If drFile.Item("FileType").ToString = "2" Or drFile.Item("FileType").ToString = "4" Then
 
@@ -603,7 +603,7 @@ Public Class frmUpdateTables
 
             For Each drFile As DataRow In dtFiles.Rows
 
-                bwUpdateTables.ReportProgress(iRow)
+                Me.Invoke(New MethodInvoker(Sub() bwUpdateTables_ProgressChanged(bwUpdateTables, New System.ComponentModel.ProgressChangedEventArgs(iRow, Nothing))))
 
                 bSuccess = UpdateProjectAll(drFile.Item("fullpath").ToString.Trim)
 
@@ -739,7 +739,7 @@ Public Class frmUpdateTables
 
             For Each drFile As DataRow In dtFiles.Rows
 
-                bwUpdateTables.ReportProgress(iRow)
+                Me.Invoke(New MethodInvoker(Sub() bwUpdateTables_ProgressChanged(bwUpdateTables, New System.ComponentModel.ProgressChangedEventArgs(iRow, Nothing))))
 
                 If ImportImageProject(drFile.Item("fullpath"), sError) = 0 Then
                     bSuccess = True
@@ -1300,7 +1300,9 @@ Public Class frmUpdateTables
 
     ''' <summary>
     ''' Runs on the worker thread and only dispatches on UpdateType. Grid changes go through
-    ''' ReportProgress, so they run on the UI thread.
+    ''' ReportProgress, or Invoke for a row report, so they run on the UI thread. A row report
+    ''' waits for the handler, which reads and resets the outcome fields before the next row
+    ''' runs.
     ''' </summary>
     Private Sub bwUpdateTables_DoWork(ByVal sender As System.Object, ByVal e As System.ComponentModel.DoWorkEventArgs) Handles bwUpdateTables.DoWork
 
