@@ -297,6 +297,11 @@ Public Class TablesJobsTests
             oForm.Close()
             Assert.Equal("Complete", oUpdate.gvFiles.GetRowCellValue(0, "status"))
             Assert.Equal("", oUpdate.gvFiles.GetRowCellValue(0, "error"))
+            ' Retry imports the focused image project again.
+            HanaJobsTests.Hana("DELETE FROM ""FENBENEX"".""WSIMAGETHEME"" WHERE ""NAME"" = 'SampleTheme'")
+            oUpdate.gvFiles.FocusedRowHandle = 0
+            oUpdate.Retry()
+            Assert.Equal("Complete", oUpdate.gvFiles.GetRowCellValue(0, "status"))
         End Using
         Assert.Equal(1, Count("SELECT COUNT(*) FROM ""FENBENEX"".""WSIMAGETHEME"" WHERE ""NAME"" = 'SampleTheme'"))
         Assert.Equal(1, Count("SELECT COUNT(*) FROM ""FENBENEX"".""WSIMAGETAG"" WHERE ""NAME"" = 'SampleTag'"))

@@ -1248,6 +1248,21 @@ Public Class frmUpdateTables
                     End If
                 End If
 
+            ElseIf UpdateType = UpdateEnum.Images Then
+
+                bSuccess = ImportImageProject(gvFiles.GetRowCellValue(gvFiles.FocusedRowHandle, "fullpath").ToString.Trim, sError) = 0
+
+                If bSuccess Then
+                    If SetFileDateTime(g_sContract.Trim & gvFiles.GetRowCellValue(gvFiles.FocusedRowHandle, "itemcode") &
+                                       gvFiles.GetRowCellValue(gvFiles.FocusedRowHandle, "FileLocation").ToString.Trim,
+                                       gvFiles.GetRowCellValue(gvFiles.FocusedRowHandle, "date"), sError) <> 0 Then
+                        bSuccess = False
+                    ElseIf SetFileDateTime(gvFiles.GetRowCellValue(gvFiles.FocusedRowHandle, "itemcode"),
+                                           gvFiles.GetRowCellValue(gvFiles.FocusedRowHandle, "date"), sError) <> 0 Then
+                        bSuccess = False
+                    End If
+                End If
+
             End If
 
             If bSuccess Then
