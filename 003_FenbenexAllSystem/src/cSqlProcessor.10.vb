@@ -63,7 +63,7 @@ Partial Public Class cSqlProcessor
                     ' Isolation level is a session setting, so it is issued once, right after
                     ' the open. That is only worthwhile when the connection stays open for
                     ' later calls.
-                    If c_bReadUncommitted = True And c_bLeaveNonTrxConnectionOpen = True Then
+                    If c_bReadUncommitted = True And c_bLeaveNonTrxConnectionOpen = True And oCmdObject.Connection Is g_oSQLConnection2 Then
                         Dim oOpenAdoCmd As New SqlCommand("set transaction isolation level READ UNCOMMITTED")
                         oOpenAdoCmd.Connection = g_oSQLConnection2
                         oOpenAdoCmd.ExecuteNonQuery()
@@ -255,7 +255,7 @@ Partial Public Class cSqlProcessor
                 oCmdObject.CommandText = oCmdObject.CommandText
                 If oCmdObject.Connection.State <> ConnectionState.Open Then
                     oCmdObject.Connection.Open()
-                    If c_bReadUncommitted = True And c_bLeaveNonTrxConnectionOpen = True Then
+                    If c_bReadUncommitted = True And c_bLeaveNonTrxConnectionOpen = True And oCmdObject.Connection Is g_oSQLConnection2 Then
                         Dim oOpenAdoCmd As New SqlCommand("set transaction isolation level READ UNCOMMITTED")
                         oOpenAdoCmd.Connection = g_oSQLConnection2
                         oOpenAdoCmd.ExecuteNonQuery()

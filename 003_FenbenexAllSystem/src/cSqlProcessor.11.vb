@@ -78,7 +78,7 @@ Partial Public Class cSqlProcessor
                     ' The isolation level is a session setting and lasts as long as the connection
                     ' stays open. That is why it is sent only when the non-transaction connection
                     ' is kept between calls.
-                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen Then
+                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen And oSqlCmd.Connection Is g_oSQLConnection2 Then
                         Dim l_oSQLCommand As New SqlClient.SqlCommand("set transaction isolation level READ UNCOMMITTED")
                         l_oSQLCommand.Connection = g_oSQLConnection2
                         l_oSQLCommand.ExecuteNonQuery()
@@ -340,7 +340,7 @@ Partial Public Class cSqlProcessor
 
                 If Not (oSQLCmd.Connection.State = ConnectionState.Open) Then
                     oSQLCmd.Connection.Open()
-                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen Then
+                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen And oSQLCmd.Connection Is g_oSQLConnection2 Then
                         Dim l_oSQLCommand As New SqlClient.SqlCommand("set transaction isolation level READ UNCOMMITTED")
                         l_oSQLCommand.Connection = g_oSQLConnection2
                         l_oSQLCommand.ExecuteNonQuery()

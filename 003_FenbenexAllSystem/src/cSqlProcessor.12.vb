@@ -122,7 +122,7 @@ Partial Public Class cSqlProcessor
                     ' later queries. It is only set when the connection stays open between calls.
                     ' It is always sent on g_oSQLConnection2, whichever connection the command
                     ' uses.
-                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen Then 'bRead Uncomminted is used with bLeave...
+                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen And oCmdObject.Connection Is g_oSQLConnection2 Then 'bRead Uncomminted is used with bLeave...
                         Dim oSqlCommand2 As New System.Data.SqlClient.SqlCommand("set transaction isolation level READ UNCOMMITTED")
                         oSqlCommand2.Connection = g_oSQLConnection2
                         oSqlCommand2.ExecuteNonQuery()

@@ -105,7 +105,7 @@ Partial Public Class cSqlProcessor
                     oCmdObject.Connection.Open()
 
                     '-- Additional task for connection2
-                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen Then
+                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen And oCmdObject.Connection Is g_oSQLConnection2 Then
                         '-- All sql commands uses Read Uncommitted isolation level
                         Dim oSQLCommand As New SqlCommand
                         oSQLCommand.CommandText = "set transaction isolation level READ UNCOMMITTED"

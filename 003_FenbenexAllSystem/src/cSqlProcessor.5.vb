@@ -232,7 +232,7 @@ Partial Public Class cSqlProcessor
 
                     ' This runs only when the connection stays open between calls, so the READ
                     ' UNCOMMITTED setting lasts for that session.
-                    If (c_bReadUncommitted = True) And (c_bLeaveNonTrxConnectionOpen = True) Then
+                    If (c_bReadUncommitted = True) And (c_bLeaveNonTrxConnectionOpen = True) And command.Connection Is g_oSQLConnection2 Then
                         'Set the Transaction Isolation Level to Read Uncommited if Readuncommitted scope was instantiated in the calling "form"
                         '                    ...and it is a "leave open" call
 

@@ -104,7 +104,7 @@ Partial Public Class cSqlProcessor
                     ' READ UNCOMMITTED is applied only when the non-transaction connection stays
                     ' open between calls, because the setting lasts for the session on that
                     ' connection.
-                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen Then
+                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen And oCmdObject.Connection Is g_oSQLConnection2 Then
                         Dim oCmdHND As New SqlCommand("set transaction isolation level READ UNCOMMITTED")
                         oCmdHND.Connection = g_oSQLConnection2
                         oCmdHND.ExecuteNonQuery()

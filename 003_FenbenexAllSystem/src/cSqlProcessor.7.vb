@@ -72,7 +72,7 @@ Partial Public Class cSqlProcessor
                     oCmdObject.Connection.Open()
 
                     ' -- Set isolation level
-                    If ((c_bReadUncommitted = True) And (c_bLeaveNonTrxConnectionOpen = True)) Then
+                    If ((c_bReadUncommitted = True) And (c_bLeaveNonTrxConnectionOpen = True)) And oCmdObject.Connection Is g_oSQLConnection2 Then
 
                         ' Isolation level is session state, and it is issued only when the session
                         ' is kept open between calls.

@@ -112,7 +112,7 @@ Partial Public Class cSqlProcessor
                     oCmdObject.Connection.Open()
 
                     'MAP038 - Change - Started
-                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen Then
+                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen And oCmdObject.Connection Is g_oSQLConnection2 Then
                         ' Only worth doing when the connection is kept open, because the level
                         ' lives on the session. It is sent on g_oSQLConnection2 whichever
                         ' connection the command uses.
@@ -682,7 +682,7 @@ Partial Public Class cSqlProcessor
                 oCmdObject.Connection.Open()
 
                 'MAP038 - Change - Started
-                If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen Then
+                If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen And oCmdObject.Connection Is g_oSQLConnection2 Then
                     Dim oSqlcommand As New SqlCommand
                     oSqlcommand.CommandText = "set transaction isolation level READ UNCOMMITTED"
                     oSqlcommand.Connection = g_oSQLConnection2  'MAP044

@@ -253,7 +253,7 @@ Partial Public Class cSqlProcessor
                 If oCmdObject.Connection.State <> ConnectionState.Open Then
                     oCmdObject.Connection.Open()
 
-                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen Then
+                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen AndAlso oCmdObject.Connection Is g_oSQLConnection2 Then
                         Dim oSqlCmd As New SqlClient.SqlCommand("set transaction isolation level READ UNCOMMITTED")
                         oSqlCmd.Connection = g_oSQLConnection2
                         oSqlCmd.ExecuteNonQuery()
@@ -405,7 +405,7 @@ Partial Public Class cSqlProcessor
                 If oCmdObject.Connection.State <> ConnectionState.Open Then
                     oCmdObject.Connection.Open()
 
-                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen Then
+                    If c_bReadUncommitted And c_bLeaveNonTrxConnectionOpen AndAlso oCmdObject.Connection Is g_oSQLConnection2 Then
                         Dim oSqlCmd As New SqlClient.SqlCommand("set transaction isolation level READ UNCOMMITTED")
                         oSqlCmd.Connection = g_oSQLConnection2
                         oSqlCmd.ExecuteNonQuery()
