@@ -324,6 +324,10 @@ Public Class AllSystemTests
             fAudit.ImageListBoxControl1.SelectedIndex = 0
             Assert.Equal({"Order audit", "  Read order", "SELECT * FROM ORDR"}, {fAudit.lblListName.Text, fAudit.ImageListBoxControl1.Items(0).ToString, fAudit.txtSqlText.Text})
             oTrace.ShutDownAuditWindow()
+            ' Text added after the window was shut down opens a new one.
+            oTrace.AddTextToAudit(0, frmTrxAudit.AuditImageType.Database, "Saved order")
+            Assert.Equal("Saved order", Application.OpenForms.OfType(Of frmTrxAudit)().Single().ImageListBoxControl1.Items(0).ToString)
+            oTrace.ShutDownAuditWindow()
             Dim dtOrder As New DataTable, sStatus As String = ""
             dtOrder.Columns.Add("DocNum") : dtOrder.Columns.Add("CardCode")
             oTrace.BuildStatusMessage("Order [DocNum] for [CardCode] saved", dtOrder.Rows.Add("12", "C1"), sStatus)

@@ -15,11 +15,12 @@ Public Class TrxTrace
         If IsNothing(c_fAudit) = False Then
             c_fAudit.Close()
             c_fAudit.Dispose()
+            c_fAudit = Nothing
         End If
 
     End Sub
     Sub ShowTrxAuditForm()
-        If c_bDoAuditTrail AndAlso IsNothing(c_fAudit) = False Then
+        If c_bDoAuditTrail AndAlso IsNothing(c_fAudit) = False AndAlso Not c_fAudit.IsDisposed Then
             c_fAudit.Show()
         End If
 
@@ -32,9 +33,9 @@ Public Class TrxTrace
     End Property
     Sub AddStartUpValues(sQueryName As String, dtResults As DataTable)
         If c_bDoAuditTrail Then
-            ' The audit window is created on first use. In silent mode it stays hidden until
-            ' ShowTrxAuditForm is called.
-            If IsNothing(c_fAudit) Then
+            ' The audit window is created on first use, and again once it was shut down or closed.
+            ' In silent mode it stays hidden until ShowTrxAuditForm is called.
+            If IsNothing(c_fAudit) OrElse c_fAudit.IsDisposed Then
                 c_fAudit = New frmTrxAudit
                 c_fAudit.lblListName.Text = c_sAuditTitle
                 If c_bSilentMode = False Then
@@ -50,7 +51,7 @@ Public Class TrxTrace
     End Sub
     Sub AddTextToAudit(iIndentLevel As Short, eImageType As frmTrxAudit.AuditImageType, sText As String, oSqlCommandObj As SqlCommand)
         If c_bDoAuditTrail Then
-            If IsNothing(c_fAudit) Then
+            If IsNothing(c_fAudit) OrElse c_fAudit.IsDisposed Then
                 c_fAudit = New frmTrxAudit
                 c_fAudit.lblListName.Text = c_sAuditTitle
                 If c_bSilentMode = False Then
@@ -67,7 +68,7 @@ Public Class TrxTrace
 
     Sub AddTextToAudit(iIndentLevel As Short, eImageType As frmTrxAudit.AuditImageType, sText As String)
         If c_bDoAuditTrail Then
-            If IsNothing(c_fAudit) Then
+            If IsNothing(c_fAudit) OrElse c_fAudit.IsDisposed Then
                 c_fAudit = New frmTrxAudit
                 c_fAudit.lblListName.Text = c_sAuditTitle
                 If c_bSilentMode = False Then
