@@ -195,6 +195,15 @@ Public Class TablesJobsTests
         For Each sCompany As String In {"SBODEMOUS", "SBODEMOCA"}
             Assert.Equal("Sample project", HanaJobsTests.Hana("SELECT ""DESCRIPTION"" FROM """ & sCompany & """.""WSSAMPLEPROJECTS"" WHERE ""PROJECTID"" = 'SAMPLE'"))
         Next
+        ' The query processor the projects are read through: a text query as its first call, and a parameter used twice.
+        Dim oQP As New cQueryProcessor, dsFound As DataSet = Nothing, oFound As Object = Nothing, sErr As String = ""
+        Assert.Equal(0, oQP.ConnectionString("Server=" & SQLControl.sHANAServer & ";UserID=" & SQLControl.sHANAUser & ";Password=" & SQLControl.sHANAPass, "SBODEMOUS", sErr))
+        Assert.Equal(0, oQP.ProcessSqlHANA("SELECT ""DESCRIPTION"" FROM ""WSSAMPLEPROJECTS"" WHERE ""PROJECTID"" = 'SAMPLE'", False, dsFound, sErr))
+        Assert.Equal("Sample project", dsFound.Tables(0).Rows(0)(0))
+        Dim oCmd As New SqlClient.SqlCommand("SELECT COUNT(*) FROM ""WSSAMPLEPROJECTS"" WHERE ""PROJECTID"" = @ID OR ""DESCRIPTION"" = @ID")
+        oCmd.Parameters.AddWithValue("@ID", "SAMPLE")
+        Assert.Equal(0, oQP.ProcessSqlHANA(oCmd, False, oFound, sErr))
+        Assert.Equal(1, CInt(oFound))
     End Sub
 
     <Fact>

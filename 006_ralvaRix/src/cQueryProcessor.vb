@@ -70,17 +70,20 @@ Public Class cQueryProcessor
         oHANACommand.CommandText = oSQLCommand.CommandText
         For Each oSQLParam In oSQLCommand.Parameters
             ' This is a case-insensitive search for the escaped name followed by a word boundary,
-            ' so "@Item" does not match inside "@ItemNo". A failed match gives Index 0. iIndex is
-            ' Int16, so a position above 32767 raises an OverflowException.
-            iIndex = Regex.Match(oHANACommand.CommandText.ToUpper(), Regex.Escape(oSQLParam.ParameterName.ToString.ToUpper) & "\b").Index
-            oTableRow = oCommandTable.NewRow
-            oTableRow.Item("Name") = oSQLParam.ParameterName
-            oTableRow.Item("Value") = oSQLParam.Value
-            oTableRow.Item("Index") = iIndex
-            oTableRow.Item("Type") = oSQLParam.SqlDbType
-            oCommandTable.Rows.Add(oTableRow)
+            ' so "@Item" does not match inside "@ItemNo". Each use of the name gets a row of its
+            ' own, so a name used twice gets two markers; a name not in the text gets none. iIndex
+            ' is Int16, so a position above 32767 raises an OverflowException.
+            For Each oMatch As Match In Regex.Matches(oHANACommand.CommandText.ToUpper(), Regex.Escape(oSQLParam.ParameterName.ToString.ToUpper) & "\b")
+                iIndex = oMatch.Index
+                oTableRow = oCommandTable.NewRow
+                oTableRow.Item("Name") = oSQLParam.ParameterName
+                oTableRow.Item("Value") = oSQLParam.Value
+                oTableRow.Item("Index") = iIndex
+                oTableRow.Item("Type") = oSQLParam.SqlDbType
+                oCommandTable.Rows.Add(oTableRow)
+            Next oMatch
         Next oSQLParam
-        ' Sort by first position in the text, because "?" markers are bound by order, not by name.
+        ' Sort by position in the text, because "?" markers are bound by order, not by name.
         ' For "WHERE a = @B AND b = @A" the parameters are added as @B, then @A.
         Dim arrCommandRow As DataRow() = oCommandTable.Select("", "Index asc")
         ' HANACmd is shared between calls, so parameters left over from the last conversion are
@@ -534,6 +537,8 @@ Public Class cQueryProcessor
                 oSQLCommand.ExecuteNonQuery()
             End If
 
+            ' The shared HANA command is created on first use.
+            If HANACmd Is Nothing Then HANACmd = HANAProvider.GetNewHANACommand(iProviderCode, sRtnErr)
             HANACmd.Connection = HANAConn
             HANACmd.CommandText = sSQL
             If bInTransaction Then
