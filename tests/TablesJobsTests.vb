@@ -188,9 +188,24 @@ Public Class TablesJobsTests
         Using oDialogs As New Dialogs(AddressOf oUser.Answer)
             Dim oForm As frmMain = ConnectedMain(oDialogs)
             ClickMenu(oForm, "mnuUpdateProjects_ItemClick")
-            oForm.Close()
             Assert.Contains("MessageBoxForm: Successfully Updated Projects", oDialogs.SeenText())
             Assert.DoesNotContain("An error occurred updating projects", oDialogs.SeenText())
+            ' A listed project run through UpdateAllCurrentSQL is stamped with its date.
+            oForm.InitializeFileSettings()
+            oForm.Close()
+            Dim dtProjects As New DataTable
+            For Each sColumn As String In {"FileName", "FileType", "item", "FileLocation", "attachmentdatetime"}
+                dtProjects.Columns.Add(sColumn)
+            Next
+            dtProjects.Rows.Add(Path.Combine(sSamples, "projects", "SampleProject.xml"), "10", "SampleProject.xml", "S", "2024-05-03")
+            Using oUpdate As New frmUpdateTables With {.Companies = {"SBODEMOUS"}}
+                oUpdate.LoadProjectTable(dtProjects)
+                ' Run as the worker would, on a window that has its handle but has not started its own job.
+                Assert.NotEqual(IntPtr.Zero, oUpdate.Handle)
+                oUpdate.bwUpdateTables.WorkerReportsProgress = True
+                oUpdate.UpdateAllCurrentSQL()
+            End Using
+            Assert.Equal("2024-05-03", DLLRegister.dsFiles.Tables("Files").Select("File = 'SampleProject.xml'").Single()("AttachmentDateTime"))
         End Using
         For Each sCompany As String In {"SBODEMOUS", "SBODEMOCA"}
             Assert.Equal("Sample project", HanaJobsTests.Hana("SELECT ""DESCRIPTION"" FROM """ & sCompany & """.""WSSAMPLEPROJECTS"" WHERE ""PROJECTID"" = 'SAMPLE'"))

@@ -550,12 +550,12 @@ Public Class frmUpdateTables
                     UpdateSQL(drFile.Item("fullpath").ToString.Trim, drFile.Item("FileType").ToString.Trim)
 
                     If bSuccess Then
-                        If SetFileDateTime(g_sContract.Trim & drFile.Item("item") & drFile.Item("filelocation").ToString.Trim, "#12:00:00 AM#", sRtnErrMsg) <> 0 Then
+                        If SetFileDateTime(g_sContract.Trim & drFile.Item("itemcode") & drFile.Item("filelocation").ToString.Trim, "#12:00:00 AM#", sRtnErrMsg) <> 0 Then
                             MsgBox("UpdateAllCurrentSQL - " & sRtnErrMsg & vbCrLf & vbCrLf & "Method: SetFileDateTime")
                             bwUpdateTables.ReportProgress(-1, "Class: " & Me.GetType.Name & " Method: SetFileDateTime()" & vbCrLf & "Error: " & sRtnErrMsg)
                             Exit Sub
                         Else
-                            If SetFileDateTime(drFile.Item("item"), drFile.Item("attachmentdatetime"), sRtnErrMsg) <> 0 Then
+                            If SetFileDateTime(drFile.Item("itemcode"), drFile.Item("date"), sRtnErrMsg) <> 0 Then
                                 MsgBox("UpdateAllCurrentSQL - " & sRtnErrMsg & vbCrLf & vbCrLf & "Method: SetFileDateTime")
                                 bwUpdateTables.ReportProgress(-1, "Class: " & Me.GetType.Name & " Method: SetFileDateTime()" & vbCrLf & "Error: " & sRtnErrMsg)
                                 Exit Sub
@@ -565,13 +565,13 @@ Public Class frmUpdateTables
 
                 ElseIf drFile.Item("FileType").ToString = "10" Then
 
-                    If UpdateProjectAll(drFile.Item("FileName").ToString) Then
-                        If SetFileDateTime(g_sContract.Trim & drFile.Item("item") & drFile.Item("FileLocation").ToString.Trim, drFile.Item("attachmentdatetime"), sRtnErrMsg) <> 0 Then
+                    If UpdateProjectAll(drFile.Item("fullpath").ToString) Then
+                        If SetFileDateTime(g_sContract.Trim & drFile.Item("itemcode") & drFile.Item("FileLocation").ToString.Trim, drFile.Item("date"), sRtnErrMsg) <> 0 Then
                             MsgBox("UpdateAllCurrentSQL - " & sRtnErrMsg & vbCrLf & vbCrLf & "Method: SetFileDateTime")
                             bwUpdateTables.ReportProgress(-1, "Class: " & Me.GetType.Name & " Method: SetFileDateTime()" & vbCrLf & "Error: " & sRtnErrMsg)
                             Exit Sub
                         Else
-                            If SetFileDateTime(drFile.Item("item"), drFile.Item("attachmentdatetime"), sRtnErrMsg) <> 0 Then
+                            If SetFileDateTime(drFile.Item("itemcode"), drFile.Item("date"), sRtnErrMsg) <> 0 Then
                                 MsgBox("UpdateAllCurrentSQL - " & sRtnErrMsg & vbCrLf & vbCrLf & "Method: SetFileDateTime")
                                 bwUpdateTables.ReportProgress(-1, "Class: " & Me.GetType.Name & " Method: SetFileDateTime()" & vbCrLf & "Error: " & sRtnErrMsg)
                                 Exit Sub
