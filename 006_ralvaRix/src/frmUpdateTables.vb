@@ -635,8 +635,9 @@ Public Class frmUpdateTables
     ''' <summary>
     ''' Imports one project XML into every company and returns True only if it was found and
     ''' processed everywhere. A processing failure rolls back, closes the connection and returns
-    ''' False at once, leaving later companies untouched. A missing file sets sError and moves on to
-    ''' the next company. An empty company list and an exception both return False.
+    ''' False at once, leaving later companies untouched. A missing file or a failed connection
+    ''' string sets sError and moves on to the next company. An empty company list and an exception
+    ''' both return False.
     ''' </summary>
     Public Function UpdateProjectAll(vFileName As String) As Boolean
         Dim bNoUpd As Boolean = True
@@ -712,6 +713,9 @@ Public Class frmUpdateTables
 
                             Exit Function
                         End If
+                    Else
+                        vRetVal = False
+                        sError = "Error in Connection String " & vbCrLf & vbCrLf & vMsg
                     End If
                 Else
                     vRetVal = False
