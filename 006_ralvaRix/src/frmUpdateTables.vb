@@ -823,6 +823,8 @@ Public Class frmUpdateTables
                                                                       dsSettings.Tables("MainSettings").Rows(0).Item("HANASLDPort").ToString.Trim, False, vMsg) = 0 Then
 
 
+                        ' Each company reads the file afresh, not on top of the rows of the one before.
+                        dsImages.Clear()
                         dsImages.ReadXml(sImportFileName)
                         iResult = ImportTheme(dsImages, sRtnErrMsg)
                         If iResult <> 0 Then
@@ -850,6 +852,8 @@ Public Class frmUpdateTables
 
 
                         QP.CloseConnection()
+                        ' This company's connection is settled before the next company opens its own.
+                        c_oConnectionInfo.CloseFenbenexConnection(AllSystem.TrxEnums.TransactionAction.Commit, sNonQueryErrMsg)
                     Else
                         sRtnErrMsg = "Error in Connection String " & vbCrLf & vbCrLf & vMsg
                         iResult = -1
