@@ -303,7 +303,7 @@ Public Class TablesJobsTests
             Assert.Equal(0, oForm.CreateWsImages(sErr))
             Assert.Equal(0, oForm.CreateWsImageThemesAndTags(sErr))
             HanaIfThere("DELETE FROM ""FENBENEX"".""WSIMAGETAGLINK"" WHERE ""IMAGEID"" = 9001",
-                        "DELETE FROM ""FENBENEX"".""WSIMAGES"" WHERE ""IMAGEID"" = 9001",
+                        "DELETE FROM ""FENBENEX"".""WSIMAGES"" WHERE ""IMAGEID"" IN (9001, 9002)",
                         "DELETE FROM ""FENBENEX"".""WSIMAGETAG"" WHERE ""NAME"" LIKE 'SampleTag%'",
                         "DELETE FROM ""FENBENEX"".""WSIMAGETHEME"" WHERE ""NAME"" LIKE 'SampleTheme%'")
             ' The installed-files list as CheckForFiles reads it before UpdateFiles runs.
@@ -315,7 +315,7 @@ Public Class TablesJobsTests
             Next
             dtImages.Rows.Add(Path.Combine(sSamples, "images", "SampleImages.xml"), "21", "SampleImages.xml", "SampleImages.xml", "S", Now.ToString)
             Dim oUpdate As New frmUpdateTables With {.sTitle = "Updating Tables", .sTargetDir = Path.Combine(sSamples, "images"), .sMacVersion = "SAP",
-                .Companies = {"SBODEMOUS"}, .UpdateType = frmUpdateTables.UpdateEnum.Images}
+                .Companies = {"SBODEMOUS", "SBODEMOCA"}, .UpdateType = frmUpdateTables.UpdateEnum.Images}
             oUpdate.LoadImages(dtImages)
             oUpdate.LoadCompanies()
             oForm.Close()
@@ -330,6 +330,9 @@ Public Class TablesJobsTests
         Assert.Equal(1, Count("SELECT COUNT(*) FROM ""FENBENEX"".""WSIMAGETHEME"" WHERE ""NAME"" = 'SampleTheme'"))
         Assert.Equal(1, Count("SELECT COUNT(*) FROM ""FENBENEX"".""WSIMAGETAG"" WHERE ""NAME"" = 'SampleTag'"))
         Assert.Equal(1, Count("SELECT COUNT(*) FROM ""FENBENEX"".""WSIMAGETAGLINK"" WHERE ""IMAGEID"" = 9001 AND ""TAGNAME"" = 'SampleTag'"))
+        ' The second image leaves out its other densities and its size.
+        Assert.Equal(1, Count("SELECT COUNT(*) FROM ""FENBENEX"".""WSIMAGES"" WHERE ""IMAGEID"" = 9002 AND ""HDPI"" IS NULL AND ""WIDTH"" = 0"))
+        HanaJobsTests.Hana("DELETE FROM ""FENBENEX"".""WSIMAGES"" WHERE ""IMAGEID"" = 9002")
 
         Dim oConnection As New ConnectionInfo
         Assert.Equal(0, oConnection.OpenConnectionForFenbenexDbHANA("localhost", "30015", "30015", False, sErr))

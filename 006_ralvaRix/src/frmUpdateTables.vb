@@ -960,8 +960,8 @@ Public Class frmUpdateTables
 
     ''' <summary>
     ''' Images are optional. A stored image with the same ImageId and Theme is deleted before the
-    ''' insert, so the package copy replaces it. Blank density columns are stored as Nothing; others
-    ''' must be valid Base64, or FormatException gives -1.
+    ''' insert, so the package copy replaces it. Blank or missing density values are stored as
+    ''' Nothing; others must be valid Base64, or FormatException gives -1.
     ''' </summary>
     Private Function ImportImages(ByVal dsImages As DataSet, ByRef sRtnErrMsg As String) As Integer
         Dim iResult As Integer = 0
@@ -993,15 +993,15 @@ Public Class frmUpdateTables
                 objImages.AllowNewImageIdIfExists = False
                 objImages.Name = drImage.Item("Name").ToString
                 objImages.Ext = drImage.Item("Ext").ToString
-                objImages.MDPI = If(String.IsNullOrWhiteSpace(drImage.Item("MDPI")), Nothing, Convert.FromBase64String(drImage.Item("MDPI")))
-                objImages.HDPI = If(String.IsNullOrWhiteSpace(drImage.Item("HDPI")), Nothing, Convert.FromBase64String(drImage.Item("HDPI")))
-                objImages.XHDPI = If(String.IsNullOrWhiteSpace(drImage.Item("XHDPI")), Nothing, Convert.FromBase64String(drImage.Item("XHDPI")))
-                objImages.XXHDPI = If(String.IsNullOrWhiteSpace(drImage.Item("XXHDPI")), Nothing, Convert.FromBase64String(drImage.Item("XXHDPI")))
-                objImages.XXXHDPI = If(String.IsNullOrWhiteSpace(drImage.Item("XXXHDPI")), Nothing, Convert.FromBase64String(drImage.Item("XXXHDPI")))
-                ' Blank Width and Height become 0. Other values must fit in Int16, so 40000 throws
-                ' and the import returns -1.
-                objImages.Width = If(String.IsNullOrWhiteSpace(drImage.Item("Width")), 0S, Convert.ToInt16(drImage.Item("Width")))
-                objImages.Height = If(String.IsNullOrWhiteSpace(drImage.Item("Height")), 0S, Convert.ToInt16(drImage.Item("Height")))
+                objImages.MDPI = If(String.IsNullOrWhiteSpace(drImage.Item("MDPI").ToString), Nothing, Convert.FromBase64String(drImage.Item("MDPI")))
+                objImages.HDPI = If(String.IsNullOrWhiteSpace(drImage.Item("HDPI").ToString), Nothing, Convert.FromBase64String(drImage.Item("HDPI")))
+                objImages.XHDPI = If(String.IsNullOrWhiteSpace(drImage.Item("XHDPI").ToString), Nothing, Convert.FromBase64String(drImage.Item("XHDPI")))
+                objImages.XXHDPI = If(String.IsNullOrWhiteSpace(drImage.Item("XXHDPI").ToString), Nothing, Convert.FromBase64String(drImage.Item("XXHDPI")))
+                objImages.XXXHDPI = If(String.IsNullOrWhiteSpace(drImage.Item("XXXHDPI").ToString), Nothing, Convert.FromBase64String(drImage.Item("XXXHDPI")))
+                ' Blank or missing Width and Height become 0. Other values must fit in Int16, so
+                ' 40000 throws and the import returns -1.
+                objImages.Width = If(String.IsNullOrWhiteSpace(drImage.Item("Width").ToString), 0S, Convert.ToInt16(drImage.Item("Width")))
+                objImages.Height = If(String.IsNullOrWhiteSpace(drImage.Item("Height").ToString), 0S, Convert.ToInt16(drImage.Item("Height")))
 
                 iResult = objImages.Insert(CType(drImage.Item("ImageId"), Integer), CType(drImage.Item("Theme"), String), c_oConnectionInfo.SqlTransactionInUse, iNewImageId, sRtnErrMsg)
                 If iResult <> 0 Then
