@@ -995,8 +995,10 @@ Public Class frmImportSAPTables
         ' Each XML field becomes a view column of the same upper-cased name over its U_ field. ID
         ' maps to Code, and an ID column on Code is appended when the XML has none. Example:
         ' fields ID and Qty of "Orders" on AGYOrders give CREATE VIEW "ORDERS"( "ID","QTY" ) AS
-        ' select T0."Code",T0."U_QTY" from "@AGYORDERS" T0.
+        ' select T0."Code",T0."U_QTY" from "@AGYORDERS" T0. A field marked delete has no column,
+        ' so it is left out, as in BuildSQLServerView.
         For Each row In dsTables.Tables(sOriginalTableName).Rows
+            If row("delete") = True Then Continue For
             If row("name").ToString.ToUpper = "ID" Then
                 sSQL = sSQL & QuoteIdentifier(row("name").ToString.ToUpper) & ","
                 sValueList = sValueList & "T0.""Code"","
@@ -1014,7 +1016,9 @@ Public Class frmImportSAPTables
         ' present.
         sSQL = Strings.Left(sSQL, Len(sSQL) - 1)
         sSQL = sSQL & Strings.Left(sValueList, Len(sValueList) - 1) & " from " & QuoteIdentifier("@" & sUDTName.ToUpper) & " T0"
-        SQLControl.ExecuteSQLwDBODBC(sSQL, c_sDB, "Fenbenex Product Updater")
+        ' A failed CREATE VIEW is thrown, so CreateViews reports it.
+        Dim sErr As String = SQLControl.ExecuteSQLwDBODBC(sSQL, c_sDB, "Fenbenex Product Updater")
+        If sErr <> "" Then Throw New Exception(sErr)
     End Sub
 
     Private Sub BuildSQLServerView(sTableName As String, sOriginalTableName As String)
