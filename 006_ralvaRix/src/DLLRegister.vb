@@ -135,15 +135,15 @@ Module DLLRegister
     Private Const WAIT_OBJECT_0 As Integer = 0
     Private Const NOERRORS As Long = 0
 
-    Private Declare Function LoadLibraryRegister Lib "KERNEL32" Alias "LoadLibraryA" (ByVal lpLibFileName As String) As Long
-    Private Declare Function FreeLibraryRegister Lib "KERNEL32" Alias "FreeLibrary" (ByVal hLibModule As Long) As Long
-    Private Declare Function CloseHandle Lib "KERNEL32" (ByVal hObject As Long) As Long
-    Private Declare Function GetProcAddressRegister Lib "KERNEL32" Alias "GetProcAddress" (ByVal hModule As Long, ByVal lpProcName As String) As Long
-    Private Declare Function CreateThreadForRegister Lib "KERNEL32" Alias "CreateThread" (ByVal lpThreadAttributes As Long, ByVal dwStackSize As Long, ByVal lpStartAddress As Long, ByVal lpparameter As Long, ByVal dwCreationFlags As Long, ByVal lpThreadID As Long) As Long
-    Private Declare Function WaitForSingleObject Lib "KERNEL32" (ByVal hHandle As Long, ByVal dwMilliseconds As Long) As Long
-    Private Declare Function GetExitCodeThread Lib "KERNEL32" (ByVal hThread As Long, ByVal lpExitCode As Long) As Long
-    Private Declare Sub ExitThread Lib "KERNEL32" (ByVal dwExitCode As Long)
-    Private Declare Function TerminateThread Lib "KERNEL32" (ByVal hThread As Long, ByVal dwExitCode As Long) As Long
+    Private Declare Function LoadLibraryRegister Lib "KERNEL32" Alias "LoadLibraryA" (ByVal lpLibFileName As String) As IntPtr
+    Private Declare Function FreeLibraryRegister Lib "KERNEL32" Alias "FreeLibrary" (ByVal hLibModule As IntPtr) As Integer
+    Private Declare Function CloseHandle Lib "KERNEL32" (ByVal hObject As IntPtr) As Integer
+    Private Declare Function GetProcAddressRegister Lib "KERNEL32" Alias "GetProcAddress" (ByVal hModule As IntPtr, ByVal lpProcName As String) As IntPtr
+    Private Declare Function CreateThreadForRegister Lib "KERNEL32" Alias "CreateThread" (ByVal lpThreadAttributes As IntPtr, ByVal dwStackSize As IntPtr, ByVal lpStartAddress As IntPtr, ByVal lpparameter As IntPtr, ByVal dwCreationFlags As Integer, ByRef lpThreadID As Integer) As IntPtr
+    Private Declare Function WaitForSingleObject Lib "KERNEL32" (ByVal hHandle As IntPtr, ByVal dwMilliseconds As Integer) As Integer
+    Private Declare Function GetExitCodeThread Lib "KERNEL32" (ByVal hThread As IntPtr, ByRef lpExitCode As Integer) As Integer
+    Private Declare Sub ExitThread Lib "KERNEL32" (ByVal dwExitCode As Integer)
+    Private Declare Function TerminateThread Lib "KERNEL32" (ByVal hThread As IntPtr, ByVal dwExitCode As Integer) As Integer
 
     Private Declare Function GetShortPathName Lib "kernel32" Alias "GetShortPathNameA" (ByVal longPath As String, ByVal shortPath As String, ByVal shortBufferSize As Integer) As Integer
 
@@ -543,6 +543,7 @@ Module DLLRegister
             Try
                 strGuest = "exec sp_grantdbaccess 'guest'"
                 cmd.CommandText = strGuest
+                cmd.ExecuteNonQuery()
             Catch sqle As SqlException
 
             Catch sqx As Exception
